@@ -1,0 +1,49 @@
+Partial Class frmPrivoLia
+    Inherits ALVEDOR.Basics.Controls.bnNETForm.clsBnNETForm
+
+    Friend WithEvents mnuMain As MenuStrip
+    Friend WithEvents mnuFile As ToolStripMenuItem
+    Friend WithEvents mnuFileNew As ToolStripMenuItem
+    Friend WithEvents mnuFileSeparator1 As ToolStripSeparator
+    Friend WithEvents mnuFileSave As ToolStripMenuItem
+    Friend WithEvents mnuFileDel As ToolStripMenuItem
+    Friend WithEvents mnuFilePrint As ToolStripMenuItem
+    Friend WithEvents mnuFileSeparator2 As ToolStripSeparator
+    Friend WithEvents mnuFileClose As ToolStripMenuItem
+    Friend WithEvents mnuEdit As ToolStripMenuItem
+    Friend WithEvents mnuEditClipboard As ToolStripMenuItem
+    Friend WithEvents mnuEditCopy As ToolStripMenuItem
+    Friend WithEvents mnuEditSeparator1 As ToolStripSeparator
+    Friend WithEvents mnuEditSearchSpecial As ToolStripMenuItem
+    Friend WithEvents mnuEditSeparator2 As ToolStripSeparator
+    Friend WithEvents mnuEditTextrecherche As ToolStripMenuItem
+    Friend WithEvents mnuHelp As ToolStripMenuItem
+    Friend WithEvents mnuHelpHelp As ToolStripMenuItem
+    Friend WithEvents mnuHelpSeparator1 As ToolStripSeparator
+    Friend WithEvents mnuHelpInfo As ToolStripMenuItem
+    Friend WithEvents tlpHeader As TableLayoutPanel
+    Friend WithEvents pnlHeaderRight As Panel
+    Friend WithEvents pnlHeaderLeft As Panel
+    Friend WithEvents lblZusatz As Label
+    Friend WithEvents txtZusatz As TextBox
+    Friend WithEvents lblName As Label
+    Friend WithEvents txtName As TextBox
+    Friend WithEvents lblVorname As Label
+    Friend WithEvents txtVorname As TextBox
+    Friend WithEvents lblAdrNrGes As Label
+    Friend WithEvents btnEditAnrede As Button
+    Friend WithEvents ToolTip1 As ToolTip
+    Friend WithEvents cboAnrede As ComboBox
+    Friend WithEvents lblAnrede As Label
+    Friend WithEvents btnWord As Button
+    Friend WithEvents txtAdrNrN As TextBox
+    Friend WithEvents cboSperrVermerk As ComboBox
+    Friend WithEvents cboAdressArt As ComboBox
+    Friend WithEvents lblAdressArt As Label
+    Friend WithEvents txtSperrVermerk As TextBox
+    Friend WithEvents txtStrassePostfach As TextBox
+    Friend WithEvents cboStrassePostfach As ComboBox
+    Friend WithEvents lblPlzOrt As Label
+    Friend WithEvents txtLand As TextBox
+    Friend WithEvents cboOrt As ComboBox
+End Class

@@ -1,0 +1,53 @@
+Partial Class frmPrivoLia
+    Inherits ALVEDOR.Basics.Controls.bnNETForm.clsBnNETForm
+
+    Friend WithEvents btnArtikelStatistik As ALVEDOR.Basics.Controls.bnNETButton.clsBnNETButton
+    Friend WithEvents btnReport As ALVEDOR.Basics.Controls.bnNETButton.clsBnNETButton
+    Friend WithEvents btnOpListe As ALVEDOR.Basics.Controls.bnNETButton.clsBnNETButton
+    Friend WithEvents btnInfoText As ALVEDOR.Basics.Controls.bnNETButton.clsBnNETButton
+    Friend WithEvents txtSkontoPercent As System.Windows.Forms.TextBox
+    Friend WithEvents lblZahlungsBed As System.Windows.Forms.Label
+    Friend WithEvents txtNettoTage As System.Windows.Forms.TextBox
+    Friend WithEvents lblNettoTage As System.Windows.Forms.Label
+    Friend WithEvents txtSkontoTage As System.Windows.Forms.TextBox
+    Friend WithEvents lblSkontoTage As System.Windows.Forms.Label
+    Friend WithEvents txtSkontoArt As System.Windows.Forms.TextBox
+    Friend WithEvents lblSkontoArt As System.Windows.Forms.Label
+    Friend WithEvents lblSkontoPercent As System.Windows.Forms.Label
+    Friend WithEvents btnEditZahlungsKonditionen As System.Windows.Forms.Button
+    Friend WithEvents txtKonditionsNr As System.Windows.Forms.TextBox
+    Friend WithEvents lblKonditionsNr As System.Windows.Forms.Label
+    Friend WithEvents txtGenerellerNachlass As System.Windows.Forms.TextBox
+    Friend WithEvents lblNachlässeInfo As System.Windows.Forms.Label
+    Friend WithEvents lblGenerellerNachlass As System.Windows.Forms.Label
+    Friend WithEvents lblPercent As System.Windows.Forms.Label
+    Friend WithEvents lblSonderFaktorenInfo As System.Windows.Forms.Label
+    Friend WithEvents btnEditSonderFaktoren As System.Windows.Forms.Button
+    Friend WithEvents cboSonderFaktoren As System.Windows.Forms.ComboBox
+    Friend WithEvents tlpVerknüpfungen As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents tvVerknuepfungen As System.Windows.Forms.TreeView
+    Friend WithEvents pnlVerküpfungen2 As System.Windows.Forms.Panel
+    Friend WithEvents btnEditVerteiler As System.Windows.Forms.Button
+    Friend WithEvents txtVerteiler As System.Windows.Forms.TextBox
+    Friend WithEvents lblVerteiler As System.Windows.Forms.Label
+    Friend WithEvents lblVerknüpfungsInfo As System.Windows.Forms.Label
+    Friend WithEvents lblAufträgeNoRights As System.Windows.Forms.Label
+    Friend WithEvents lblAngeboteNoRights As System.Windows.Forms.Label
+    Friend WithEvents lblRechnungenNoRights As System.Windows.Forms.Label
+    Friend WithEvents lblWartungenNoRights As System.Windows.Forms.Label
+    Friend WithEvents cboBenutzerFeld5 As System.Windows.Forms.ComboBox
+    Friend WithEvents cboBenutzerFeld4 As System.Windows.Forms.ComboBox
+    Friend WithEvents cboBenutzerFeld3 As System.Windows.Forms.ComboBox
+    Friend WithEvents cboBenutzerFeld2 As System.Windows.Forms.ComboBox
+    Friend WithEvents cboBenutzerFeld1 As System.Windows.Forms.ComboBox
+    Friend WithEvents imlInfoText As System.Windows.Forms.ImageList
+    Friend WithEvents imlKontakte As System.Windows.Forms.ImageList
+    Friend WithEvents btnBack As ALVEDOR.Basics.Controls.bnNETButton.clsBnNETButton
+    Friend WithEvents btnSearchNew As ALVEDOR.Basics.Controls.bnNETButton.clsBnNETButton
+    Friend WithEvents btnSearchStart As ALVEDOR.Basics.Controls.bnNETButton.clsBnNETButton
+    Friend WithEvents btnErBuch As ALVEDOR.Basics.Controls.bnNETButton.clsBnNETButton
+    Friend WithEvents btnSearchCancel As ALVEDOR.Basics.Controls.bnNETButton.clsBnNETButton
+    Friend WithEvents btnEditOrt As System.Windows.Forms.Button
+    Friend WithEvents MonthCalendar1 As System.Windows.Forms.MonthCalendar
+    Friend WithEvents btnListZoom As System.Windows.Forms.Button
+End Class

@@ -1,0 +1,31 @@
+#!/usr/bin/env bash
+# Installs what is missing on a clean Debian machine, starts Xvfb and the database,
+# builds the solution and runs its tests.
+set -euo pipefail
+cd "$(dirname "$0")/.."
+ROOT=$PWD
+need=""
+command -v mono >/dev/null || need="$need mono-complete"
+command -v Xvfb >/dev/null || need="$need xvfb xauth"
+command -v locale-gen >/dev/null || need="$need locales"
+command -v mariadbd >/dev/null || need="$need mariadb-server"
+if [ -n "$need" ]; then
+  apt-get update -qq
+  DEBIAN_FRONTEND=noninteractive apt-get install -y -qq $need >/dev/null
+fi
+if ! locale -a 2>/dev/null | grep -qi '^de_DE.utf8$'; then
+  sed -i 's/^# *de_DE.UTF-8 UTF-8/de_DE.UTF-8 UTF-8/' /etc/locale.gen
+  grep -q '^de_DE.UTF-8 UTF-8' /etc/locale.gen || echo 'de_DE.UTF-8 UTF-8' >> /etc/locale.gen
+  locale-gen >/dev/null
+fi
+source "$ROOT/scripts/env.sh"
+if [ -z "${DISPLAY:-}" ] || ! xdpyinfo >/dev/null 2>&1; then
+  export DISPLAY=:99
+  if ! [ -e /tmp/.X11-unix/X99 ]; then
+    (Xvfb :99 -screen 0 1280x1024x24 >/dev/null 2>&1 &)
+    sleep 2
+  fi
+fi
+[ -x "$ROOT/scripts/db-start.sh" ] && "$ROOT/scripts/db-start.sh"
+dotnet build ALVEDOR.sln -c Debug -nologo -v q
+dotnet test ALVEDOR.sln -c Debug --no-build -nologo

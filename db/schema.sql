@@ -1,0 +1,1 @@
+-- Schema of the ALVEDOR database (MariaDB stand-in for SQL Server): every table and column the code reads or writes.

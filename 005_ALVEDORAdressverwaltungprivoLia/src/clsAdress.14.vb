@@ -675,6 +675,35 @@ Partial Friend Class clsAdress
 
 #Region "Nachlässe"
 
+    Friend Sub NachlässeGet()
+        oFrmPrivoLia.bNoEvents = True
+        oFrmPrivoLia.Cursor = Cursors.WaitCursor
+        ' A pending unsaved change is not overwritten by reloading from the database.
+        If Not bNachlässeChanged AndAlso Not bGenerellerNachlassChanged Then
+            With oFrmPrivoLia
+                .txtGenerellerNachlass.Text = oAdressen(nActiveAddressIndex).GenerellerNachlass.ToString("#,##0.00")
+                .txtAusgenommeneKostenarten.Text = oAdressen(nActiveAddressIndex).AusgenommeneKostenarten
+            End With
+            oRabatt = New Rabatte(oAdrSrv)
+            oRabatt.Find(oAdressen(nActiveAddressIndex).AdrNrGes)
+            With oFrmPrivoLia.C1fgNachlässe
+                .Rows.Count = 1
+                For i As Integer = 0 To oRabatt.Count - 1
+                    .Rows.Add()
+                    .SetData(i + 1, .Cols("RabattKey").Index, oRabatt(i).RabattKey)
+                    .SetData(i + 1, .Cols("Katalog").Index, oRabatt(i).Katalog)
+                    .SetData(i + 1, .Cols("RabattGruppe").Index, oRabatt(i).RabattGruppe)
+                    .SetData(i + 1, .Cols("Rabatt").Index, "0,00")
+                    .SetData(i + 1, .Cols("Bezeichnung").Index, "")
+                    .SetData(i + 1, .Cols("KundenNachlass").Index, oRabatt(i).Rabatt.ToString("#,##0.00"))
+                Next
+            End With
+            NachlassNew()
+        End If
+        oFrmPrivoLia.bNoEvents = False
+        oFrmPrivoLia.Cursor = Cursors.Default
+    End Sub
+
     ''' <summary>
     ''' Prüft, ob für die aktuelle Adresse Nachlässe vorhanden sind, und gibt das Ergebnis als Boolean zurück
     ''' </summary>

@@ -11,7 +11,6 @@ Imports ALVEDOR.Adressverwaltung.privoLia.modErrorLog.enuMessageType
 Partial Friend Class clsAdress
     Implements IDisposable
 
-    Friend Property AddressChanged As Boolean
 
 
 #Region "bnNETAdrSrv-Verwaltung"
@@ -164,6 +163,45 @@ Partial Friend Class clsAdress
         Return bVorhanden
 
     End Function
+
+    Friend Sub SonderPreiseGet()
+        oFrmPrivoLia.bNoEvents = True
+        oFrmPrivoLia.Cursor = Cursors.WaitCursor
+        ' A pending unsaved change is not overwritten by reloading from the database.
+        If Not bSonderPreiseChanged Then
+            oSonderPreis = New bnNETAdrSrv.SonderPreise(oAdrSrv)
+            oSonderPreis.Find(oAdressen.Item(nActiveAddressIndex).AdrNrGes)
+            With oFrmPrivoLia.C1fgSonderPreise
+                .Rows.Count = 1
+                For i As Integer = 0 To oSonderPreis.Count - 1
+                    .Rows.Add()
+                    .SetData(i + 1, .Cols("SonderPreisKey").Index, oSonderPreis.Item(i).SonderPreisKey)
+                    .SetData(i + 1, .Cols("ArtikelNummer").Index, oSonderPreis.Item(i).ArtikelNr)
+                    .SetData(i + 1, .Cols("ArtikelKurztext").Index, oSonderPreis.Item(i).ArtikelKurztext)
+                    .SetData(i + 1, .Cols("Preis").Index, oSonderPreis.Item(i).SonderPreis.ToString("#,##0.00"))
+                    .SetData(i + 1, .Cols("GueltigBis").Index, oSonderPreis.Item(i).GueltigBis)
+                Next
+            End With
+            SonderPreiseNew()
+        End If
+        oFrmPrivoLia.bNoEvents = False
+        oFrmPrivoLia.Cursor = Cursors.Default
+    End Sub
+
+    ''' <summary>
+    ''' The article picker of the article management fills number and short text of the current
+    ''' row; an empty answer leaves the row as it is.
+    ''' </summary>
+    Friend Sub ArtikelGet()
+        With oFrmPrivoLia.C1fgSonderPreise
+            Dim sArtikel() As String = oBnArtOrg.ArtikelAuswahl(oFrmPrivoLia.Left, oFrmPrivoLia.Top).Split("|"c)
+            If sArtikel(0) = "" Then Exit Sub
+            .SetData(.Row, .Cols("ArtikelNummer").Index, sArtikel(0))
+            .SetData(.Row, .Cols("ArtikelKurztext").Index, sArtikel(1))
+            bSonderPreiseChanged = True
+            AddressChanged = True
+        End With
+    End Sub
 
     Friend Function SonderPreiseSave() As Boolean
         Try

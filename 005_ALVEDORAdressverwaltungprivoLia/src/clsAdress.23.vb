@@ -15,7 +15,6 @@ Imports ALVEDOR.Basics.bnNETBasics.SystemFunktionen
 Partial Friend Class clsAdress
     Implements IDisposable
 
-    Friend Overridable Property oAdressen() As Adressen
     ''' -----------------------------------------------------------------------------
     ''' <summary>
     ''' Import einer VCard-Datei

@@ -42,13 +42,6 @@ Partial Friend Class clsAdress
         AddressNewOff
     End Enum
 
-    Friend Enum enuMoveType
-        MoveFirst
-        MovePrevious
-        MoveNext
-        MoveLast
-    End Enum
-
     ''' <summary>
     ''' Values are fixed explicitly, since they may be stored or compared as numbers.
     ''' </summary>

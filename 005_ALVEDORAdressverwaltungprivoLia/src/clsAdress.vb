@@ -134,6 +134,23 @@ Partial Class clsAdress
 
 #End Region
 
+#Region "Constructor"
+
+    Friend Sub New(ByVal oFrm As frmPrivoLia)
+        oFrmPrivoLia = oFrm
+        oAdrSrv = New bnNETAdrSrv.clsNETAdrSrv
+        oAdrSrv.Init(clsBnNETInit.AppPath, clsBnNETInit.LoginInfo, clsBnNETInit.EigeneGrundDaten, DemoVersion)
+        oFilePath = New bnNETDBConnect.DBConnect
+        oFilePath.Init(clsBnNETInit.AppPath, clsBnNETInit.LoginInfo, clsBnNETInit.EigeneGrundDaten)
+        oRessources = New bnNETBasis.clsBnNETRessources
+        oBnArtOrg = New BnArtOrg.clsDATAC
+        ReDim tAdrArtFarben(3)
+        ReDim tAnschrift(1)
+        GrunddatenLesen()
+    End Sub
+
+#End Region
+
 #Region "Properties"
 
     ''' <summary>

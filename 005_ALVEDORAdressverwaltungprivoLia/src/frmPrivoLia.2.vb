@@ -23,7 +23,6 @@ Partial Friend Class frmPrivoLia
 #Region "Deklaration objektvariablen"
 #End Region
 
-    Public Property bNoEvents As Boolean
 
 #Region "Auftrag"
 #End Region
@@ -239,7 +238,7 @@ Partial Friend Class frmPrivoLia
 
             Init_KontextMenüCursorSetzen()
             Init_GridsInitialisieren()
-            Init_VaillantTexteSetzen()
+            Init_SolteriaTexteSetzen()
 
             ' The combo must already contain at least one item, otherwise setting index 0 throws.
             cboStrassePostfach.SelectedIndex = 0

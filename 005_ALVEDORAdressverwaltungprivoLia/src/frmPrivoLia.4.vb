@@ -1,7 +1,6 @@
 Partial Friend Class frmPrivoLia
     Inherits ALVEDOR.Basics.Controls.bnNETForm.clsBnNETForm
 
-    Public Property bNoEvents As Boolean
 
 #Region "1 ! Global events"
 

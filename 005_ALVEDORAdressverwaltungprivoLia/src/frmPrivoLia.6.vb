@@ -4,11 +4,6 @@ Partial Friend Class frmPrivoLia
     Inherits ALVEDOR.Basics.Controls.bnNETForm.clsBnNETForm
 
 #Region "all control events"
-    ''' <summary>
-    ''' While True, the change handlers do not mark the record as changed and do not reset resolved
-    ''' ids.
-    ''' </summary>
-    Public bNoEvents As Boolean
 #Region "Text changed"
     Private Sub Control_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) _
     Handles txtVorname.TextChanged, _

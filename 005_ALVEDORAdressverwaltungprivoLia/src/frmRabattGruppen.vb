@@ -67,6 +67,11 @@ Friend Class frmRabattGruppen
     End Function
 #End Region
 
+    Private Sub frmRabattGruppen_Load(ByVal sender As Object, ByVal e As EventArgs)
+        Me.lblKatBereich.Text = oFrmPrivoLia.oClsAdress.oBnArtOrg.Katbereich_Kompl
+        Call Me.RabattGruppenGet()
+    End Sub
+
 #Region " Private Funktionen "
     Private Sub RabattGruppenGet()
         Dim oC1FgrdR As C1.Win.C1FlexGrid.C1FlexGrid

@@ -86,9 +86,8 @@ Public Class ConnRs
         IntField = Database(_recordsetName).Feld(spaltenName)
         Select Case VarType(IntField)
           Case vbEmpty, vbNull
-            ' The recordset's default member for the column is matched against ADO data type
-            ' codes.
-            Select Case Database(_recordsetName)(spaltenName)
+            ' The column's ADO data type is matched against ADO data type codes.
+            Select Case Database(_recordsetName).FeldTyp(spaltenName)
               Case DataTypeEnum.adEmpty, DataTypeEnum.adDate, DataTypeEnum.adBSTR, DataTypeEnum.adChar, DataTypeEnum.adWChar, DataTypeEnum.adDBDate, DataTypeEnum.adDBTime, DataTypeEnum.adDBTimeStamp, DataTypeEnum.adLongVarChar, DataTypeEnum.adVarWChar, DataTypeEnum.adLongVarWChar
                 Return String.Empty
               Case DataTypeEnum.adSmallInt, DataTypeEnum.adInteger, DataTypeEnum.adSingle, DataTypeEnum.adDouble, DataTypeEnum.adCurrency, DataTypeEnum.adBoolean, DataTypeEnum.adDecimal, DataTypeEnum.adTinyInt, DataTypeEnum.adUnsignedTinyInt, DataTypeEnum.adUnsignedSmallInt, DataTypeEnum.adUnsignedInt, DataTypeEnum.adBigInt, DataTypeEnum.adUnsignedBigInt, DataTypeEnum.adBinary, DataTypeEnum.adNumeric, DataTypeEnum.adLongVarBinary

@@ -128,9 +128,9 @@ Public Class Connection
             .Properties("Data Source").Value = parts(1)
             .Properties("Initial Catalog").Value = parts(2)
             .Properties("User ID").Value = parts(4)
-            ' The cursor flag in field 3 is read only when there are at least seven fields;
-            ' otherwise the cursor is client-side.
-            If UBound(parts) > 5 Then
+            ' The cursor flag in field 3 is read when all six fields are given; otherwise the
+            ' cursor is client-side.
+            If UBound(parts) >= 5 Then
               Select Case parts(3)
                 Case "C"
                   .CursorLocation = CursorLocationEnum.adUseClient
@@ -145,7 +145,6 @@ Public Class Connection
             .Properties("Password").Value = parts(5)
             .Open()
           End With
-          _pFlDbOpened = True
 
         Case EnumOpenType.OpenAccess
           With _dbCon

@@ -27,6 +27,12 @@ Friend Class Recordset
 		End Get
 	End Property
 	
+	Friend ReadOnly Property FeldTyp(ByVal spaltenName As Object) As ADODB.DataTypeEnum
+		Get
+			FeldTyp = _mvarRecordset.Fields.Item(spaltenName).Type
+		End Get
+	End Property
+	
 	Friend ReadOnly Property FeldCount() As Short
 		Get
 			FeldCount = _mvarRecordset.Fields.Count
@@ -123,7 +129,7 @@ Friend Class Recordset
 					Case VariantType.Boolean
 						_mvarRecordset.Fields.Item(spaltenName).Value = CType(Value, Boolean)
 						
-					Case VariantType.Object, 8209
+					Case VariantType.Object, 8209, VariantType.Long, VariantType.Byte, VariantType.Char
 						_mvarRecordset.Fields.Item(spaltenName).Value = Value
 						
 					' Currency, Error, Variant and DataObject values fall through with no

@@ -29,7 +29,7 @@ Public Class Security
             cs.FlushFinalBlock()
             Return Convert.ToBase64String(ms.ToArray())
         Catch ex As Exception
-            Return ex.Message
+            Throw
         End Try
     End Function
 
@@ -48,7 +48,7 @@ Public Class Security
             Dim encoding As System.Text.Encoding = System.Text.Encoding.UTF8
             Return encoding.GetString(ms.ToArray())
         Catch ex As Exception
-            Return ex.Message
+            Throw
         End Try
     End Function
 

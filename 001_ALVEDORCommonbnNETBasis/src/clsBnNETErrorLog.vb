@@ -19,7 +19,7 @@ End Class
 '''<summary>
 ''' Klasse Error-Log
 '''</summary>
-<Obsolete("bnNETBasics.dll benutzen", True)> _
+<Obsolete("bnNETBasics.dll benutzen")> _
 Public Class clsBnNETErrorLog
 
     Private Const LOGS As String = "log"
@@ -234,7 +234,22 @@ Public Class clsBnNETErrorLog
     '
     ' - Anzeige einer Fehlermeldung
     '-------------------------------------------------------------------------------------
+    <Runtime.CompilerServices.MethodImpl(Runtime.CompilerServices.MethodImplOptions.NoInlining)> _
+    Public Shared Sub ErrorLog(ByVal oError As Exception, ByVal sMessage As String)
+        ErrorLog(oError, clsBnNETRessources.BNWIN_NAME, sMessage, MessageBoxIcon.Error, System.Reflection.Assembly.GetCallingAssembly)
+    End Sub
+
+    <Runtime.CompilerServices.MethodImpl(Runtime.CompilerServices.MethodImplOptions.NoInlining)> _
+    Public Shared Sub ErrorLog(ByVal oError As Exception, ByVal sCaption As String, ByVal sMessage As String)
+        ErrorLog(oError, sCaption, sMessage, MessageBoxIcon.Error, System.Reflection.Assembly.GetCallingAssembly)
+    End Sub
+
+    <Runtime.CompilerServices.MethodImpl(Runtime.CompilerServices.MethodImplOptions.NoInlining)> _
     Public Shared Sub ErrorLog(ByVal oError As Exception, ByVal sCaption As String, ByVal sMessage As String, ByVal nMessageIcon As MessageBoxIcon)
+        ErrorLog(oError, sCaption, sMessage, nMessageIcon, System.Reflection.Assembly.GetCallingAssembly)
+    End Sub
+
+    Private Shared Sub ErrorLog(ByVal oError As Exception, ByVal sCaption As String, ByVal sMessage As String, ByVal nMessageIcon As MessageBoxIcon, ByVal oCallingAssembly As System.Reflection.Assembly)
         Dim sProgrammTeil As String = ""
         Dim oAssybmly As System.Reflection.Assembly
 
@@ -250,11 +265,11 @@ Public Class clsBnNETErrorLog
             Directory.CreateDirectory(LOGS_PATH)
         End If
         ' progr. Unter-Teil finden 
-        If System.Reflection.Assembly.GetCallingAssembly IsNot Nothing Then
-            ' GetCallingAssembly is called inside ErrorLog, so it names the assembly whose
+        If oCallingAssembly IsNot Nothing Then
+            ' The public overloads take GetCallingAssembly, so it names the assembly whose
             ' method called ErrorLog. Each such assembly writes its own .log file.
-            sProgrammTeil = System.Reflection.Assembly.GetCallingAssembly.GetName.Name
-            sAssemblyVersion = System.Reflection.Assembly.GetCallingAssembly.GetName.Version.ToString()
+            sProgrammTeil = oCallingAssembly.GetName.Name
+            sAssemblyVersion = oCallingAssembly.GetName.Version.ToString()
         Else
             ' This branch is used only when no calling assembly is available. An empty Source
             ' falls back to "Default".
@@ -272,12 +287,12 @@ Public Class clsBnNETErrorLog
         Dim sErrorText As String = vbNewLine & "___________________________________________________________________________" & vbNewLine & vbNewLine
         sErrorText = sErrorText & Now & " (" & clsBnNETInit.LoginInfo & ")" & vbTab & sProgrammTeil & " - Version: " & sAssemblyVersion & vbNewLine & vbNewLine
 
-        ' oError must be an exception that was thrown, so that TargetSite and StackTrace are
-        ' set.
+        ' An exception that was never thrown has no TargetSite and no StackTrace; both are then
+        ' left empty.
         With oError
             sErrorText = sErrorText & sMessage & vbCr & .ToString & vbNewLine & vbNewLine & _
               "Komponente:" & vbNewLine & .Source & vbNewLine & vbNewLine & _
-              "Prozedur:" & vbNewLine & .TargetSite.ToString & vbNewLine & vbNewLine & _
+              "Prozedur:" & vbNewLine & .TargetSite?.ToString & vbNewLine & vbNewLine & _
               "Aufrufliste:" & vbNewLine & .StackTrace
         End With
         '=========================================
@@ -308,7 +323,7 @@ Public Class clsBnNETErrorLog
             sInnerException = oError.InnerException.GetType.FullName & ": " & oError.InnerException.Message
         End If
         ' The report runs synchronously before the dialog is shown or the message is stored.
-        LogToWebService(oError.GetType.FullName & ": " & oError.Message, sInnerException, sProgrammTeil, oError.StackTrace, sAssemblyVersion, oError.Source, oError.TargetSite.ToString)
+        LogToWebService(oError.GetType.FullName & ": " & oError.Message, sInnerException, sProgrammTeil, oError.StackTrace, sAssemblyVersion, oError.Source, oError.TargetSite?.ToString)
 
         If SilentMode Then
             'Fehlertext zwischenspeichern

@@ -190,7 +190,7 @@ Public Class clsBnNETInit
                 ' The test is case-sensitive and also matches deeper folders. "C:\App\bin\Debug"
                 ' loads "C:\App\bin\Debug\bnNETBasics.dll", while "C:\App" loads
                 ' "C:\App\bin\bnNETBasics.dll". A folder spelled "\Bin" takes the second branch.
-                If My.Application.Info.DirectoryPath.Contains("\bin") Then
+                If My.Application.Info.DirectoryPath.Contains(IO.Path.DirectorySeparatorChar & "bin") Then
                     Assembly = Assembly.LoadFrom(My.Application.Info.DirectoryPath & "\" & "bnNETBasics.dll")
                 Else
                     Assembly = Assembly.LoadFrom(My.Application.Info.DirectoryPath & "\bin\" & "bnNETBasics.dll")

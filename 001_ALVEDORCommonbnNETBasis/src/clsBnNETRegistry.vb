@@ -1,7 +1,7 @@
 Imports Microsoft.Win32
 Imports System.Windows.Forms
 
-<Obsolete("bnNETBasics.dll benutzen", True)> _
+<Obsolete("bnNETBasics.dll benutzen")> _
 Partial Public Class clsBnNETRegistry
 
 	''' <summary>

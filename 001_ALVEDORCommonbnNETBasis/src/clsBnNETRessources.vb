@@ -31,6 +31,7 @@ Public Class clsBnNETRessources
     Public Enum enuCursors
         ContextMenu = 1
         ContextMenuHand = 2
+        CopyCursor = 3
     End Enum
 
     Private Enum enuIconSize
@@ -210,6 +211,59 @@ Public Class clsBnNETRessources
             m_SpellCheckObject = Value
         End Set
     End Property
+
+    '# Zeigt das Thema sThema der Hilfedatei des Moduls sModul (bnwinlocal\Hilfe\<Modul>.chm)
+    Public Shared Sub AufrufHilfe(ByVal sModul As String, ByVal sThema As String)
+        Help.ShowHelp(Nothing, BNWINLOCAL_PATH & "Hilfe\" & sModul & ".chm", HelpNavigator.Topic, sThema & ".htm")
+    End Sub
+
+    '# Ordner der Druckvorlagen: <AppPath>Formular\ oder sPfad, mit bBenutzerID im Unterordner des Benutzers
+    Public Shared Function PrintDefPathinclBenutzerID(ByVal sPfad As String, ByVal bBenutzerID As Boolean) As String
+        If sPfad = "" Then sPfad = clsBnNETInit.AppPath & "Formular"
+        If Not sPfad.EndsWith("\") Then sPfad = sPfad & "\"
+        If bBenutzerID AndAlso clsBnNETInit.BenutzerID <> "" Then sPfad = sPfad & clsBnNETInit.BenutzerID & "\"
+        Return sPfad
+    End Function
+
+    '# Ermittelt zum Benutzerkürzel die Personalnummer desselben Mitarbeiters (Personal.BenutzerID -> PersonalNr).
+    '# sKorrBenutzer bleibt "", wenn es keinen Mitarbeiter mit diesem Kürzel gibt.
+    Public Shared Sub GETKorrBenutzer(ByRef sBenutzerkuerzel As String, ByRef sKorrBenutzer As String, ByVal sParam As String)
+        Dim oDB As Object = Nothing
+        Dim nErr As Short = 0
+
+        sKorrBenutzer = ""
+        If sBenutzerkuerzel = "" Then Return
+        Try
+            ' Datenbankzugriff über bnNETBasics.dll, wie beim Laden der Grunddaten (clsBnNETInit)
+            Dim oAssembly As [Assembly] = [Assembly].Load("bnNETBasics")
+            Dim oDBConnect As Object = oAssembly.CreateInstance("ALVEDOR.Basics.bnNETDBConnect.DBConnect")
+            oDBConnect.Init(clsBnNETInit.AppPath, clsBnNETInit.LoginInfo, clsBnNETInit.EigeneGrundDaten)
+            Dim sPfad As String = oDBConnect.GetDBPfad([Enum].Parse(oAssembly.GetType("ALVEDOR.Basics.bnNETDBConnect.DBArten"), "DB_PERSONAL"))
+
+            oDB = oAssembly.CreateInstance("ALVEDOR.Basics.bnNETDbConn.clsConnDB")
+            oDB.OpenDatabase(sPfad, nErr)
+            If nErr <> 0 Then Return
+
+            Dim oRS As Object = oAssembly.CreateInstance("ALVEDOR.Basics.bnNETDbConn.clsConnRS")
+            oRS.Database = oDB
+            oRS.SQL("SELECT Personal.BenutzerID,Personal.PersonalNr FROM Personal where Personal.BenutzerID is not NULL", "KorrBenutzer", nErr)
+            Do While nErr = 0 AndAlso Not oRS.EOF()
+                If UCase(Trim(CStr(oRS.Field("BenutzerID")))) = UCase(Trim(sBenutzerkuerzel)) Then
+                    sKorrBenutzer = CStr(oRS.Field("PersonalNr"))
+                    Exit Do
+                End If
+                oRS.MoveNext()
+            Loop
+            oRS.Dispose()
+        Catch ex As Exception
+            clsBnNETErrorLog.ErrorLog(ex, "Benutzer", "Fehler beim Ermitteln der Personalnummer zum Benutzer '" & sBenutzerkuerzel & "'!", MessageBoxIcon.Error)
+        Finally
+            If oDB IsNot Nothing Then
+                oDB.CloseDatabase()
+                oDB.Dispose()
+            End If
+        End Try
+    End Sub
 
     Public Shared Function GetAppName(ByVal sModulName As String) As String
         If sModulName Is Nothing Then

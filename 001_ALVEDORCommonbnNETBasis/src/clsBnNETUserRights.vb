@@ -7,7 +7,7 @@ Imports System.Windows.Forms
 Imports C1.Win.C1FlexGrid
 
 
-<Obsolete("bnNETBasics.dll benutzen", True)> _
+<Obsolete("bnNETBasics.dll benutzen")> _
 Public Class clsBnNETUserRights
 
     ' Protokolldatei
@@ -65,6 +65,18 @@ Public Class clsBnNETUserRights
         Read = 1
         Write = 2
         All = 3
+        ' Other spellings of the same four levels, as the calling parts name them.
+        Ohne_Recht = None
+        KeinRecht = None
+        Lese_Rechte = Read
+        LeseRecht = Read
+        bnLesen = Read
+        [ReadOnly] = Read
+        Modifitierungsrecht_auf_erlaubte_veränderungen = Write
+        EditRecht = Write
+        bnChange = Write
+        VollZugriff = All
+        ReadWrite = All
     End Enum
 
     Public Shared Function GetUserRights(nProgrammTeil As Integer) As EnuUserRights

@@ -50,11 +50,11 @@ Friend Class frmAssembyInfo
         With Me.C1fgAssemblies
             ' Row 0 is skipped because it is the one row kept when ShowAssemblies clears the grid.
             For iRowIndex As Integer = 1 To .Rows.Count - 1
-                s &= .GetData(iRowIndex, .Cols("Datei").Index).ToString & vbCrLf
-                s &= .GetData(iRowIndex, .Cols("Version").Index).ToString & vbCrLf
-                s &= .GetData(iRowIndex, .Cols("Erstellt").Index).ToString & vbCrLf
-                s &= .GetData(iRowIndex, .Cols("Firma").Index).ToString & vbCrLf
-                s &= .GetData(iRowIndex, .Cols("Pfad").Index).ToString & vbCrLf
+                s &= Convert.ToString(.GetData(iRowIndex, .Cols("Datei").Index)) & vbCrLf
+                s &= Convert.ToString(.GetData(iRowIndex, .Cols("Version").Index)) & vbCrLf
+                s &= Convert.ToString(.GetData(iRowIndex, .Cols("Erstellt").Index)) & vbCrLf
+                s &= Convert.ToString(.GetData(iRowIndex, .Cols("Firma").Index)) & vbCrLf
+                s &= Convert.ToString(.GetData(iRowIndex, .Cols("Pfad").Index)) & vbCrLf
                 s &= vbCrLf
             Next
         End With

@@ -17,7 +17,7 @@ namespace Alvedor.ExchangeSync.Installation
                 return Path.GetDirectoryName(path);
             }
 		}
-		public static string Env => Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles);
+		public static string Env => Environment.GetEnvironmentVariable("ProgramFiles") ?? Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles);
 		public static string AlvedorInformationssystemeGmbhPath => Path.Combine(Env, "Example Software");
 		public static string ServicePath => Path.Combine(AlvedorInformationssystemeGmbhPath, "ExchangeTerminSync");
 

@@ -4,11 +4,15 @@ using System.Diagnostics;
 using System.Windows.Forms;
 using Alvedor.ExchangeSync.Installation;
 using System;
+using System.Security;
+using System.Text.RegularExpressions;
 
 namespace Alvedor.ExchangeSync.Installation
 {
     public class Installer
     {
+        private readonly HashSet<string> _clearedFolders = new HashSet<string>();
+
         /// <summary>
         /// Returns full paths of every top-level file in the folder, unfiltered. Each one is
         /// treated as a zip archive. Directory.GetFiles throws if the folder is missing.
@@ -29,8 +33,8 @@ namespace Alvedor.ExchangeSync.Installation
             #region delete services folder, rename files that are in use
 
             // ExtractToDirectory throws if a target file already exists, so the old folder is
-            // removed first.
-            if (Directory.Exists(destination))
+            // removed before the first archive; later archives add their files to it.
+            if (_clearedFolders.Add(destination) && Directory.Exists(destination))
             {
                 try
                 {
@@ -95,8 +99,8 @@ namespace Alvedor.ExchangeSync.Installation
         <supportedRuntime version=""v4.0"" sku="".NETFramework,Version=v4.7.2""/>
     </startup>
   <appSettings>
-    <add key=""Mandant"" value=""{mandant}""/>
-    <add key=""AppPath"" value=""{appPath}""/>
+    <add key=""Mandant"" value=""{SecurityElement.Escape(mandant)}""/>
+    <add key=""AppPath"" value=""{SecurityElement.Escape(appPath)}""/>
     <add key=""SyncMonateVergangenheit"" value=""{syncMonateVergangenheit}""/>
     <add key=""SyncMonateZukunft"" value=""{syncMontateZukunft}""/>
     <add key=""ZeitZwischenSyncdurchlaeufen(Sekunden)"" value=""{pause}""/>
@@ -115,7 +119,7 @@ namespace Alvedor.ExchangeSync.Installation
             var runAs = "install";
             if (useSpecialUser)
             {
-                // Example: user ab"c is passed as -username:"ab\"c".
+                // Example: user ab"c is passed as -username:"ab\"c", password ab\ as -password:"ab\\".
                 runAs = runAs + " -username:" + QuoteArgument(username) + " -password:" + QuoteArgument(password);
             }
 
@@ -130,9 +134,9 @@ namespace Alvedor.ExchangeSync.Installation
             string outputLog = proc.StandardOutput.ReadToEnd();
             proc.WaitForExit(15000);
 
-            // Success is judged only from the output text, matched case-insensitively. The exit
-            // code is not read.
-            if (outputLog.ToLower().Contains("error") || outputLog.ToLower().Contains("exception"))
+            // A non-zero exit code or "error"/"exception" in the output (case-insensitive) is a
+            // failure.
+            if (proc.ExitCode != 0 || outputLog.ToLower().Contains("error") || outputLog.ToLower().Contains("exception"))
             {
                 throw new Exception(outputLog);
             }
@@ -148,7 +152,8 @@ namespace Alvedor.ExchangeSync.Installation
 
         private static string QuoteArgument(string value)
         {
-            return "\"" + (value ?? string.Empty).Replace("\"", "\\\"") + "\"";
+            // Backslashes before a quote or at the end are doubled (Windows argument rules).
+            return "\"" + Regex.Replace(Regex.Replace(value ?? string.Empty, @"(\\*)""", @"$1$1\"""), @"(\\+)$", "$1$1") + "\"";
         }
 
         private static void StartService(string pathToExeFile)
@@ -166,7 +171,7 @@ namespace Alvedor.ExchangeSync.Installation
             string outputLog = proc.StandardOutput.ReadToEnd();
             proc.WaitForExit(15000);
 
-            if (outputLog.ToLower().Contains("error") || outputLog.ToLower().Contains("exception"))
+            if (proc.ExitCode != 0 || outputLog.ToLower().Contains("error") || outputLog.ToLower().Contains("exception"))
             {
                 throw new Exception(outputLog);
             }

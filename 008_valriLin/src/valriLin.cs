@@ -128,8 +128,8 @@ namespace valriLin
             // search known exe filenames
             foreach (string exeFilename in global::valriLin.Properties.Settings.Default.PossibleExecutables)
             {
-                // check for existence of config file alongside exe
-                if (!File.Exists(exeFilename + ".config"))
+                // check for existence of exe and its config file alongside
+                if (!File.Exists(exeFilename) || !File.Exists(exeFilename + ".config"))
                 {
                     continue;
                 }

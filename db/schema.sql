@@ -5,3 +5,9 @@ CREATE TABLE IF NOT EXISTS GrdFelde (
   GrdNummer varchar(50) NOT NULL PRIMARY KEY,
   GrdInhalt text
 );
+
+-- Departments (bnNETcboAbteilung).
+CREATE TABLE IF NOT EXISTS Abteilungen (
+  AbteilungsNr int NOT NULL PRIMARY KEY,
+  Bezeichnung varchar(100)
+);

@@ -39,29 +39,27 @@ namespace Alvedor.ExchangeSync.Installation
 				this.BtnInstall.Enabled = true;
 				return;
 			}
+			Installer inst = new Installer();
+
+			var filesToExtract = inst.GetAllFilenamesToExtract();
+			foreach (var file in filesToExtract)
+			{
+				inst.ExtractFiles(file, PathToInstall ?? throw new InvalidOperationException());
+			}
+
+			#region write config file
+
+			// This must come after extraction, because extraction deletes the service folder
+			// first.
+			inst.CreateConfigFile(PathToInstall, TbPathToBnwin.Text, this.TbMandant.Text, Convert.ToInt32(this.NudSyncMonthsPast.Text), Convert.ToInt32(this.NudSyncMonthsFuture.Text), Convert.ToInt32(this.NudBreak.Text), this.CbVorloeschen.Checked);
+
+			#endregion write config file
+
+			#region install service
+
 			try
 			{
-				Installer inst = new Installer();
-
-				var filesToExtract = inst.GetAllFilenamesToExtract();
-				foreach (var file in filesToExtract)
-				{
-					inst.ExtractFiles(file, PathToInstall ?? throw new InvalidOperationException());
-				}
-
-				#region write config file
-
-				// This must come after extraction, because extraction deletes the service folder
-				// first.
-				inst.CreateConfigFile(PathToInstall, TbPathToBnwin.Text, this.TbMandant.Text, Convert.ToInt32(this.NudSyncMonthsPast.Text), Convert.ToInt32(this.NudSyncMonthsFuture.Text), Convert.ToInt32(this.NudBreak.Text), this.CbVorloeschen.Checked);
-
-				#endregion write config file
-
-				#region install service
-
 				inst.InstallService(Path.Combine(PathToInstall, Init.ExeFileName), this.CbSpecialUser.Checked, this.CbStartAfterInstall.Checked, this.TbUsername.Text, this.TbPassword.Text);
-
-				#endregion install service
 			}
 			catch (Exception ex)
 			{
@@ -69,6 +67,7 @@ namespace Alvedor.ExchangeSync.Installation
 				this.BtnInstall.Enabled = true;
 				return;
 			}
+			#endregion install service
 
 			MessageBox.Show("Installation abgeschlossen");
 			Close();

@@ -27,5 +27,13 @@ if [ -z "${DISPLAY:-}" ] || ! xdpyinfo >/dev/null 2>&1; then
   fi
 fi
 [ -x "$ROOT/scripts/db-start.sh" ] && "$ROOT/scripts/db-start.sh"
+export DOTNET_CLI_UI_LANGUAGE=en
 dotnet build ALVEDOR.sln -c Debug -nologo -v q
-dotnet test ALVEDOR.sln -c Debug --no-build -nologo
+set +e
+dotnet test ALVEDOR.sln -c Debug --no-build -nologo | tee out/test.log
+rc=${PIPESTATUS[0]}
+set -e
+passed=$(grep -oP 'Passed: +\K[0-9]+' out/test.log | awk '{s+=$1} END {print s+0}')
+failed=$(grep -oP 'Failed: +\K[0-9]+' out/test.log | awk '{s+=$1} END {print s+0}')
+echo "${passed:-0} passed, ${failed:-0} failed"
+exit $rc

@@ -80,3 +80,14 @@ CREATE TABLE IF NOT EXISTS WartTermine (
 CREATE TABLE IF NOT EXISTS WartVertraege (
   ID INT AUTO_INCREMENT PRIMARY KEY, AnlagenNr VARCHAR(20), Datum DATETIME, Beginn DATETIME, Ende DATETIME,
   VertragZurueck BOOLEAN, Kalkstunden DOUBLE);
+-- Base data store (clsBnNETGrdSrv): one text value per key.
+CREATE TABLE IF NOT EXISTS GrdFelde (
+  GrdNummer varchar(50) NOT NULL PRIMARY KEY,
+  GrdInhalt text
+);
+
+-- Departments (bnNETcboAbteilung).
+CREATE TABLE IF NOT EXISTS Abteilungen (
+  AbteilungsNr int NOT NULL PRIMARY KEY,
+  Bezeichnung varchar(100)
+);

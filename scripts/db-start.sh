@@ -9,6 +9,7 @@ SOCK="$DATADIR/mariadb.sock"
 if ! command -v mariadbd >/dev/null; then
   apt-get update -qq
   DEBIAN_FRONTEND=noninteractive apt-get install -y -qq mariadb-server >/dev/null
+  service mariadb stop >/dev/null 2>&1 || true   # the packaged server would hold port 3306
 fi
 cli() { mariadb --protocol=socket -S "$SOCK" -uroot "$@"; }
 if ! cli -e 'select 1' >/dev/null 2>&1; then
@@ -23,6 +24,7 @@ if ! cli -e 'select 1' >/dev/null 2>&1; then
     --sql-mode='MSSQL,NO_BACKSLASH_ESCAPES' --character-set-server=utf8mb4 \
     --collation-server=utf8mb4_general_ci --max-connections=500 </dev/null >/dev/null 2>&1 &)
   for _ in $(seq 1 60); do cli -e 'select 1' >/dev/null 2>&1 && break; sleep 1; done
+  cli -e 'select 1' >/dev/null 2>&1 || { tail -20 "$DATADIR/error.log"; exit 1; }
 fi
 cli -e "CREATE DATABASE IF NOT EXISTS alvedor CHARACTER SET utf8mb4 COLLATE utf8mb4_general_ci;
 CREATE USER IF NOT EXISTS 'alvedor'@'127.0.0.1' IDENTIFIED BY 'alvedor';

@@ -88,8 +88,8 @@ Public Class clsSollRAZermitteln : Implements IDisposable
         Dim iTabRaz As Integer = 0
         dtVonZeit = vonZeit
         ' A schedule from PersonalBewertung valid at vonZeit overrides the employee's fixed
-        ' assignment. The override happens only on "OK", and "OK" also comes back when no
-        ' entry is valid yet; then iTabRaz stays 0 and the -2 branch applies.
+        ' assignment. The override happens only on "OK"; without a valid entry the fixed
+        ' assignment stays.
         sHolStatus = holeAktuRazID(iMonteur, dtVonZeit, iTabRaz)
         If sHolStatus = "OK" Then iRAZid = iTabRaz
 
@@ -106,7 +106,7 @@ Public Class clsSollRAZermitteln : Implements IDisposable
         Call _rsRegelAz.SQL(sSql, "ArbeitsZeit", iRC, 0)
 
         If _rsRegelAz.RecordCount < 1 Then
-            rueckgabeFehlerMeldung = "Zum Monteur zugeordnete Arbeitszeitgruppe <" & iMonteur & "> ist nicht existent !"
+            rueckgabeFehlerMeldung = "Zum Monteur zugeordnete Arbeitszeitgruppe <" & iRAZid & "> ist nicht existent !"
             rueckgabeStunden = -3
             _dbPers.CloseDatabase()
             _dbPers = Nothing
@@ -197,7 +197,7 @@ Public Class clsSollRAZermitteln : Implements IDisposable
         Call _rsRegelAz.SQL(sSql, "ArbeitsZeit", iRC, 0)
 
         If _rsRegelAz.RecordCount < 1 Then
-            rueckgabeFehlerMeldung = "Zum Monteur zugeordnete Arbeitszeitgruppe <" & iMonteur & "> ist nicht existent !"
+            rueckgabeFehlerMeldung = "Zum Monteur zugeordnete Arbeitszeitgruppe <" & iRAZid & "> ist nicht existent !"
             rueckgabeStunden = -3
             _dbPers.CloseDatabase()
             _dbPers = Nothing
@@ -242,6 +242,9 @@ Public Class clsSollRAZermitteln : Implements IDisposable
 
             oTageszaehler = dtFuerTestDatum.DayOfWeek
             Call CheckeWoTag(oTageszaehler, siTagesStunden)
+            ' The requested start only limits the first day.
+            _globalStartStd = 0
+            _globalStartMin = 0
             ' The holiday check must come after CheckeWoTag. It reduces that day's total and
             ' takes its pause blocks from the fields CheckeWoTag has just filled.
             Call CheckeObWoTagIstFeiertag(dtFuerTestDatum, siTagesStunden)
@@ -1080,8 +1083,8 @@ WeiterRechnen:
         Dim tempVonStd = siStdVon
 
         ' A requested start time replaces the start of block 1, so the first day is counted
-        ' from that time. The fields are reset further down, which keeps the next days at
-        ' their scheduled start. The early Exit Sub paths above the resets leave them set.
+        ' from that time. diff_rechnen resets the fields after the first day, which keeps the
+        ' next days at their scheduled start.
         If _globalStartStd <> 0 Or _globalStartMin <> 0 Then
             siStdVon = _globalStartStd
             siMinVon = _globalStartMin
@@ -1481,8 +1484,8 @@ WeiterRechnen:
                 Loop
 
             End Using
-            ' Reached when no entry is valid yet; iTabRaz keeps the value passed in.
-            Return "OK"
+            ' Reached when no entry is valid yet; the caller keeps fkRegelarbeitszeit.
+            Return "keine gültigen Einträge vorhanden"
 
         Catch ex As Exception
             ' Errors come back as text, and the caller then keeps fkRegelarbeitszeit.

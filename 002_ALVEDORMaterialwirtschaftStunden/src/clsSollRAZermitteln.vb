@@ -1,6 +1,5 @@
 Imports System.Windows.Forms
 Imports ALVEDOR.Common.bnNETBasis
-Imports ALVEDOR.Basics.bnNETBasis
 Imports ALVEDOR.Basics.bnNETDBConnect
 Imports ALVEDOR.Basics.bnNETDbConn
 

@@ -154,7 +154,7 @@ Friend Class clsConnectorBasis
     Public Shared Function getBinPath() As String
         ' The resource path must already end with a backslash, or "bin" is glued onto the last
         ' folder name.
-        Return Basics.bnNETBasis.clsBnNETRessources.BNWINLOCAL_PATH & "bin\"
+        Return Common.bnNETBasis.clsBnNETRessources.BNWINLOCAL_PATH & "bin\"
     End Function
 
     Public Shared Sub LogFunction(ByRef sFunctionName As String, ByRef sParameters As String)

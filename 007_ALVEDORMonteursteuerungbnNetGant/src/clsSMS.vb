@@ -3,7 +3,6 @@ Option Strict On
 
 Imports System.Windows.Forms
 Imports ALVEDOR.Adressverwaltung.bnNETAdrSrv
-Imports ALVEDOR.Basics.bnNETBasis
 Imports ALVEDOR.Common.bnNETBasis
 
 ''' <summary>

@@ -1,9 +1,9 @@
 Imports ALVEDOR.Basics.bnNETDBConnect
 Imports ALVEDOR.Common.bnNETBasis.clsBnNETInit
 Imports ALVEDOR.Basics.bnNETDbConn
-Imports ALVEDOR.Basics.bnNETBasis.clsBnNETString
-Imports ALVEDOR.Basics.bnNETBasis.clsGarbageCollection
-Imports ALVEDOR.Basics.bnNETBasis.clsBnNETRessources
+Imports ALVEDOR.Common.bnNETBasis.clsBnNETString
+Imports ALVEDOR.Common.bnNETBasis.clsGarbageCollection
+Imports ALVEDOR.Common.bnNETBasis.clsBnNETRessources
 Imports ALVEDOR.Basics.bnNETGrdSrv
 
 
@@ -89,7 +89,7 @@ Public Class clsTermine
     ''' applies to all instances. This function always returns True.
     ''' </summary>
     Public Function Init(ByVal AppPath As String, ByVal sLoginInfo As String, ByVal bEigeneGrundDaten As Boolean, ByVal bDemoVersion As Boolean) As Boolean
-        BenutzerID = sLoginInfo
+        BenutzerID = Mid(sLoginInfo, InStr(sLoginInfo, vbTab) + 1)
         modDefaultDim.EigeneGrundDaten = bEigeneGrundDaten
         DemoVersion = bDemoVersion
 
@@ -295,7 +295,8 @@ Public Class clsTermine
     End Sub
 
     ''' <summary>
-    ''' Loads every appointment in MontStrgTermine, ordered by TerminID.
+    ''' Loads every appointment in MontStrgTermine that overlaps Firstdate..LastDate (dates only),
+    ''' ordered by TerminID.
     ''' </summary>
     Public Function Find(ByVal Firstdate As Date, ByVal LastDate As Date) As Boolean
         ' Funktion zum finden von Terminen
@@ -307,7 +308,7 @@ Public Class clsTermine
         Dim sDatumFirst As String = "#" & Format(Firstdate, "MM") & "/" & Format(Firstdate, "dd") & "/" & Format(Firstdate, "yyyy") & "#"
         Dim sDatumLast As String = "#" & Format(LastDate, "MM") & "/" & Format(LastDate, "dd") & "/" & Format(LastDate, "yyyy") & "#"
 
-        sSQL = "select * from MontStrgTermine ORDER BY TerminID;"
+        sSQL = "select * from MontStrgTermine where ((TerminVon >= " & sDatumFirst & " and TerminBis <= " & sDatumLast & ") or (TerminVon <= " & sDatumFirst & " and TerminBis >= " & sDatumLast & ") or (Terminvon <= " & sDatumFirst & " and TerminBis >= " & sDatumFirst & ") or (Terminvon <= " & sDatumLast & " and TerminBis >= " & sDatumLast & ")) ORDER BY TerminID;"
         ' DB-Connect (neue Version)
         dbfind = New clsConnDB
         Dim objDBPath As String
@@ -363,7 +364,7 @@ Public Class clsTermine
         If BStatus <> "" Then BStatus = SqlListe(BStatus)
         If Status <> "" And BStatus <> "" Then
 
-            sSQL = "select * from MontStrgTermine where [BStatus] in (" & BStatus & ") or [Status] in (" & Status & ")and ((TerminVon >= " & sDatumFirst & " and TerminBis <= " & sDatumLast & ") or (TerminVon <= " & sDatumFirst & " and TerminBis >= " & sDatumLast & ") or (Terminvon <= " & sDatumFirst & " and TerminBis >= " & sDatumFirst & ") or (Terminvon <= " & sDatumLast & " and TerminBis >= " & sDatumLast & ")) ORDER BY TerminID;"
+            sSQL = "select * from MontStrgTermine where ([BStatus] in (" & BStatus & ") or [Status] in (" & Status & "))and ((TerminVon >= " & sDatumFirst & " and TerminBis <= " & sDatumLast & ") or (TerminVon <= " & sDatumFirst & " and TerminBis >= " & sDatumLast & ") or (Terminvon <= " & sDatumFirst & " and TerminBis >= " & sDatumFirst & ") or (Terminvon <= " & sDatumLast & " and TerminBis >= " & sDatumLast & ")) ORDER BY TerminID;"
         Else
             If Status = "" Then
                 sSQL = "select * from MontStrgTermine where [BStatus] in (" & BStatus & ")and ((TerminVon >= " & sDatumFirst & " and TerminBis <= " & sDatumLast & ") or (TerminVon <= " & sDatumFirst & " and TerminBis >= " & sDatumLast & ") or (Terminvon <= " & sDatumFirst & " and TerminBis >= " & sDatumFirst & ") or (Terminvon <= " & sDatumLast & " and TerminBis >= " & sDatumLast & ")) ORDER BY TerminID;"
@@ -443,15 +444,15 @@ Public Class clsTermine
             If Status <> "" And BStatus <> "" Then
                 ' #### TYP ist "" Status ist "" und BSTATUS ist leer und BTYP = 0
                 If Typ = "" And BTyp = "" Then
-                    sSQL = "select * from MontStrgTermine where TerminID = " & objterminID.TerminID & " and [BStatus] in (" & BStatus & ") or [Status] in (" & Status & ") and ((TerminVon >= " & sDatumFirst & " and TerminBis <= " & sDatumLast & ") or (TerminVon <= " & sDatumFirst & " and TerminBis >= " & sDatumLast & ") or (Terminvon <= " & sDatumFirst & " and TerminBis >= " & sDatumFirst & ") or (Terminvon <= " & sDatumLast & " and TerminBis >= " & sDatumLast & ")) ORDER BY TerminID;"
+                    sSQL = "select * from MontStrgTermine where TerminID = " & objterminID.TerminID & " and ([BStatus] in (" & BStatus & ") or [Status] in (" & Status & ")) and ((TerminVon >= " & sDatumFirst & " and TerminBis <= " & sDatumLast & ") or (TerminVon <= " & sDatumFirst & " and TerminBis >= " & sDatumLast & ") or (Terminvon <= " & sDatumFirst & " and TerminBis >= " & sDatumFirst & ") or (Terminvon <= " & sDatumLast & " and TerminBis >= " & sDatumLast & ")) ORDER BY TerminID;"
                 Else
                     ' #### TYP ist "" Status ist "" und BSTATUS ist leer und BTYP ist nicht "" = 0
                     If Typ <> "" Then
-                        sSQL = "select * from MontStrgTermine where TerminID = " & objterminID.TerminID & " and Typ = '" & SqlText(Typ) & "' and [Status] in (" & Status & ") or[BStatus] in (" & BStatus & ") and ((TerminVon >= " & sDatumFirst & " and TerminBis <= " & sDatumLast & ") or (TerminVon <= " & sDatumFirst & " and TerminBis >= " & sDatumLast & ") or (Terminvon <= " & sDatumFirst & " and TerminBis >= " & sDatumFirst & ") or (Terminvon <= " & sDatumLast & " and TerminBis >= " & sDatumLast & ")) ORDER BY TerminID;"
+                        sSQL = "select * from MontStrgTermine where TerminID = " & objterminID.TerminID & " and Typ = '" & SqlText(Typ) & "' and ([Status] in (" & Status & ") or[BStatus] in (" & BStatus & ")) and ((TerminVon >= " & sDatumFirst & " and TerminBis <= " & sDatumLast & ") or (TerminVon <= " & sDatumFirst & " and TerminBis >= " & sDatumLast & ") or (Terminvon <= " & sDatumFirst & " and TerminBis >= " & sDatumFirst & ") or (Terminvon <= " & sDatumLast & " and TerminBis >= " & sDatumLast & ")) ORDER BY TerminID;"
                     End If
                     ' #### TYP ist "" Status ist "" und BSTATUS ist leer und BTYP ist nicht "" = 0
                     If BTyp <> "" Then
-                        sSQL = "select * from MontStrgTermine where TerminID = " & objterminID.TerminID & " and BTyp = " & BTyp & " and [Status] in (" & Status & ") or [BStatus] in (" & BStatus & ") and ((TerminVon >= " & sDatumFirst & " and TerminBis <= " & sDatumLast & ") or (TerminVon <= " & sDatumFirst & " and TerminBis >= " & sDatumLast & ") or (Terminvon <= " & sDatumFirst & " and TerminBis >= " & sDatumFirst & ") or (Terminvon <= " & sDatumLast & " and TerminBis >= " & sDatumLast & ")) ORDER BY TerminID;"
+                        sSQL = "select * from MontStrgTermine where TerminID = " & objterminID.TerminID & " and BTyp = " & BTyp & " and ([Status] in (" & Status & ") or [BStatus] in (" & BStatus & ")) and ((TerminVon >= " & sDatumFirst & " and TerminBis <= " & sDatumLast & ") or (TerminVon <= " & sDatumFirst & " and TerminBis >= " & sDatumLast & ") or (Terminvon <= " & sDatumFirst & " and TerminBis >= " & sDatumFirst & ") or (Terminvon <= " & sDatumLast & " and TerminBis >= " & sDatumLast & ")) ORDER BY TerminID;"
                     End If
                 End If
             Else
@@ -574,15 +575,15 @@ Public Class clsTermine
             If Status <> "" And BStatus <> "" Then
                 ' #### TYP ist "" Status ist "" und BSTATUS ist leer und BTYP = 0
                 If Typ = "" And BTyp = "" Then
-                    sSQL = "select * from MontStrgTermine where [BStatus] in (" & BStatus & ") or [Status] in (" & Status & ") and ((TerminVon >= " & sDatumFirst & " and TerminBis <= " & sDatumLast & ") or (TerminVon <= " & sDatumFirst & " and TerminBis >= " & sDatumLast & ") or (Terminvon <= " & sDatumFirst & " and TerminBis >= " & sDatumFirst & ") or (Terminvon <= " & sDatumLast & " and TerminBis >= " & sDatumLast & ")) ORDER BY TerminID;"
+                    sSQL = "select * from MontStrgTermine where ([BStatus] in (" & BStatus & ") or [Status] in (" & Status & ")) and ((TerminVon >= " & sDatumFirst & " and TerminBis <= " & sDatumLast & ") or (TerminVon <= " & sDatumFirst & " and TerminBis >= " & sDatumLast & ") or (Terminvon <= " & sDatumFirst & " and TerminBis >= " & sDatumFirst & ") or (Terminvon <= " & sDatumLast & " and TerminBis >= " & sDatumLast & ")) ORDER BY TerminID;"
                 Else
                     ' #### TYP ist "" Status ist "" und BSTATUS ist leer und BTYP ist nicht "" = 0
                     If Typ <> "" Then
-                        sSQL = "select * from MontStrgTermine where Typ = '" & SqlText(Typ) & "' and [Status] in (" & Status & ") or[BStatus] in (" & BStatus & ") and ((TerminVon >= " & sDatumFirst & " and TerminBis <= " & sDatumLast & ") or (TerminVon <= " & sDatumFirst & " and TerminBis >= " & sDatumLast & ") or (Terminvon <= " & sDatumFirst & " and TerminBis >= " & sDatumFirst & ") or (Terminvon <= " & sDatumLast & " and TerminBis >= " & sDatumLast & ")) ORDER BY TerminID;"
+                        sSQL = "select * from MontStrgTermine where Typ = '" & SqlText(Typ) & "' and ([Status] in (" & Status & ") or[BStatus] in (" & BStatus & ")) and ((TerminVon >= " & sDatumFirst & " and TerminBis <= " & sDatumLast & ") or (TerminVon <= " & sDatumFirst & " and TerminBis >= " & sDatumLast & ") or (Terminvon <= " & sDatumFirst & " and TerminBis >= " & sDatumFirst & ") or (Terminvon <= " & sDatumLast & " and TerminBis >= " & sDatumLast & ")) ORDER BY TerminID;"
                     End If
                     ' #### TYP ist "" Status ist "" und BSTATUS ist leer und BTYP ist nicht "" = 0
                     If BTyp <> "" Then
-                        sSQL = "select * from MontStrgTermine where BTyp = " & BTyp & " and [Status] in (" & Status & ") or [BStatus] in (" & BStatus & ") and ((TerminVon >= " & sDatumFirst & " and TerminBis <= " & sDatumLast & ") or (TerminVon <= " & sDatumFirst & " and TerminBis >= " & sDatumLast & ") or (Terminvon <= " & sDatumFirst & " and TerminBis >= " & sDatumFirst & ") or (Terminvon <= " & sDatumLast & " and TerminBis >= " & sDatumLast & ")) ORDER BY TerminID;"
+                        sSQL = "select * from MontStrgTermine where BTyp = " & BTyp & " and ([Status] in (" & Status & ") or [BStatus] in (" & BStatus & ")) and ((TerminVon >= " & sDatumFirst & " and TerminBis <= " & sDatumLast & ") or (TerminVon <= " & sDatumFirst & " and TerminBis >= " & sDatumLast & ") or (Terminvon <= " & sDatumFirst & " and TerminBis >= " & sDatumFirst & ") or (Terminvon <= " & sDatumLast & " and TerminBis >= " & sDatumLast & ")) ORDER BY TerminID;"
                     End If
                 End If
             Else
@@ -679,7 +680,7 @@ Public Class clsTermine
             Dim sPersNr As String = ""
 
             If Benutzerkuerzel <> "" Then
-                ALVEDOR.Basics.bnNETBasis.clsBnNETRessources.GETKorrBenutzer(Benutzerkuerzel, sPersNr, "")
+                ALVEDOR.Common.bnNETBasis.clsBnNETRessources.GETKorrBenutzer(Benutzerkuerzel, sPersNr, "")
             End If
             If Benutzerkuerzel = "" Then
                 ' This single test, start before the window's end and end after its start, matches
@@ -755,7 +756,7 @@ Public Class clsTermine
             Dim sPersNr As String = ""
 
             If Benutzerkuerzel <> "" Then
-                ALVEDOR.Basics.bnNETBasis.clsBnNETRessources.GETKorrBenutzer(Benutzerkuerzel, sPersNr, "")
+                ALVEDOR.Common.bnNETBasis.clsBnNETRessources.GETKorrBenutzer(Benutzerkuerzel, sPersNr, "")
             End If
             If Benutzerkuerzel = "" Then
                 sSQL = "select * from MontStrgTermine INNER JOIN MontStrgPers ON MontStrgTermine.TerminID = MontStrgPers.fkTerminID where WVDatum >= " & sDatumFirst & " ORDER BY MontStrgTermine.TerminVon,MontstrgTermine.TerminBis;"
@@ -1005,15 +1006,15 @@ Public Class clsTermine
         Dim sSQL As String
         Dim objTermin As clsTermin
 
-        ' AND binds tighter than OR, so each half repeats the PersNr test. The result is the
-        ' person's appointments that start at or after terminvon or end at or before terminbis.
+        ' The result is the person's appointments that start at or after terminvon and end at or
+        ' before terminbis.
         ' Both values go through SqlWert, so they are compared as dates only when given as
         ' #MM/dd/yyyy# literals; other text is compared as a quoted string.
         sSQL = "SELECT MontStrgTermine.*, MontStrgPers.PersNr, *" _
                 & "FROM MontStrgTermine " _
                 & "INNER JOIN MontStrgPers ON MontstrgTermine.TerminID = MontStrgPers.fkTerminID " _
                 & "WHERE MontstrgTermine.TerminVon >= " & SqlWert(terminvon) & " AND MontStrgPers.PersNr = '" & SqlText(objuser.PersNr) & "' " _
-                    & "OR MontstrgTermine.TerminBis <= " & SqlWert(terminbis) & " AND MontStrgPers.PersNr = '" & SqlText(objuser.PersNr) & "';"
+                    & "AND MontstrgTermine.TerminBis <= " & SqlWert(terminbis) & " AND MontStrgPers.PersNr = '" & SqlText(objuser.PersNr) & "';"
         ' DB-Connect (neue Version)
         dbfind = New clsConnDB
         Dim objDBPath As String
@@ -1604,7 +1605,7 @@ Public Class clsTermine
         Dim sDatumLast As String = "#" & Format(LastDate, "MM") & "/" & Format(LastDate, "dd") & "/" & Format(LastDate, "yyyy") & " " & LastDate.ToLongTimeString & "#"
         Dim sPersNr As String = ""
 
-        If Benutzerkuerzel <> "" Then ALVEDOR.Basics.bnNETBasis.clsBnNETRessources.GETKorrBenutzer(Benutzerkuerzel, sPersNr, "")
+        If Benutzerkuerzel <> "" Then ALVEDOR.Common.bnNETBasis.clsBnNETRessources.GETKorrBenutzer(Benutzerkuerzel, sPersNr, "")
         ' When a PersNr is found, the filter becomes a two-item quoted list; for example, AB with
         ' 17 gives 'AB','17'. SqlListe below escapes each item again. Without a PersNr, a plain
         ' value is wrapped in quotes further down.
@@ -1674,7 +1675,7 @@ Public Class clsTermine
         Dim sDatumLast As String = "#" & Format(LastDate, "MM") & "/" & Format(LastDate, "dd") & "/" & Format(LastDate, "yyyy") & " " & LastDate.ToLongTimeString & "#"
         Dim sPersNr As String = ""
 
-        If Benutzerkuerzel <> "" Then ALVEDOR.Basics.bnNETBasis.clsBnNETRessources.GETKorrBenutzer(Benutzerkuerzel, sPersNr, "")
+        If Benutzerkuerzel <> "" Then ALVEDOR.Common.bnNETBasis.clsBnNETRessources.GETKorrBenutzer(Benutzerkuerzel, sPersNr, "")
         If sPersNr <> "" Then Benutzerkuerzel = ("'" & SqlText(Benutzerkuerzel) & "','" & SqlText(sPersNr) & "'")
         If Benutzerkuerzel = "" Then
             sSQL = "select * from MontStrgTermine RIGHT JOIN MontStrgPers ON MontStrgTermine.TerminID = MontStrgPers.fkTerminID where ((TerminVon >= " & sDatumFirst & " and TerminBis <= " & sDatumLast & ") or (TerminVon <= " & sDatumFirst & " and TerminBis >= " & sDatumLast & ") or (Terminvon <= " & sDatumFirst & " and TerminBis >= " & sDatumFirst & ") or (Terminvon <= " & sDatumLast & " and TerminBis >= " & sDatumLast & ")) and (Status <> '4' and Status <> '5') ORDER BY MontStrgTermine.TerminVon,MontstrgTermine.TerminBis;"
@@ -1809,8 +1810,8 @@ Public Class clsTermine
 
     ''' <summary>
     ''' Deletes one appointment row by TerminID. For Typ "W" it also clears the link in the
-    ''' maintenance data. Person rows in MontStrgPers are not changed here. An exception in the
-    ''' delete block returns False.
+    ''' maintenance data. Its person rows in MontStrgPers are deleted with it. An exception in
+    ''' the delete block returns False.
     ''' </summary>
     Public Function Delete(ByRef objTerminID As clsTermin) As Boolean
         Dim ierr As Short
@@ -1864,6 +1865,8 @@ Public Class clsTermine
 
             tRec.Database = dbAddNew
             tRec.SQL(sSQL, "Delete", ierrA, 0)
+            Dim objUsers As New clsUsers With {.bohneMSGBoxenService = bNOMSGFORMobMonteur}
+            objUsers.Delete(New clsUser With {.fkTerminID = objTerminID.TerminID})
 
             ' Besitzt der Termin auch eine Wartung,
             ' dann muss der Wartungseintrag zum Termin auch gelöscht werden
@@ -2688,7 +2691,7 @@ Fehler:
     Public Sub Dispose() Implements IDisposable.Dispose
         ' Ändern Sie diesen Code nicht. Fügen Sie keinen Bereinigungscode in Dispose(ByVal disposing As Boolean) ein.
         Dispose(True)
-        ALVEDOR.Basics.bnNETBasis.clsGarbageCollection.GCSuppressFinalize(Me)
+        ALVEDOR.Common.bnNETBasis.clsGarbageCollection.GCSuppressFinalize(Me)
     End Sub
 
 #End Region
@@ -2897,7 +2900,7 @@ Fehler:
         ' Funktion verzweigt in zentrale Funtion
         Dim sHauptkuerzel As String = ""
         If benutzerkuerzel <> "" Then
-            ALVEDOR.Basics.bnNETBasis.clsBnNETRessources.GETKorrBenutzer(benutzerkuerzel, sHauptkuerzel, "")
+            ALVEDOR.Common.bnNETBasis.clsBnNETRessources.GETKorrBenutzer(benutzerkuerzel, sHauptkuerzel, "")
             sPersNr = sHauptkuerzel
         End If
     End Function
@@ -3492,7 +3495,7 @@ Fehler_SerienIntervall:
     Public Function FindAdresse(ByRef Asdresskürzel As String, ByVal AbgeschlossnAnzeigen As Boolean, ByVal nurAbHeute As Boolean) As Boolean
         ' The flag is set only around this call and reset afterwards, so the two-argument overload
         ' keeps returning past appointments.
-        Me._nurAbHeute = True
+        Me._nurAbHeute = nurAbHeute
         Dim rückgabe As Boolean = Me.FindAdresse(Asdresskürzel, AbgeschlossnAnzeigen)
         Me._nurAbHeute = False
         Return rückgabe

@@ -597,7 +597,7 @@ Public Class clsUsers
     ''' this one. Always returns True.
     ''' </summary>
     Public Function Init(ByVal AppPath As String, ByVal sLoginInfo As String, ByVal bEigeneGrundDaten As Boolean, ByVal bDemoVersion As Boolean) As Boolean
-        modDefaultDim.BenutzerID = sLoginInfo
+        modDefaultDim.BenutzerID = Mid(sLoginInfo, InStr(sLoginInfo, vbTab) + 1)
         modDefaultDim.EigeneGrundDaten = bEigeneGrundDaten
         modDefaultDim.DemoVersion = bDemoVersion
         modDefaultDim.AppPath = AppPath
@@ -895,7 +895,7 @@ Public Class clsUsers
     End Function
 
     ''' <summary>
-    ''' Sets PersNr and PersArt on the row whose UserID equals TerminItemKey. The overlap prompt
+    ''' Sets PersNr and PersArt on the row whose ID equals TerminItemKey. The overlap prompt
     ''' here ignores bohneMSGBoxenService and makes no rights check; private appointments only hide
     ''' title and times. Art must be numeric, since CDbl is applied to it.
     ''' </summary>
@@ -957,7 +957,7 @@ Public Class clsUsers
         objPersons = New clsUsers
         objPerson = New clsUser
         dbRSUser = New ALVEDOR.Basics.bnNETDbConn.clsConnRS
-        sSQL = "Select * FROM MontStrgPers WHERE UserID = " & CStr(Val(TerminItemKey)) & ";"
+        sSQL = "Select * FROM MontStrgPers WHERE ID = " & CStr(Val(TerminItemKey)) & ";"
         dbDBUser = New ALVEDOR.Basics.bnNETDbConn.clsConnDB
         DBProvider = New ALVEDOR.Basics.bnNETDBConnect.DBConnect
         DBProvider.Init(modDefaultDim.AppPath, modDefaultDim.LoginInfo, ALVEDOR.Common.bnNETBasis.clsBnNETInit.EigeneGrundDaten)
@@ -1462,7 +1462,7 @@ Public Class clsUsers
             TerminUeberschneidungenArray = True
         Catch ex As Exception
             ' The error is logged and the function returns its default False.
-            ALVEDOR.Basics.bnNETBasis.clsBnNETErrorLog.ErrorLog(ex, "Fehler beim Laden der Terminüberschneidungen", "TerminUeberschneidungenArray", System.Windows.Forms.MessageBoxIcon.Hand)
+            ALVEDOR.Common.bnNETBasis.clsBnNETErrorLog.ErrorLog(ex, "Fehler beim Laden der Terminüberschneidungen", "TerminUeberschneidungenArray", System.Windows.Forms.MessageBoxIcon.Hand)
             Exit Function
         End Try
     End Function

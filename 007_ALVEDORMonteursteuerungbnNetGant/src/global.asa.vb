@@ -371,9 +371,8 @@ Public Class clsTermin
                     'Hier werden auch Stundenauszüge aus Regie- und Wartungspositionen zusammengezählt
                     '++++++++++++++++++++++++++
                     Try
-                        ' The position query is chosen by Art, while the database opened above was
-                        ' chosen by Typ. Both must agree for the table to be found.
-                        If Art = "P" Then
+                        ' The position query is chosen by Typ, like the database opened above.
+                        If Typ = "P" Then
                             ' Minutes are turned into hours before summing. For example, PosAztW
                             ' 30 with PosMenge 4 gives 30 / 60 * 4 = 2 hours. Rows with PosSASZ
                             ' 'A' or with a PosUNr are left out. So are rows with a NULL PosSASZ,
@@ -419,7 +418,7 @@ Public Class clsTermin
                         End If
                         ' The RegiePos block repeats the Position block with the same units and
                         ' filters. Keep both in step when a unit or filter changes.
-                        If Art = "R" Then
+                        If Typ = "R" Then
                             strSQL = "SELECT SUM([PosAztW] / 60 * [PosMenge]) AS ZeitenWerkstatt, SUM([PosAztB] / 60 * [PosMenge]) AS ZeitenBaustelle FROM [RegiePos] WHERE [PosProj] = '" & strTypNr & "' AND [PosSAKZ] = 'P' AND [PosSASZ] <> 'A' AND [PosUNr] IS NULL AND [PosAztEH] = 'Minuten'"
                             rs.SQL(strSQL, "GetPersonal", Err, 0)
 

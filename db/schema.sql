@@ -146,4 +146,8 @@ CREATE TABLE IF NOT EXISTS RegiePos (
   PosAztB FLOAT NULL,
   PosMenge FLOAT NULL,
   PosAztEH VARCHAR(20) NULL
+-- Base data store (clsBnNETGrdSrv): one text value per key.
+CREATE TABLE IF NOT EXISTS GrdFelde (
+  GrdNummer varchar(50) NOT NULL PRIMARY KEY,
+  GrdInhalt text
 );

@@ -1,5 +1,85 @@
 -- Schema of the ALVEDOR database (MariaDB stand-in for SQL Server): every table and column the code reads or writes.
 
+-- Monteursteuerung (DB_MobALVEDOR, StundenErfassung, MonTermine, SQLDBUnb, SQL_NATIVE_CLIENT, FMTermin, eMIC; 006, 007)
+CREATE TABLE IF NOT EXISTS MontStrgTermine (
+  TerminID INT AUTO_INCREMENT PRIMARY KEY, Art VARCHAR(10), Typ VARCHAR(10), Status INT, TypNr VARCHAR(50),
+  TerminArt VARCHAR(10), WV BOOLEAN, Kurzbezeichnung VARCHAR(255), Beschreibung TEXT, TerminDauertermin VARCHAR(255),
+  Adresse VARCHAR(50), WartMK INT, WartTerminNr VARCHAR(50), TerminVon DATETIME, TerminBis DATETIME, WVDatum DATETIME,
+  Private BOOLEAN, InternExtern BOOLEAN, BStatus INT, BTyp INT, TerminSerieID INT, IDSERIE INT, ausSerieEntfernt BOOLEAN,
+  PictureIndex INT, Createuser VARCHAR(100), Edituser VARCHAR(100), Createdate DATETIME, Editdate DATETIME,
+  SyncDate DATETIME, SyncItemID VARCHAR(512), KundenterminerinnerungAktiv BOOLEAN, KundenterminerinnerungArt INT,
+  KundenterminerinnerungEmpfaenger VARCHAR(255), KundenterminerinnerungDatum DATETIME,
+  KundenterminerinnerungErfolgreichVersendet VARCHAR(50), weiterverarbeitet INT, FolgeTermin INT,
+  FarbkennzeichnungIconIndex INT, FarbkennzeichnungBeschreibung VARCHAR(255), RAZ DOUBLE);
+CREATE TABLE IF NOT EXISTS MontStrgPers (
+  ID INT AUTO_INCREMENT PRIMARY KEY, fkTerminID INT, PersNr VARCHAR(50), PersArt INT, SyncDate DATETIME, UserID INT);
+CREATE TABLE IF NOT EXISTS MontStrgTerminSerie (
+  SerienID INT AUTO_INCREMENT PRIMARY KEY, Beginn DATETIME, Ende DATETIME, SerienMuster VARCHAR(50));
+CREATE TABLE IF NOT EXISTS MontStrgEinstellungen (
+  ArtID INT AUTO_INCREMENT PRIMARY KEY, Bezeichnung VARCHAR(255), Art INT, Anzeigen BOOLEAN, HintergrundFarbe INT,
+  ImageIndex INT, TextbausteinInhalt VARCHAR(255));
+CREATE TABLE IF NOT EXISTS MontStrgTerminVerschiebungMM (
+  ID INT AUTO_INCREMENT PRIMARY KEY, fkTerminID INT, Createuser VARCHAR(100), Edituser VARCHAR(100),
+  Createdate DATETIME, Editdate DATETIME, TerminVonAlt DATETIME, TerminBisAlt DATETIME, TerminVonNeu DATETIME,
+  TerminBisNeu DATETIME, Beschreibung TEXT, MMSync INT);
+CREATE TABLE IF NOT EXISTS Montjourn (MontJournID INT AUTO_INCREMENT PRIMARY KEY, TerminID INT, Status INT);
+CREATE TABLE IF NOT EXISTS MontJournMobLog (ID INT AUTO_INCREMENT PRIMARY KEY, fkMontJournID INT);
+CREATE TABLE IF NOT EXISTS ConnectorLog (
+  ID INT AUTO_INCREMENT PRIMARY KEY, ConnectorFunction VARCHAR(255), ConnectorType VARCHAR(255),
+  CallingFunction VARCHAR(255), CallingType VARCHAR(255), Timestamp DATETIME, Count INT);
+
+-- Sync and users (WF, WFSTAMM, WFSTRUKTUR, SQLDBGlob, BenutzerDaten, Benutzerverwaltung; 006, 007)
+CREATE TABLE IF NOT EXISTS syncTermine (
+  Id INT AUTO_INCREMENT PRIMARY KEY, AlvedorTerminId INT, Benutzer VARCHAR(100), SyncTerminId VARCHAR(255),
+  SyncItemId VARCHAR(512), SyncExtendedId VARCHAR(50), SyncDate DATETIME, Role INT, Deleted BOOLEAN);
+CREATE TABLE IF NOT EXISTS logBenutzer (
+  Id INT AUTO_INCREMENT PRIMARY KEY, Anmeldekuerzel VARCHAR(50), Vorname VARCHAR(100), Nachname VARCHAR(100),
+  syncEmailAdresse VARCHAR(255), syncBenutzername VARCHAR(255), syncDomain VARCHAR(255), syncUrl VARCHAR(255),
+  syncPasswort TEXT, useSync INT, ExchangeSyncState TEXT);
+CREATE TABLE IF NOT EXISTS logFirmen (firmenID INT PRIMARY KEY, firmenkuerzel VARCHAR(50));
+CREATE TABLE IF NOT EXISTS logFirmenZugang (FirmenID INT, BenutzerID INT, PRIMARY KEY (FirmenID, BenutzerID));
+CREATE TABLE IF NOT EXISTS GrdFelde (GrdNummer VARCHAR(50) PRIMARY KEY, GrdInhalt TEXT);
+
+-- Personal (DB_PERSONAL, Personal, Stamm; 002, 006, 007)
+CREATE TABLE IF NOT EXISTS Personal (
+  PersonalNr INT PRIMARY KEY, Name VARCHAR(100), BenutzerID VARCHAR(50), AdrKuerzel VARCHAR(50), fkRegelarbeitszeit INT);
+CREATE TABLE IF NOT EXISTS RegelArbeitsZeit (
+  ID INT PRIMARY KEY,
+  MonVon1 VARCHAR(5), MonBis1 VARCHAR(5), MonVon2 VARCHAR(5), MonBis2 VARCHAR(5), MonVon3 VARCHAR(5), MonBis3 VARCHAR(5),
+  DieVon1 VARCHAR(5), DieBis1 VARCHAR(5), DieVon2 VARCHAR(5), DieBis2 VARCHAR(5), DieVon3 VARCHAR(5), DieBis3 VARCHAR(5),
+  MitVon1 VARCHAR(5), MitBis1 VARCHAR(5), MitVon2 VARCHAR(5), MitBis2 VARCHAR(5), MitVon3 VARCHAR(5), MitBis3 VARCHAR(5),
+  DonVon1 VARCHAR(5), DonBis1 VARCHAR(5), DonVon2 VARCHAR(5), DonBis2 VARCHAR(5), DonVon3 VARCHAR(5), DonBis3 VARCHAR(5),
+  FreVon1 VARCHAR(5), FreBis1 VARCHAR(5), FreVon2 VARCHAR(5), FreBis2 VARCHAR(5), FreVon3 VARCHAR(5), FreBis3 VARCHAR(5),
+  SamVon1 VARCHAR(5), SamBis1 VARCHAR(5), SamVon2 VARCHAR(5), SamBis2 VARCHAR(5), SamVon3 VARCHAR(5), SamBis3 VARCHAR(5),
+  SonVon1 VARCHAR(5), SonBis1 VARCHAR(5), SonVon2 VARCHAR(5), SonBis2 VARCHAR(5), SonVon3 VARCHAR(5), SonBis3 VARCHAR(5));
+CREATE TABLE IF NOT EXISTS FeierTage (Datum DATE, Art INT, vonUhrzeit DATETIME, bisUhrzeit DATETIME);
+CREATE TABLE IF NOT EXISTS PersonalBewertung (PersNr INT, GueltigAb DATETIME, RegelAzID INT);
+
+-- Projects, orders and maintenance as far as 007 reads them (Projekt, Regie, PsStd, RgStd, WaPsStd, Wartung, WartAuftraege)
+CREATE TABLE IF NOT EXISTS Projekt (
+  ProjNr VARCHAR(20) PRIMARY KEY, ProjBezeichnung VARCHAR(255), ProjAnlage DATETIME, FestPreis BOOLEAN,
+  FestPreisMaterial DECIMAL(19,4), FestPreisLohn DECIMAL(19,4), ProjAdr VARCHAR(20), RechAdr VARCHAR(20),
+  ArchAdr VARCHAR(20), BauHrAdr VARCHAR(20), AuftragStatus INT, AAuftragStatus INT, BAuftragStatus INT,
+  AbtNr VARCHAR(20), Kategorie VARCHAR(50), Qualifikation VARCHAR(50));
+CREATE TABLE IF NOT EXISTS Regie (
+  ProjNr VARCHAR(20) PRIMARY KEY, ProjBezeichnung VARCHAR(255), ProjAnlage DATETIME, ProjAdr VARCHAR(20),
+  BauHrAdr VARCHAR(20), RechAdr VARCHAR(20), Sperrvermerk VARCHAR(255), RechnungGedruckt BOOLEAN, AuftragStatus INT,
+  AAuftragStatus INT, BAuftragStatus INT, AbtNr VARCHAR(20), Kategorie VARCHAR(50), Qualifikation VARCHAR(50));
+CREATE TABLE IF NOT EXISTS `Position` (
+  ID INT AUTO_INCREMENT PRIMARY KEY, PosProj VARCHAR(20), PosGP DECIMAL(19,4), PosSAKZ VARCHAR(1), PosSASZ VARCHAR(1),
+  PosUNr VARCHAR(20), PosAztW DOUBLE, PosAztB DOUBLE, PosMenge DOUBLE, PosAztEH VARCHAR(20));
+CREATE TABLE IF NOT EXISTS RegiePos (
+  ID INT AUTO_INCREMENT PRIMARY KEY, PosProj VARCHAR(20), PosGP DECIMAL(19,4), PosSAKZ VARCHAR(1), PosSASZ VARCHAR(1),
+  PosUNr VARCHAR(20), PosAztW DOUBLE, PosAztB DOUBLE, PosMenge DOUBLE, PosAztEH VARCHAR(20));
+CREATE TABLE IF NOT EXISTS WartAuftraege (
+  AuftragsNr VARCHAR(20) PRIMARY KEY, AnlagenNr VARCHAR(20), AnlageDatum DATETIME, Status INT, Betreff VARCHAR(255),
+  fkMontStrgTermine INT, TerminDatum DATETIME, AbtNr VARCHAR(20), Kategorie VARCHAR(50), Qualifikation VARCHAR(50));
+CREATE TABLE IF NOT EXISTS WartTermine (
+  TerminKey VARCHAR(50) PRIMARY KEY, fkMontStrgTermine INT, Termindatum DATETIME, TerminUhrzeit DATETIME,
+  Monteur VARCHAR(50), Kategorie VARCHAR(50));
+CREATE TABLE IF NOT EXISTS WartVertraege (
+  ID INT AUTO_INCREMENT PRIMARY KEY, AnlagenNr VARCHAR(20), Datum DATETIME, Beginn DATETIME, Ende DATETIME,
+  VertragZurueck BOOLEAN, Kalkstunden DOUBLE);
 -- Base data store (clsBnNETGrdSrv): one text value per key.
 CREATE TABLE IF NOT EXISTS GrdFelde (
   GrdNummer varchar(50) NOT NULL PRIMARY KEY,

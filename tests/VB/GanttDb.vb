@@ -1,0 +1,67 @@
+Imports ALVEDOR.Basics.bnNETDBConnect
+Imports ALVEDOR.Common.bnNETBasis
+Imports MySqlConnector
+
+''' <summary>
+''' Session and rows for the tests of 002 and 007: AppPath is the repository's bnwin folder (its
+''' bnContrl.ini names the database); rows are written with parameters straight into that database.
+''' </summary>
+Friend Module GanttDb
+
+    Friend Const LOGIN As String = "ALVEDOR" & vbTab & "ADMIN"
+
+    Friend ReadOnly AppPath As String = BnwinOrdner()
+
+    Private Function BnwinOrdner() As String
+        Dim d As New IO.DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        Do Until IO.File.Exists(IO.Path.Combine(d.FullName, "bnwin", "bnContrl.ini"))
+            d = d.Parent
+        Loop
+        Return IO.Path.Combine(d.FullName, "bnwin") & IO.Path.DirectorySeparatorChar
+    End Function
+
+    ''' <summary>Sets the shared session the way a host does (without the change report).</summary>
+    Friend Sub Anmelden()
+        clsBnNETInit.ResetAppPath()
+        clsBnNETInit.ResetLoginInfo()
+        clsBnNETInit.AppPath = AppPath
+        clsBnNETInit.LoginInfo = LOGIN
+        clsBnNETInit.EigeneGrundDaten = False
+    End Sub
+
+    Private Function Verbindung() As MySqlConnection
+        Dim sPfad As String
+        Using oDBConnect As New DBConnect
+            oDBConnect.Init(AppPath, LOGIN, False)
+            sPfad = oDBConnect.GetDBPfad(DBArten.DB_MobALVEDOR)
+        End Using
+        Dim teile() As String = sPfad.Split("|"c)
+        Dim c As New MySqlConnection("Server=" & teile(1) & ";Database=" & teile(2) & ";User ID=" & teile(4) & ";Password=" & teile(5) & ";AllowUserVariables=true")
+        c.Open()
+        Return c
+    End Function
+
+    Private Function Befehl(ByVal c As MySqlConnection, ByVal sSql As String, ByVal werte() As Object) As MySqlCommand
+        Dim cmd = c.CreateCommand()
+        cmd.CommandText = sSql
+        For i = 0 To werte.Length - 1
+            cmd.Parameters.AddWithValue("@p" & i, werte(i))
+        Next
+        Return cmd
+    End Function
+
+    ''' <summary>Runs sSql with the values as @p0, @p1, ...; returns the rows changed.</summary>
+    Friend Function Sql(ByVal sSql As String, ParamArray werte() As Object) As Integer
+        Using c = Verbindung(), cmd = Befehl(c, sSql, werte)
+            Return cmd.ExecuteNonQuery()
+        End Using
+    End Function
+
+    ''' <summary>First column of the first row, Nothing when there is none.</summary>
+    Friend Function Wert(ByVal sSql As String, ParamArray werte() As Object) As Object
+        Using c = Verbindung(), cmd = Befehl(c, sSql, werte)
+            Return cmd.ExecuteScalar()
+        End Using
+    End Function
+
+End Module

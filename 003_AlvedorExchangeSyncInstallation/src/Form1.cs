@@ -64,6 +64,7 @@ namespace Alvedor.ExchangeSync.Installation
 			catch (Exception ex)
 			{
 				MessageBox.Show("Installation fehlgeschlagen: " + Environment.NewLine + ex.Message + Environment.NewLine + ex.StackTrace);
+				this.BtnInstall.Enabled = true;
 				return;
 			}
 			#endregion install service

@@ -179,6 +179,40 @@ Public Class BnNETBasisTests
     End Sub
 
     <Fact>
+    Public Sub KorrBenutzer_liefert_die_Personalnummer_zum_Kuerzel()
+        Dim dir As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        Do Until Directory.Exists(Path.Combine(dir.FullName, "bnwin"))
+            dir = dir.Parent
+        Loop
+        clsBnNETInit.ResetAppPath()
+        clsBnNETInit.AppPath = Path.Combine(dir.FullName, "bnwin") & Path.DirectorySeparatorChar
+        Dim oDB As New ALVEDOR.Basics.bnNETDbConn.clsConnDB
+        Using oCon As New ALVEDOR.Basics.bnNETDBConnect.DBConnect
+            oCon.Init(clsBnNETInit.AppPath, clsBnNETInit.LoginInfo, False)
+            oDB.OpenDatabase(oCon.GetDBPfad(ALVEDOR.Basics.bnNETDBConnect.DBArten.DB_PERSONAL), 0)
+        End Using
+        Dim rs As New ALVEDOR.Basics.bnNETDbConn.clsConnRS With {.Database = oDB}
+        rs.SQL("SELECT * FROM Personal WHERE PersonalNr < 0", "neu", 0)
+        rs.AddNew()
+        rs.Field("PersonalNr") = 900111
+        rs.Field("BenutzerID") = "T011KB"
+        rs.Update()
+        Try
+            Dim sKuerzel As String = "t011kb"
+            Dim sPersNr As String = "alt"
+            clsBnNETRessources.GETKorrBenutzer(sKuerzel, sPersNr, "")
+            Assert.Equal("900111", sPersNr)
+            sKuerzel = "T011XX"
+            clsBnNETRessources.GETKorrBenutzer(sKuerzel, sPersNr, "")
+            Assert.Equal("", sPersNr)
+        Finally
+            rs.SQL("SELECT * FROM Personal WHERE PersonalNr = 900111", "weg", 0)
+            rs.Delete()
+            oDB.CloseDatabase()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Verschluesselung_hin_und_zurueck()
         Dim sGeheim As String = Security.encryptString("Passwort T009 äöü")
         Assert.NotEqual("Passwort T009 äöü", sGeheim)

@@ -139,6 +139,13 @@ namespace C1.Win.C1FlexGrid
         }
 
         public bool SetData(int row, int col, object value) { return SetData(row, col, value, true); }
+        public bool SetData(CellRange range, object value)
+        {
+            bool ok = true;
+            for (int r = range.TopRow; r <= range.BottomRow; r++)
+                for (int c = range.LeftCol; c <= range.RightCol; c++) ok &= SetData(r, c, value);
+            return ok;
+        }
         public bool SetData(int row, int col, object value, bool coerce)
         {
             Column c = Cols[col];
@@ -327,7 +334,7 @@ namespace C1.Win.C1FlexGrid
 
         internal void RowsChanged(GridChangedTypeEnum type)
         {
-            if (row >= Rows.Count) row = selRow = Rows.Count - 1;
+            if (row >= Rows.Count) row = selRow = Rows.Count > Rows.Fixed ? Rows.Count - 1 : -1;
             LayoutChanged();
             OnGridChanged(type);
         }

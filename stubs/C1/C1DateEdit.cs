@@ -85,8 +85,8 @@ namespace C1.Win.Calendar
 
         public new string CustomFormat { get { return customFormat; } set { customFormat = value; ShowFormat(); } }
 
-        // An empty box shows a blank format.
-        void ShowFormat() { base.CustomFormat = isNull ? " " : customFormat; }
+        // An empty box shows a blank format; "/" is the culture's date separator.
+        void ShowFormat() { base.CustomFormat = isNull ? " " : customFormat?.Replace("/", CultureInfo.CurrentCulture.DateTimeFormat.DateSeparator); }
 
         public override string Text
         {

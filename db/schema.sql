@@ -80,14 +80,30 @@ CREATE TABLE IF NOT EXISTS WartTermine (
 CREATE TABLE IF NOT EXISTS WartVertraege (
   ID INT AUTO_INCREMENT PRIMARY KEY, AnlagenNr VARCHAR(20), Datum DATETIME, Beginn DATETIME, Ende DATETIME,
   VertragZurueck BOOLEAN, Kalkstunden DOUBLE);
--- Base data store (clsBnNETGrdSrv): one text value per key.
-CREATE TABLE IF NOT EXISTS GrdFelde (
-  GrdNummer varchar(50) NOT NULL PRIMARY KEY,
-  GrdInhalt text
-);
-
 -- Departments (bnNETcboAbteilung).
 CREATE TABLE IF NOT EXISTS Abteilungen (
   AbteilungsNr int NOT NULL PRIMARY KEY,
   Bezeichnung varchar(100)
 );
+
+-- Tables the module stand-ins (stubs/ALVEDORModule) read and write; columns as the address management uses them.
+CREATE TABLE IF NOT EXISTS wflowArten (ArtId INT PRIMARY KEY, Art VARCHAR(100));
+CREATE TABLE IF NOT EXISTS wflowAktivitaeten (
+  AktivitaetenId INT AUTO_INCREMENT PRIMARY KEY, AdrNrGes VARCHAR(20), Vorgang INT, VorgangsNr VARCHAR(50), Art INT, Status INT,
+  Betreff VARCHAR(255), Eigentuemer VARCHAR(100), DatumErfasst DATETIME, DatumAenderung DATETIME, DatumFaellig DATETIME);
+CREATE TABLE IF NOT EXISTS arcBezuege (ID INT AUTO_INCREMENT PRIMARY KEY, Bezugsart INT, BezugsNr VARCHAR(50), Dokument VARCHAR(255));
+CREATE TABLE IF NOT EXISTS Rechnung (
+  RechNr VARCHAR(20) PRIMARY KEY, ProjNr VARCHAR(20), AuftrNr VARCHAR(20), RechArt VARCHAR(20), Betreff VARCHAR(255), AdrKuerz VARCHAR(20),
+  ZahlungStatus INT, Mahnstatus INT, BruttoWert DECIMAL(19,4), ZahlBetr DECIMAL(19,4), RestBetrag DECIMAL(19,4),
+  MahnDat1 DATETIME, MahnDat2 DATETIME, MahnDat3 DATETIME, MahnDat4 DATETIME, ErstDat DATETIME, ErhRech VARCHAR(50));
+CREATE TABLE IF NOT EXISTS Angebot (
+  AngebotsNr VARCHAR(20) PRIMARY KEY, ProjektNr VARCHAR(20), Betreff VARCHAR(255), AngArt VARCHAR(20), AngAdresse VARCHAR(20),
+  AngStatus INT, AAngStatus INT, BAngStatus INT, ErstellungsDatum DATETIME);
+CREATE TABLE IF NOT EXISTS WartAnlagen (
+  AnlagenNr VARCHAR(20) PRIMARY KEY, Bezeichnung VARCHAR(255), AnlagenAdr VARCHAR(20), EigentuemerAdr VARCHAR(20), MieterAdr VARCHAR(20),
+  HausverwalterAdr VARCHAR(20), HausmeisterAdr VARCHAR(20), PaechterAdr VARCHAR(20), RechnungsAdr VARCHAR(20), Brennstoffart VARCHAR(50),
+  Selekt VARCHAR(50), AbteilungsNr INT);
+CREATE TABLE IF NOT EXISTS WartGeraeteEbenen (ID INT AUTO_INCREMENT PRIMARY KEY, AnlagenNr VARCHAR(20), Ebene INT, EbeneBeschr VARCHAR(255));
+CREATE TABLE IF NOT EXISTS benWildcards (ID INT AUTO_INCREMENT PRIMARY KEY, Anmeldekuerzel VARCHAR(50), Art VARCHAR(20), Wildcard VARCHAR(100));
+CREATE TABLE IF NOT EXISTS SonderFaktorKostenarten (
+  KostenArt INT PRIMARY KEY, Bezeichnung VARCHAR(100), Material VARCHAR(50), MaterialFaktor DOUBLE, Lohn DOUBLE);

@@ -3,7 +3,7 @@
 ' <AppPath>bnNETSMS.log (time, recipients, text, parameters), so a run can read what went out.
 
 ''' <summary>
-''' SMS gateway stand-in with the members the fitter planner calls.
+''' SMS gateway stand-in with the members the fitter planner and the address management call.
 ''' </summary>
 Public Class clsSMS
     Implements IDisposable
@@ -17,11 +17,22 @@ Public Class clsSMS
         Return Not String.IsNullOrEmpty(sAppPath)
     End Function
 
+    Public Function Init(ByVal sAppPath As String, ByVal sLoginInfo As String, ByVal bEigeneGrundDaten As Boolean, ByVal sParam As String) As Boolean
+        Return Init(sAppPath, sLoginInfo, bEigeneGrundDaten)
+    End Function
+
     ''' <summary>
     ''' One message to one mobile number.
     ''' </summary>
-    Public Function SendSMS(ByVal sText As String, ByVal sEmpfaengerHandynummer As String, ByVal bZeigeFenster As Boolean, ByVal sParam As String) As Boolean
+    Public Function SendSMS(ByVal sText As String, ByVal sEmpfaengerHandynummer As String, ByVal bZeigeFenster As Boolean, Optional ByVal sParam As String = "") As Boolean
         Return Versenden(sEmpfaengerHandynummer, sText, sParam)
+    End Function
+
+    ''' <summary>
+    ''' One message to several mobile numbers.
+    ''' </summary>
+    Public Function SendSMS(ByVal sText As String, ByVal aNummern() As String, ByVal bZeigeFenster As Boolean, Optional ByVal sParam As String = "") As Boolean
+        Return Versenden(String.Join("; ", aNummern.Where(Function(n) Not String.IsNullOrEmpty(n))), sText, sParam)
     End Function
 
     ''' <summary>

@@ -1,5 +1,4 @@
 Imports ALVEDOR.Adressverwaltung
-Imports ALVEDOR.Basics.bnNETBasis
 Imports ALVEDOR.Adressverwaltung.bnNETAdrSrv
 Imports ALVEDOR.Common.bnNETBasis
 Imports ALVEDOR.Common.bnNETBasis.clsBnNETInit
@@ -260,9 +259,9 @@ Partial Class clsAdress
         Try
             oFrmPrivoLia.AdressInfoBoard1.SetAdresskürzel(adresskürzel)
         Catch ex As Exception
-            ALVEDOR.Basics.bnNETBasis.clsBnNETErrorLog.Init(AppPath, LoginInfo, EigeneGrundDaten)
-            ALVEDOR.Basics.bnNETBasis.clsBnNETErrorLog.ErrorLog(ex, "Anzeige Infoboard", ex.Message)
-            ALVEDOR.Basics.bnNETBasis.clsBnNETErrorLog.Dispose()
+            ALVEDOR.Common.bnNETBasis.clsBnNETErrorLog.Init(AppPath, LoginInfo, EigeneGrundDaten)
+            ALVEDOR.Common.bnNETBasis.clsBnNETErrorLog.ErrorLog(ex, "Anzeige Infoboard", ex.Message)
+            ALVEDOR.Common.bnNETBasis.clsBnNETErrorLog.Dispose()
         End Try
     End Sub
     ' ---------------------------------------------------------------

@@ -4,8 +4,8 @@ Imports ALVEDOR.Basics.bnNETDBConnect
 Imports ALVEDOR.Adressverwaltung.bnNETAdrSrv
 Imports ALVEDOR.Common
 
-Imports ALVEDOR.Adressverwaltung.privoLia.modErrorLog.enuLogType
-Imports ALVEDOR.Adressverwaltung.privoLia.modErrorLog.enuMessageType
+Imports ALVEDOR.Common.bnNETBasis.modErrorLog.enuLogType
+Imports ALVEDOR.Common.bnNETBasis.modErrorLog.enuMessageType
 
 
 Partial Friend Class clsAdress

@@ -372,7 +372,7 @@ Partial Class clsAdress
             Dim oNet As New ALVEDOR.Schnittstellen.Office.Word.bnNETWord.WordIntegration
             oNet.WordIntegration(oAdrVariables, oArchivOptionen)
         Catch ex As System.Exception
-            ALVEDOR.Basics.bnNETBasis.clsBnNETErrorLog.ErrorLog(ex, "Fehler beim Aufruf der Wordintegration", ex.Message, MessageBoxIcon.Error)
+            ALVEDOR.Common.bnNETBasis.clsBnNETErrorLog.ErrorLog(ex, "Fehler beim Aufruf der Wordintegration", ex.Message, MessageBoxIcon.Error)
         End Try
 
     End Sub

@@ -52,7 +52,7 @@ Partial Friend Class clsAdress
         Catch ex As Exception
             ' Errors are logged and shown but not rethrown, so the caller continues as if the
             ' export had run.
-            ALVEDOR.Basics.bnNETBasis.clsBnNETErrorLog.ErrorLog(ex, "Fehler beim Aufruf der Wordintegration", ex.Message, MessageBoxIcon.Error)
+            ALVEDOR.Common.bnNETBasis.clsBnNETErrorLog.ErrorLog(ex, "Fehler beim Aufruf der Wordintegration", ex.Message, MessageBoxIcon.Error)
         End Try
     End Sub
 

@@ -3,7 +3,6 @@ Imports System.Windows.Forms
 Imports bnNetConnector
 Imports ALVEDOR.Adressverwaltung.bnNETAdrSrv
 Imports ALVEDOR.Basics.bnNETDBConnect
-Imports ALVEDOR.Basics.bnNETBasis
 Imports ALVEDOR.Common.bnNETBasis
 Imports JOURNALVERWALTUNG
 Imports ALVEDOR.Adressverwaltung.privoLia.clsEnum

@@ -1,6 +1,6 @@
 Imports ALVEDOR.Basics
 Imports ALVEDOR.Basics.bnNETDBConnect
-Imports ALVEDOR.Basics.bnNETBasis
+Imports ALVEDOR.Common.bnNETBasis
 Imports BnTelPrevent
 Imports BnArtOrg
 Imports sevSoft

@@ -1,5 +1,4 @@
 Imports ALVEDOR.Common.bnNETBasis
-Imports ALVEDOR.Basics.bnNETBasis
 Imports ALVEDOR.Adressverwaltung.bnNETAdrSrv
 Imports ALVEDOR.Adressverwaltung.privoLia.modMain
 ''' <summary>

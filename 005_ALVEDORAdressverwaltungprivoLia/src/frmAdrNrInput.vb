@@ -1,4 +1,4 @@
-Imports ALVEDOR.Basics.bnNETBasis
+Imports ALVEDOR.Common.bnNETBasis
 
 Friend Class frmAdrNrInput
     Inherits Basics.Controls.bnNETForm.clsBnNETForm
@@ -83,7 +83,7 @@ Friend Class frmAdrNrInput
     Private Sub frmAdrNrInput_KeyUp(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
         If e.KeyCode = Keys.F1 Then
             Try
-                Basics.bnNETBasis.clsBnNETRessources.AufrufHilfe("Adressverwaltung", "Verknuepfungen")
+                Common.bnNETBasis.clsBnNETRessources.AufrufHilfe("Adressverwaltung", "Verknuepfungen")
             Catch ex As Exception
                 clsBnNETErrorLog.Init(Common.bnNETBasis.clsBnNETInit.AppPath, Common.bnNETBasis.clsBnNETInit.LoginInfo, Common.bnNETBasis.clsBnNETInit.EigeneGrundDaten)
                 clsBnNETErrorLog.ErrorLog(ex, "Allgemeiner Fehler beim Anzeigen der Hilfe", ex.Message, MessageBoxIcon.Warning)

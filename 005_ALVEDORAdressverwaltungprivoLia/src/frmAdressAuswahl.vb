@@ -1,7 +1,7 @@
 Option Explicit On 
 Option Strict On
 
-Imports ALVEDOR.Basics.bnNETBasis
+Imports ALVEDOR.Common.bnNETBasis
 
 
 Friend Class frmAdressAuswahl

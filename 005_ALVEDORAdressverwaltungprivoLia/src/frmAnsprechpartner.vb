@@ -1,5 +1,5 @@
 Imports ALVEDOR.Adressverwaltung.bnNETAdrSrv
-Imports ALVEDOR.Basics.bnNETBasis
+Imports ALVEDOR.Common.bnNETBasis
 
 Friend Class frmAnsprechpartner
     Inherits ALVEDOR.Basics.Controls.bnNETForm.clsBnNETForm

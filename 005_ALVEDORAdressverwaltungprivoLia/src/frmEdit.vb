@@ -89,7 +89,7 @@ Friend Class frmEdit
 
     ''' <summary>
     ''' Neue Instanz von <see cref="frmEdit">frmEdit</see> erzeugen, 
-    ''' initialisieren, <see cref="ALVEDOR.Basics.bnNETBasis.clsBnNETRegistry">Positionierung setzen</see>
+    ''' initialisieren, <see cref="ALVEDOR.Common.bnNETBasis.clsBnNETRegistry">Positionierung setzen</see>
     ''' und <see cref="tabEdit">explizite Tabanzeige</see> aktivieren
     ''' </summary>
     ''' <remarks>Bei Start von <see cref="frmEdit">frmEdit</see> soll zu Beginn 
@@ -106,7 +106,7 @@ Friend Class frmEdit
         InitializeComponent()
 
         ' Form aus der Registry positionieren
-        ALVEDOR.Basics.bnNETBasis.clsBnNETRegistry.FormFromRegistry(Me, "AdressVerwaltung")
+        ALVEDOR.Common.bnNETBasis.clsBnNETRegistry.FormFromRegistry(Me, "AdressVerwaltung")
 
         ' Grids: 'Cliptext' so einrichten, dass '|' und ';' als "Seperators" benutzt werden!
         C1fgAnreden.ClipSeparators = "|;"
@@ -302,13 +302,13 @@ Friend Class frmEdit
         ' handler.
         If Button = ALVEDOR.Basics.Controls.bnNETForm.clsBnNETForm.enuButton.Hilfe Then
             Try
-                ALVEDOR.Basics.bnNETBasis.clsBnNETRessources.AufrufHilfe("Adressverwaltung", "Neue_Adresse_anlegen")
+                ALVEDOR.Common.bnNETBasis.clsBnNETRessources.AufrufHilfe("Adressverwaltung", "Neue_Adresse_anlegen")
             Catch errHilfe As Exception
                 ' The error log is initialized just for this call and disposed right after, so
                 ' Init, ErrorLog and Dispose must keep this order.
-                ALVEDOR.Basics.bnNETBasis.clsBnNETErrorLog.Init(ALVEDOR.Common.bnNETBasis.clsBnNETInit.AppPath, ALVEDOR.Common.bnNETBasis.clsBnNETInit.LoginInfo, ALVEDOR.Common.bnNETBasis.clsBnNETInit.EigeneGrundDaten)
-                ALVEDOR.Basics.bnNETBasis.clsBnNETErrorLog.ErrorLog(errHilfe, "Allgemeiner Fehler beim Anzeigen der Hilfe", errHilfe.Message, MessageBoxIcon.Exclamation)
-                ALVEDOR.Basics.bnNETBasis.clsBnNETErrorLog.Dispose()
+                ALVEDOR.Common.bnNETBasis.clsBnNETErrorLog.Init(ALVEDOR.Common.bnNETBasis.clsBnNETInit.AppPath, ALVEDOR.Common.bnNETBasis.clsBnNETInit.LoginInfo, ALVEDOR.Common.bnNETBasis.clsBnNETInit.EigeneGrundDaten)
+                ALVEDOR.Common.bnNETBasis.clsBnNETErrorLog.ErrorLog(errHilfe, "Allgemeiner Fehler beim Anzeigen der Hilfe", errHilfe.Message, MessageBoxIcon.Exclamation)
+                ALVEDOR.Common.bnNETBasis.clsBnNETErrorLog.Dispose()
             End Try
         End If
     End Sub
@@ -318,7 +318,7 @@ Friend Class frmEdit
     ''' </summary>
     Private Sub frmEdit_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Form in der Registry aufzeichnen
-        ALVEDOR.Basics.bnNETBasis.clsBnNETRegistry.FormToRegistry(Me, "AdressVerwaltung")
+        ALVEDOR.Common.bnNETBasis.clsBnNETRegistry.FormToRegistry(Me, "AdressVerwaltung")
     End Sub
 
     ''' <summary><para><see cref="frmEdit">frmEdit</see> laden, Verarbeitungsobjekte instanzieren sowie 

@@ -11,7 +11,7 @@ Friend Class frmNichtSkontoKA
         InitializeComponent()
 
         'registrierte Einstellungen laden
-        ALVEDOR.Basics.bnNETBasis.clsBnNETRegistry.FormFromRegistry(Me, "AdressVerwaltung")
+        ALVEDOR.Common.bnNETBasis.clsBnNETRegistry.FormFromRegistry(Me, "AdressVerwaltung")
 
     End Sub
 
@@ -145,11 +145,11 @@ Friend Class frmNichtSkontoKA
     Private Sub frmNichtSkontoKA_bnButtonClicked(ByVal Button As ALVEDOR.Basics.Controls.bnNETForm.clsBnNETForm.enuButton) Handles Me.bnButtonClicked
         If Button = enuButton.Hilfe Then
             Try
-                ALVEDOR.Basics.bnNETBasis.clsBnNETRessources.AufrufHilfe("Adressverwaltung", "Zahlungsvereinbarungen")
+                ALVEDOR.Common.bnNETBasis.clsBnNETRessources.AufrufHilfe("Adressverwaltung", "Zahlungsvereinbarungen")
             Catch ex As System.Exception
-                ALVEDOR.Basics.bnNETBasis.clsBnNETErrorLog.Init(ALVEDOR.Common.bnNETBasis.clsBnNETInit.AppPath, ALVEDOR.Common.bnNETBasis.clsBnNETInit.LoginInfo, ALVEDOR.Common.bnNETBasis.clsBnNETInit.EigeneGrundDaten)
-                ALVEDOR.Basics.bnNETBasis.clsBnNETErrorLog.ErrorLog(ex, "Allgemeiner Fehler beim Anzeigen der Hilfe", ex.Message, MessageBoxIcon.Exclamation)
-                ALVEDOR.Basics.bnNETBasis.clsBnNETErrorLog.Dispose()
+                ALVEDOR.Common.bnNETBasis.clsBnNETErrorLog.Init(ALVEDOR.Common.bnNETBasis.clsBnNETInit.AppPath, ALVEDOR.Common.bnNETBasis.clsBnNETInit.LoginInfo, ALVEDOR.Common.bnNETBasis.clsBnNETInit.EigeneGrundDaten)
+                ALVEDOR.Common.bnNETBasis.clsBnNETErrorLog.ErrorLog(ex, "Allgemeiner Fehler beim Anzeigen der Hilfe", ex.Message, MessageBoxIcon.Exclamation)
+                ALVEDOR.Common.bnNETBasis.clsBnNETErrorLog.Dispose()
             End Try
         End If
     End Sub
@@ -158,7 +158,7 @@ Friend Class frmNichtSkontoKA
     ''' Saves the window settings on every close, matching the loading in the constructor.
     ''' </summary>
     Private Sub frmNichtSkontoKA_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        ALVEDOR.Basics.bnNETBasis.clsBnNETRegistry.FormToRegistry(Me, "AdressVerwaltung")
+        ALVEDOR.Common.bnNETBasis.clsBnNETRegistry.FormToRegistry(Me, "AdressVerwaltung")
     End Sub
 
 End Class

@@ -1,6 +1,5 @@
 Imports System.Windows.Forms
 Imports System.Runtime.InteropServices.Marshal
-Imports ALVEDOR.Basics.bnNETBasis
 Imports ALVEDOR.Common.bnNETBasis
 Imports C1.Win.C1FlexGrid
 Imports C1.Win.C1List
@@ -27,7 +26,7 @@ Partial Friend Class frmPrivoLia
         Dim oWartungOpen As bnAX2Wartung.clsbnAX2Wartung
 
         oWartungOpen = bWartung
-        oWartungOpen.init(ALVEDOR.Common.bnNETBasis.clsBnNETInit.AppPath, ALVEDOR.Common.bnNETBasis.clsBnNETInit.LoginInfo, ALVEDOR.Common.bnNETBasis.clsBnNETInit.EigeneGrundDaten, ALVEDOR.Basics.bnNETBasis.clsBnNETRessources.BNWINLOCAL_PATH)
+        oWartungOpen.init(ALVEDOR.Common.bnNETBasis.clsBnNETInit.AppPath, ALVEDOR.Common.bnNETBasis.clsBnNETInit.LoginInfo, ALVEDOR.Common.bnNETBasis.clsBnNETInit.EigeneGrundDaten, ALVEDOR.Common.bnNETBasis.clsBnNETRessources.BNWINLOCAL_PATH)
 
         ' With a selected data row (Row > 0), the module opens for that row's AnlagenNr and
         ' AdrArt. With no rows or no data row selected, it opens with an empty number and type 6.

@@ -100,7 +100,7 @@ Partial Friend Class frmPrivoLia
         InitializeComponent()
         ' Registry settings under "AdressVerwaltung" are applied after InitializeComponent, so
         ' they override the designer values.
-        ALVEDOR.Basics.bnNETBasis.clsBnNETRegistry.FormFromRegistry(Me, "AdressVerwaltung")
+        ALVEDOR.Common.bnNETBasis.clsBnNETRegistry.FormFromRegistry(Me, "AdressVerwaltung")
     End Sub
 
     Private Sub frmPrivoLia_bnAssemblyInfoAnzeigen(sender As Object, e As ALVEDOR.Basics.Controls.bnNETForm.AssemblyInfoEventArgs) Handles MyBase.bnAssemblyInfoAnzeigen

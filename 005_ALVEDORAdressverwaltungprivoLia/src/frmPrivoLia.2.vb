@@ -84,7 +84,7 @@ Partial Friend Class frmPrivoLia
     ''' swallowed so the rest of the cleanup still runs.
     ''' </summary>
     Private Sub frmPrivoLia_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        ALVEDOR.Basics.bnNETBasis.clsBnNETRegistry.FormToRegistry(Me, "AdressVerwaltung")
+        ALVEDOR.Common.bnNETBasis.clsBnNETRegistry.FormToRegistry(Me, "AdressVerwaltung")
 
         Dim oGrdSrv As New bnNETGrdSrv.clsBnNETGrdSrv
         oGrdSrv.init(ALVEDOR.Common.bnNETBasis.clsBnNETInit.AppPath, ALVEDOR.Common.bnNETBasis.clsBnNETInit.LoginInfo, ALVEDOR.Common.bnNETBasis.clsBnNETInit.EigeneGrundDaten, "")

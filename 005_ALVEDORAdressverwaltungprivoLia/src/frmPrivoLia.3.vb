@@ -2,7 +2,7 @@ Imports System.IO
 
 Imports ALVEDOR.Basics.Controls
 Imports ALVEDOR.Basics
-Imports ALVEDOR.Basics.bnNETBasis
+Imports ALVEDOR.Common.bnNETBasis
 Imports ALVEDOR.Basics.frmBnNETMailVorbereiten
 Imports ALVEDOR.Basics.bnNETDBConnect
 Imports bnNETControls

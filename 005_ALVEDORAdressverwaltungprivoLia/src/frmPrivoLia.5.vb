@@ -350,7 +350,7 @@ Partial Friend Class frmPrivoLia
 			Case Me.mnuHelpHelp.Name
 				ShowHelp()
 			Case Me.mnuHelpInfo.Name
-				Dim oAssemblyInfo As New Basics.bnNETBasis.clsBnNETAssemblyInfo
+				Dim oAssemblyInfo As New Common.bnNETBasis.clsBnNETAssemblyInfo
 				oAssemblyInfo.ShowAssemblyInfo(System.Reflection.Assembly.GetExecutingAssembly, "Erika Beispiel")
 		End Select
 	End Sub

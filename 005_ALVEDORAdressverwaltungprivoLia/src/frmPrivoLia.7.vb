@@ -4,7 +4,7 @@ Imports ALVEDOR.Adressverwaltung.privoLiaSrvConst
 Imports ALVEDOR.Adressverwaltung.privoLiaSrvClasses
 Imports C1.Win.C1FlexGrid
 Imports ALVEDOR.Basics.Enumerations
-Imports ALVEDOR.Basics.bnNETBasis
+Imports ALVEDOR.Common.bnNETBasis
 Imports ALVEDOR.Basics
 Imports ALVEDOR.Basics.bnNETControls
 

@@ -485,7 +485,7 @@ Partial Friend Class frmPrivoLia
                     oWartung.init(ALVEDOR.Common.bnNETBasis.clsBnNETInit.AppPath,
                                   ALVEDOR.Common.bnNETBasis.clsBnNETInit.LoginInfo,
                                   ALVEDOR.Common.bnNETBasis.clsBnNETInit.EigeneGrundDaten,
-                                  ALVEDOR.Basics.bnNETBasis.clsBnNETRessources.BNWINLOCAL_PATH)
+                                  ALVEDOR.Common.bnNETBasis.clsBnNETRessources.BNWINLOCAL_PATH)
                     oWartung.showWartung(sAuftragsNummer, 6)
 
             End Select

@@ -1,4 +1,4 @@
-Imports ALVEDOR.Basics.bnNETBasis
+Imports ALVEDOR.Common.bnNETBasis
 Imports ALVEDOR.Adressverwaltung.bnNETCommon
 
 Friend Class frmRabattGruppen
@@ -123,9 +123,9 @@ Friend Class frmRabattGruppen
                 clsBnNETRessources.AufrufHilfe("Adressverwaltung", "Zahlungsvereinbarungen")
             Catch ex
                 'Errorlog - Fehlermeldung
-                Call ALVEDOR.Basics.bnNETBasis.clsBnNETErrorLog.Init(ALVEDOR.Common.bnNETBasis.clsBnNETInit.AppPath, ALVEDOR.Common.bnNETBasis.clsBnNETInit.LoginInfo, ALVEDOR.Common.bnNETBasis.clsBnNETInit.EigeneGrundDaten)
-                ALVEDOR.Basics.bnNETBasis.clsBnNETErrorLog.ErrorLog(ex, "Allgemeiner Fehler beim Anzeigen der Hilfe", ex.Message, MessageBoxIcon.Exclamation)
-                ALVEDOR.Basics.bnNETBasis.clsBnNETErrorLog.Dispose()
+                Call ALVEDOR.Common.bnNETBasis.clsBnNETErrorLog.Init(ALVEDOR.Common.bnNETBasis.clsBnNETInit.AppPath, ALVEDOR.Common.bnNETBasis.clsBnNETInit.LoginInfo, ALVEDOR.Common.bnNETBasis.clsBnNETInit.EigeneGrundDaten)
+                ALVEDOR.Common.bnNETBasis.clsBnNETErrorLog.ErrorLog(ex, "Allgemeiner Fehler beim Anzeigen der Hilfe", ex.Message, MessageBoxIcon.Exclamation)
+                ALVEDOR.Common.bnNETBasis.clsBnNETErrorLog.Dispose()
             End Try
             Exit Sub
         End If

@@ -32,7 +32,7 @@ Friend Class frmSonderFaktoren
     Public Sub New()
         InitializeComponent()
         ' Reads the form settings under the same key that FormClosing writes them back to.
-        Basics.bnNETBasis.clsBnNETRegistry.FormFromRegistry(Me, "AdressVerwaltung")
+        Common.bnNETBasis.clsBnNETRegistry.FormFromRegistry(Me, "AdressVerwaltung")
     End Sub
 
     Private Sub GetSonderFaktoren()
@@ -231,7 +231,7 @@ Friend Class frmSonderFaktoren
 
             Case Basics.Controls.bnNETForm.clsBnNETForm.enuButton.Hilfe
                 Try
-                    Basics.bnNETBasis.clsBnNETRessources.AufrufHilfe("Adressverwaltung", "Zahlungsvereinbarungen")
+                    Common.bnNETBasis.clsBnNETRessources.AufrufHilfe("Adressverwaltung", "Zahlungsvereinbarungen")
                 Catch ex As Exception
                     bnNETBasis.clsBnNETErrorLog.Init(Common.bnNETBasis.clsBnNETInit.AppPath, Common.bnNETBasis.clsBnNETInit.LoginInfo, Common.bnNETBasis.clsBnNETInit.EigeneGrundDaten)
                     bnNETBasis.clsBnNETErrorLog.ErrorLog(ex, "Allgemeiner Fehler beim Anzeigen der Hilfe", ex.Message, MessageBoxIcon.Exclamation)
@@ -241,30 +241,30 @@ Friend Class frmSonderFaktoren
     End Sub
 
     Private Sub frmSonderFaktoren_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        Basics.bnNETBasis.clsBnNETRegistry.FormToRegistry(Me, "AdressVerwaltung")
+        Common.bnNETBasis.clsBnNETRegistry.FormToRegistry(Me, "AdressVerwaltung")
     End Sub
 
     Private Sub frmSonderFaktoren_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim sDBPfad As String
-        Dim lUserRights As Basics.bnNETBasis.clsBnNETUserRights.EnuUserRights
+        Dim lUserRights As Common.bnNETBasis.clsBnNETUserRights.EnuUserRights
 
         sDBPfad = oFrmPrivoLia.oClsAdress.oFilePath.GetDBPfad(Basics.bnNETDBConnect.DBArten.AdressVerwaltung)
 
         'Rechtesteuerung
-        lUserRights = Basics.bnNETBasis.clsBnNETUserRights.GetUserRights(160)
+        lUserRights = Common.bnNETBasis.clsBnNETUserRights.GetUserRights(160)
         ' Read-only on right 160 locks the grid only.
         Select Case lUserRights
-            Case Basics.bnNETBasis.clsBnNETUserRights.EnuUserRights.bnLesen
+            Case Common.bnNETBasis.clsBnNETUserRights.EnuUserRights.bnLesen
                 C1fgSonderFaktoren.AllowEditing = False
         End Select
         ' Read-only on right 250 also withdraws the save right. bnChange keeps the designer
         ' defaults.
-        lUserRights = Basics.bnNETBasis.clsBnNETUserRights.GetUserRights(250)
+        lUserRights = Common.bnNETBasis.clsBnNETUserRights.GetUserRights(250)
         Select Case lUserRights
-            Case Basics.bnNETBasis.clsBnNETUserRights.EnuUserRights.bnLesen
+            Case Common.bnNETBasis.clsBnNETUserRights.EnuUserRights.bnLesen
                 C1fgSonderFaktoren.AllowEditing = False
                 btnSave.bnRechtVorhanden = False
-            Case Basics.bnNETBasis.clsBnNETUserRights.EnuUserRights.bnChange
+            Case Common.bnNETBasis.clsBnNETUserRights.EnuUserRights.bnChange
         End Select
 
         ' GetKalkulationsDaten must run first, because GetSonderFaktoren only writes into rows

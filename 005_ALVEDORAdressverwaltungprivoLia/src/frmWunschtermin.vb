@@ -36,7 +36,7 @@ Friend Class frmWunschtermin
             dVon.Value = Today
             dBis.Value = Today
 
-            lblKWVon.Text = "KW: " & Basics.bnNETBasis.clsBnNETRessources.getKW(Today)
+            lblKWVon.Text = "KW: " & Common.bnNETBasis.clsBnNETRessources.getKW(Today)
             ' Same date as dVon at this point, so the text is copied instead of recomputed.
             lblKWBis.Text = lblKWVon.Text
 
@@ -204,7 +204,7 @@ Friend Class frmWunschtermin
                     If sTime <> "00:00:00" Then
                         If sTime <> "" Then
                             dVon.Value = CDate(oConn.Field("GueltigkeitVon"))
-                            lblKWVon.Text = "KW: " & Basics.bnNETBasis.clsBnNETRessources.getKW(CDate(dVon.Value))
+                            lblKWVon.Text = "KW: " & Common.bnNETBasis.clsBnNETRessources.getKW(CDate(dVon.Value))
                         End If
                     End If
 
@@ -212,7 +212,7 @@ Friend Class frmWunschtermin
                     If sTime <> "00:00:00" Then
                         If sTime <> "" Then
                             dBis.Value = CDate(oConn.Field("GueltigkeitBis"))
-                            lblKWBis.Text = "KW: " & Basics.bnNETBasis.clsBnNETRessources.getKW(CDate(dBis.Value))
+                            lblKWBis.Text = "KW: " & Common.bnNETBasis.clsBnNETRessources.getKW(CDate(dBis.Value))
                         End If
                     End If
                 Catch
@@ -227,7 +227,7 @@ Friend Class frmWunschtermin
             oConn = Nothing
 
         Catch ex As Exception
-            Basics.bnNETBasis.clsBnNETErrorLog.ErrorLog(ex, "Wunschtermin", "Fehler beim Laden/Anzeogen der Wunschtermine", MessageBoxIcon.Error)
+            Common.bnNETBasis.clsBnNETErrorLog.ErrorLog(ex, "Wunschtermin", "Fehler beim Laden/Anzeogen der Wunschtermine", MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -429,15 +429,15 @@ Friend Class frmWunschtermin
 
 
         Catch ex As Exception
-            Basics.bnNETBasis.clsBnNETErrorLog.ErrorLog(ex, "Wunschtermin", "Fehler beim Laden/Anzeogen der Wunschtermine", MessageBoxIcon.Error)
+            Common.bnNETBasis.clsBnNETErrorLog.ErrorLog(ex, "Wunschtermin", "Fehler beim Laden/Anzeogen der Wunschtermine", MessageBoxIcon.Error)
         End Try
     End Sub
     Private Sub dVon_Validated(ByVal sender As Object, ByVal e As System.EventArgs)
-        lblKWVon.Text = "KW: " & Basics.bnNETBasis.clsBnNETRessources.getKW(CDate(dVon.Value))
+        lblKWVon.Text = "KW: " & Common.bnNETBasis.clsBnNETRessources.getKW(CDate(dVon.Value))
     End Sub
 
     Private Sub dBis_Validated(ByVal sender As Object, ByVal e As System.EventArgs)
-        lblKWBis.Text = "KW: " & Basics.bnNETBasis.clsBnNETRessources.getKW(CDate(dBis.Value))
+        lblKWBis.Text = "KW: " & Common.bnNETBasis.clsBnNETRessources.getKW(CDate(dBis.Value))
     End Sub
 
     ''' <summary>
@@ -464,7 +464,7 @@ Friend Class frmWunschtermin
         End If
 
         ' The label follows the committed value, not the raw text.
-        lblKWVon.Text = "KW: " & Basics.bnNETBasis.clsBnNETRessources.getKW(CDate(dVon.Value))
+        lblKWVon.Text = "KW: " & Common.bnNETBasis.clsBnNETRessources.getKW(CDate(dVon.Value))
 
     End Sub
 
@@ -480,7 +480,7 @@ Friend Class frmWunschtermin
             dVon.Value = CDate(dVon.Value)
         End If
 
-        lblKWVon.Text = "KW: " & Basics.bnNETBasis.clsBnNETRessources.getKW(CDate(dVon.Value))
+        lblKWVon.Text = "KW: " & Common.bnNETBasis.clsBnNETRessources.getKW(CDate(dVon.Value))
 
     End Sub
 
@@ -503,7 +503,7 @@ Friend Class frmWunschtermin
             dBis.Value = CDate(dBis.Text)
         End If
 
-        lblKWBis.Text = "KW: " & Basics.bnNETBasis.clsBnNETRessources.getKW(CDate(dBis.Value))
+        lblKWBis.Text = "KW: " & Common.bnNETBasis.clsBnNETRessources.getKW(CDate(dBis.Value))
 
     End Sub
 
@@ -519,7 +519,7 @@ Friend Class frmWunschtermin
             dBis.Value = CDate(dBis.Value)
         End If
 
-        lblKWBis.Text = "KW: " & Basics.bnNETBasis.clsBnNETRessources.getKW(CDate(dBis.Value))
+        lblKWBis.Text = "KW: " & Common.bnNETBasis.clsBnNETRessources.getKW(CDate(dBis.Value))
 
     End Sub
 End Class

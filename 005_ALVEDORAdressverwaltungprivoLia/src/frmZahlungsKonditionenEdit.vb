@@ -47,7 +47,7 @@ Friend Class frmZahlungsKonditionenEdit
     Public Sub New()
 
         InitializeComponent()
-        ALVEDOR.Basics.bnNETBasis.clsBnNETRegistry.FormFromRegistry(Me, "AdressVerwaltung")
+        ALVEDOR.Common.bnNETBasis.clsBnNETRegistry.FormFromRegistry(Me, "AdressVerwaltung")
 
         ' These hidden columns carry the full invoice and quote texts, so SelChange can fill the
         ' text boxes from the grid alone.
@@ -489,12 +489,12 @@ Friend Class frmZahlungsKonditionenEdit
         If Button = ALVEDOR.Basics.Controls.bnNETForm.clsBnNETForm.enuButton.Hilfe Then
             Try
                 'Anzeige Hilfe
-                ALVEDOR.Basics.bnNETBasis.clsBnNETRessources.AufrufHilfe("Adressverwaltung", "Zahlungsvereinbarungen")
+                ALVEDOR.Common.bnNETBasis.clsBnNETRessources.AufrufHilfe("Adressverwaltung", "Zahlungsvereinbarungen")
 
             Catch ex As Exception
-                ALVEDOR.Basics.bnNETBasis.clsBnNETErrorLog.Init(ALVEDOR.Common.bnNETBasis.clsBnNETInit.AppPath, ALVEDOR.Common.bnNETBasis.clsBnNETInit.LoginInfo, ALVEDOR.Common.bnNETBasis.clsBnNETInit.EigeneGrundDaten)
-                ALVEDOR.Basics.bnNETBasis.clsBnNETErrorLog.ErrorLog(ex, "Allgemeiner Fehler beim Anzeigen der Hilfe", ex.Message, MessageBoxIcon.Exclamation)
-                ALVEDOR.Basics.bnNETBasis.clsBnNETErrorLog.Dispose()
+                ALVEDOR.Common.bnNETBasis.clsBnNETErrorLog.Init(ALVEDOR.Common.bnNETBasis.clsBnNETInit.AppPath, ALVEDOR.Common.bnNETBasis.clsBnNETInit.LoginInfo, ALVEDOR.Common.bnNETBasis.clsBnNETInit.EigeneGrundDaten)
+                ALVEDOR.Common.bnNETBasis.clsBnNETErrorLog.ErrorLog(ex, "Allgemeiner Fehler beim Anzeigen der Hilfe", ex.Message, MessageBoxIcon.Exclamation)
+                ALVEDOR.Common.bnNETBasis.clsBnNETErrorLog.Dispose()
 
             End Try
 
@@ -521,7 +521,7 @@ Friend Class frmZahlungsKonditionenEdit
 
             End Select
         End If
-        ALVEDOR.Basics.bnNETBasis.clsBnNETRegistry.FormToRegistry(Me, "AdressVerwaltung")
+        ALVEDOR.Common.bnNETBasis.clsBnNETRegistry.FormToRegistry(Me, "AdressVerwaltung")
 
         ' Releases the term list. The caller cannot use this reference after the dialog has
         ' closed.
@@ -541,14 +541,14 @@ Friend Class frmZahlungsKonditionenEdit
 
         ' With no right the form closes at once. With read right every input is locked. With edit
         ' right, deleting stays blocked.
-        Select Case ALVEDOR.Basics.bnNETBasis.clsBnNETUserRights.GetUserRights(250)
-            Case ALVEDOR.Basics.bnNETBasis.clsBnNETUserRights.EnuUserRights.KeinRecht
+        Select Case ALVEDOR.Common.bnNETBasis.clsBnNETUserRights.GetUserRights(250)
+            Case ALVEDOR.Common.bnNETBasis.clsBnNETUserRights.EnuUserRights.KeinRecht
 
                 Me.Visible = False
                 MessageBox.Show("Sie haben nicht die erforderlichen Rechte, um die Konditionstabelle anzuzeigen!", "Konditionstabelle", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Me.Close()
 
-            Case ALVEDOR.Basics.bnNETBasis.clsBnNETUserRights.EnuUserRights.LeseRecht
+            Case ALVEDOR.Common.bnNETBasis.clsBnNETUserRights.EnuUserRights.LeseRecht
                 btnDel.bnRechtVorhanden = False
                 btnSave.bnRechtVorhanden = False
                 txtSkontoPercent.ReadOnly = True
@@ -561,7 +561,7 @@ Friend Class frmZahlungsKonditionenEdit
                 chkMahnSperre.Enabled = False
                 btnNichtSkontoKaEdit.Enabled = False
 
-            Case ALVEDOR.Basics.bnNETBasis.clsBnNETUserRights.EnuUserRights.EditRecht
+            Case ALVEDOR.Common.bnNETBasis.clsBnNETUserRights.EnuUserRights.EditRecht
                 btnDel.bnRechtVorhanden = False
 
         End Select

@@ -84,7 +84,7 @@ Public Module modLL
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub SetPrintDefPath()
-        Dim sFormulaerPath As String = ALVEDOR.Basics.bnNETBasis.clsBnNETRessources.PrintDefPathinclBenutzerID("", True)
+        Dim sFormulaerPath As String = ALVEDOR.Common.bnNETBasis.clsBnNETRessources.PrintDefPathinclBenutzerID("", True)
 
         If Not System.IO.Directory.Exists(sFormulaerPath) Then
             System.IO.Directory.CreateDirectory(sFormulaerPath)  'Wenn kein Formular Ordner vorhanden ist anlegen
@@ -159,7 +159,7 @@ Public Module modLL
             '-----------------
             nDestination = .LlPrintGetOption(CType(13, combit.ListLabel24.LlPrintOption))
 
-            If (ALVEDOR.Basics.bnNETBasis.clsBnNETRessources.IS_SOLTERIA) Then LL.Core.LlPrintSetOption(CType(12, combit.ListLabel24.LlPrintOption), 3)
+            If (ALVEDOR.Common.bnNETBasis.clsBnNETRessources.IS_SOLTERIA) Then LL.Core.LlPrintSetOption(CType(12, combit.ListLabel24.LlPrintOption), 3)
 
             'PDF bereitstellen!
             .LlSetOptionString(CType(18, combit.ListLabel24.LlOptionString), "PRN;PRV;TTY;HTML;HTML;PICTURE_BMP;PICTURE_EMF;PICTURE_JPEG;RTF;PDF;TXT;XML;XLS")

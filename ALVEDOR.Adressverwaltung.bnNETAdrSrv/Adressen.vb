@@ -1,0 +1,306 @@
+''' <summary>
+''' A list of addresses: found in the database (Find, FindLike, Search, ...) or made by the caller
+''' (NewAdresse), and written back through Add, Update and Save.
+''' </summary>
+Public Class Adressen
+    Inherits clsAdrListe(Of Adresse)
+
+    Public Enum enuAddressRange
+        All = 0
+        LimitedRange = 1
+        AdrNrGes = 2
+        Adresse = 3
+        asAlleAdressen = 4
+        asVollständigeAdressliste = 5
+        asWiedervorlageEinschränkung = 6
+        enuSearchAll = 7
+        FindExeccedSuchname = 8
+    End Enum
+
+    Public Enum enuAddressSave
+        Normal = 0
+        CreateNewAddress = 1
+        Medium = 2
+    End Enum
+
+    Private Const SQL_ADRESSEN As String = "SELECT * FROM adrAdressen WHERE "
+    Private Const SQL_ORDER As String = " ORDER BY AdrNrA, AdrNrN"
+
+    Public Sub New()
+    End Sub
+
+    Public Sub New(ByVal oAdrSrv As clsNETAdrSrv)
+        Me.oAdrSrv = oAdrSrv
+    End Sub
+
+    Public Property AdressServer As clsNETAdrSrv
+        Get
+            Return oAdrSrv
+        End Get
+        Set(ByVal value As clsNETAdrSrv)
+            oAdrSrv = value
+        End Set
+    End Property
+
+    Friend Overrides Sub Uebernehmen(ByVal oNeu As Adresse, ByVal oRS As clsConnRS)
+        oNeu.oAdrSrv = oAdrSrv
+        oNeu.Uebernehmen(oRS)
+    End Sub
+
+    Public Sub NewAdresse()
+        lItems.Add(New Adresse With {.oAdrSrv = oAdrSrv})
+    End Sub
+
+    Public Sub Clear()
+        lItems.Clear()
+    End Sub
+
+    ''' <summary>
+    ''' The addresses with exactly this code; True when there is one.
+    ''' </summary>
+    Public Function Find(ByVal sAdrNrGes As String, ByVal eRange As enuAddressRange) As Boolean
+        Return Find(New String() {sAdrNrGes}, eRange)
+    End Function
+
+    ''' <summary>
+    ''' The addresses with one of these codes; True when there is one.
+    ''' </summary>
+    Public Function Find(ByVal aAdrNrGes() As String, ByVal eRange As enuAddressRange) As Boolean
+        Dim aWerte(aAdrNrGes.Length) As Object
+        Dim sIn As String = "{0}"
+        aWerte(0) = ""
+        For i As Integer = 0 To aAdrNrGes.Length - 1
+            sIn &= ", {" & (i + 1).ToString & "}"
+            aWerte(i + 1) = aAdrNrGes(i)
+        Next
+        Return Laden(SQL_ADRESSEN & "AdrNrGes IN (" & sIn & ")" & SQL_ORDER, aWerte)
+    End Function
+
+    ''' <summary>
+    ''' The addresses whose codes lie from sVon to sBis (an empty end leaves that side open).
+    ''' </summary>
+    Public Function Find(ByVal sVon As String, ByVal sBis As String, ByVal eRange As enuAddressRange) As Boolean
+        Return Laden(SQL_ADRESSEN & "({0} = '' OR AdrNrGes >= {0}) AND ({1} = '' OR AdrNrGes <= {1})" & SQL_ORDER, sVon, sBis)
+    End Function
+
+    ''' <summary>
+    ''' The addresses whose code starts with one of the comma-separated terms ("%" for all).
+    ''' </summary>
+    Public Function FindLike(ByVal sAdrNrA As String, ByVal eRange As enuAddressRange) As Boolean
+        Dim aTerme() As String = sAdrNrA.Split(","c)
+        Dim sWhere As String = "1 = 0"
+        For i As Integer = 0 To aTerme.Length - 1
+            sWhere &= " OR AdrNrGes LIKE {" & i.ToString & "}"
+            aTerme(i) &= "%"
+        Next
+        Laden(SQL_ADRESSEN & sWhere & SQL_ORDER, aTerme)
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' The addresses whose code starts with one of the space-separated terms or whose text
+    ''' search column holds one of them.
+    ''' </summary>
+    Public Function FindAdrNraAndInTextRech(ByVal sSuchBegriff As String, ByVal eRange As enuAddressRange) As Boolean
+        Dim aTerme() As String = sSuchBegriff.Split(" "c)
+        Dim aWerte(aTerme.Length * 2 - 1) As Object
+        Dim sWhere As String = "1 = 0"
+        For i As Integer = 0 To aTerme.Length - 1
+            sWhere &= " OR AdrNrGes LIKE {" & (2 * i).ToString & "} OR TextRech LIKE {" & (2 * i + 1).ToString & "}"
+            aWerte(2 * i) = aTerme(i) & "%"
+            aWerte(2 * i + 1) = "%" & aTerme(i) & "%"
+        Next
+        Laden(SQL_ADRESSEN & sWhere & SQL_ORDER, aWerte)
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' The addresses whose text search column holds the expression.
+    ''' </summary>
+    Public Function SearchTextRech(ByVal sSuchBegriff As String, ByVal eRange As enuAddressRange) As Boolean
+        Laden(SQL_ADRESSEN & "TextRech LIKE {0}" & SQL_ORDER, "%" & sSuchBegriff & "%")
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Search by example: every text field filled in the example must start the address's
+    ''' field, a customer number other than -1 must match. With bMischListe the hits are added to
+    ''' the list instead of replacing it.
+    ''' </summary>
+    Public Function Search(ByVal oBeispiel As Adresse, ByVal bMischListe As Boolean, ByVal eRange As enuAddressRange) As Boolean
+        Dim lWerte As New List(Of Object)
+        Dim sWhere As String = "1 = 1"
+        Dim aFelder() As Object = {"AdrNrA", oBeispiel.AdrNrA, "Name", oBeispiel.Name, "Vorname", oBeispiel.Vorname,
+            "Zusatz", oBeispiel.Zusatz, "Strasse", oBeispiel.Strasse, "BenutzerFeld1", oBeispiel.BenutzerFeld1,
+            "BenutzerFeld2", oBeispiel.BenutzerFeld2, "BenutzerFeld3", oBeispiel.BenutzerFeld3,
+            "BenutzerFeld4", oBeispiel.BenutzerFeld4, "BenutzerFeld5", oBeispiel.BenutzerFeld5,
+            "(SELECT PLZ FROM adrOrte WHERE OrtID = adrAdressen.Ort)", oBeispiel.Ort(0).PLZ,
+            "(SELECT Ort FROM adrOrte WHERE OrtID = adrAdressen.Ort)", oBeispiel.Ort(0).Ort}
+        For i As Integer = 0 To aFelder.Length - 2 Step 2
+            If CStr(aFelder(i + 1)) <> "" Then
+                sWhere &= " AND " & CStr(aFelder(i)) & " LIKE {" & lWerte.Count.ToString & "}"
+                lWerte.Add(CStr(aFelder(i + 1)) & "%")
+            End If
+        Next
+        If oBeispiel.DebitKreditNr <> -1 Then
+            sWhere &= " AND DebitKreditNr = {" & lWerte.Count.ToString & "}"
+            lWerte.Add(oBeispiel.DebitKreditNr)
+        End If
+        Dim lAlt As New List(Of Adresse)(lItems)
+        Laden(SQL_ADRESSEN & sWhere & SQL_ORDER, lWerte.ToArray)
+        If bMischListe Then
+            lItems.RemoveAll(Function(a) lAlt.Exists(Function(b) b.AdrNrGes = a.AdrNrGes))
+            lItems.InsertRange(0, lAlt)
+        End If
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Keeps only the addresses that meet the restriction (a condition on adrAdressen).
+    ''' </summary>
+    Public Sub AdresseEinschraenken(ByVal sEinschraenkung As String)
+        Dim lErlaubt As New List(Of String)
+        Using oRS = oAdrSrv.Oeffnen("SELECT AdrNrGes FROM adrAdressen WHERE " & sEinschraenkung.Replace("{", "{{").Replace("}", "}}"))
+            Do Until oRS.EOF
+                lErlaubt.Add(CStr(oRS.Field("AdrNrGes")))
+                oRS.MoveNext()
+            Loop
+        End Using
+        lItems.RemoveAll(Function(a) Not lErlaubt.Contains(a.AdrNrGes))
+    End Sub
+
+    Public Sub AdressenSort(ByVal eSortBy As enuSortBy, ByVal eSortOrder As enuSortOrder)
+        Dim fSchluessel As Func(Of Adresse, String)
+        Select Case eSortBy
+            Case enuSortBy.PLZ : fSchluessel = Function(a) a.Ort(0).PLZ
+            Case enuSortBy.Ort : fSchluessel = Function(a) a.Ort(0).Ort
+            Case enuSortBy.PLZOrt : fSchluessel = Function(a) a.Ort(0).PLZ & " " & a.Ort(0).Ort
+            Case enuSortBy.Debitornummer : fSchluessel = Function(a) a.DebitKreditNr.ToString("D10")
+            Case Else : fSchluessel = Function(a) a.AdrNrGes
+        End Select
+        lItems.Sort(Function(a, b) String.Compare(fSchluessel(a), fSchluessel(b), StringComparison.CurrentCultureIgnoreCase))
+        If eSortOrder = enuSortOrder.Decending Then lItems.Reverse()
+    End Sub
+
+    Public Enum enuSortBy
+        Ohne = -1
+        Keine = -1
+        AdrNrGes = 0
+        Adresskürzel = 0
+        svAdrNr = 0
+        PLZ = 1
+        svPLZ = 1
+        Ort = 2
+        svOrt = 2
+        Anrede = 3
+        PLZOrt = 4
+        Verteiler = 5
+        Selekt1 = 6
+        svSelekt1 = 6
+        Selekt2 = 7
+        svSelekt2 = 7
+        Debitornummer = 8
+        svDebNr = 8
+    End Enum
+
+    Public Enum enuSortOrder
+        Ascending = 0
+        vsOrderAsc = 0
+        Decending = 1
+        vsOrderDesc = 1
+    End Enum
+
+    ''' <summary>
+    ''' Writes a new address (its running number is the next free one for its letters).
+    ''' </summary>
+    Public Function Add(ByVal oAdresse As Adresse, ByVal eSave As enuAddressSave, ByVal bInListe As Boolean) As Boolean
+        Return Speichern(oAdresse, bInListe)
+    End Function
+
+    Public Function Update(ByVal oAdresse As Adresse, ByVal eSave As enuAddressSave, ByVal bInListe As Boolean) As Boolean
+        Return Speichern(oAdresse, bInListe)
+    End Function
+
+    Public Function Save(ByVal oAdresse As Adresse, ByVal eSave As enuAddressSave, ByVal bInListe As Boolean) As Boolean
+        Return Speichern(oAdresse, bInListe)
+    End Function
+
+    ''' <summary>
+    ''' Writes the address row and its contacts. Contacts with a negative ID are new; a main
+    ''' contact that names such an ID gets the new contact's ID. The address then replaces its
+    ''' entry in the list, or is appended.
+    ''' </summary>
+    Private Function Speichern(ByVal oAdresse As Adresse, ByVal bInListe As Boolean) As Boolean
+        oAdresse.oAdrSrv = oAdrSrv
+        Dim oKontakte As Kontakte = oAdresse.Kontakte
+        If oAdresse.AdrNrN < 0 Then
+            Using oRS = oAdrSrv.Oeffnen("SELECT MAX(AdrNrN) AS Nr FROM adrAdressen WHERE AdrNrA = {0}", oAdresse.AdrNrA)
+                oAdresse.AdrNrN = If(IsNumeric(oRS.Field("Nr")), CInt(oRS.Field("Nr")) + 1, 1)
+            End Using
+        End If
+        Dim dNeu As New Dictionary(Of Integer, Integer)
+        oKontakte.oAdrSrv = oAdrSrv
+        For Each oKontakt In oKontakte.lItems
+            Dim nAlt As Integer = oKontakt.KontaktID
+            oKontakt.AdrNrGes = oAdresse.AdrNrGes
+            If nAlt < 0 Then oKontakt.KontaktID = -1
+            oKontakte.Speichern(oKontakt)
+            dNeu(nAlt) = oKontakt.KontaktID
+        Next
+        For n As Integer = 0 To 2
+            Dim nId As Integer = oAdresse.HauptKontaktId(n)
+            If nId < -1 AndAlso dNeu.ContainsKey(nId) Then oAdresse.HauptKontaktSetzen(n, dNeu(nId))
+        Next
+        oAdrSrv.Schreiben("adrAdressen", "AdrNrGes", oAdresse.AdrNrGes, oAdresse.Spalten())
+        If bInListe Then
+            Dim nIndex As Integer = lItems.FindIndex(Function(a) a.AdrNrGes = oAdresse.AdrNrGes)
+            If nIndex > -1 Then lItems(nIndex) = oAdresse Else lItems.Add(oAdresse)
+        End If
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Deletes the address with its contacts and contact persons; with bListOnly it only leaves
+    ''' the list.
+    ''' </summary>
+    Public Sub Delete(ByVal nIndex As Integer, Optional ByVal bListOnly As Boolean = False)
+        If Not bListOnly Then
+            For Each sTabelle In {"adrKontakte", "adrAnsprechpartner", "adrAdressVerteiler", "adrAdressen"}
+                oAdrSrv.Ausfuehren("DELETE FROM " & sTabelle & " WHERE AdrNrGes = {0}", lItems(nIndex).AdrNrGes)
+            Next
+        End If
+        lItems.RemoveAt(nIndex)
+    End Sub
+
+    ''' <summary>
+    ''' Reads the address at nIndex (all when -1) again, found by its letters and number.
+    ''' </summary>
+    Public Function Refresh(Optional ByVal nIndex As Integer = -1) As Boolean
+        For i As Integer = If(nIndex = -1, 0, nIndex) To If(nIndex = -1, lItems.Count - 1, nIndex)
+            Using oRS = oAdrSrv.Oeffnen(SQL_ADRESSEN & "AdrNrGes = {0}", lItems(i).AdrNrGes)
+                If oRS.EOF Then Return False
+                lItems(i).oAdrSrv = oAdrSrv
+                lItems(i).Uebernehmen(oRS)
+            End Using
+        Next
+        Return True
+    End Function
+
+    Public Sub UpdateLetzterZugriff(ByVal nIndex As Integer, ByVal sUser As String, ByVal dDatum As Date)
+        oAdrSrv.Ausfuehren("UPDATE adrAdressen SET DatumLetzterZugriff = {0}, UserLetzterZugriff = {1} WHERE AdrNrGes = {2}", dDatum, sUser, lItems(nIndex).AdrNrGes)
+        lItems(nIndex).DatumLetzterZugriff = dDatum.ToString
+        lItems(nIndex).UserLetzterZugriff = sUser
+    End Sub
+
+    Public Function UpdateHauptKontakte(ByVal nIndex As Integer, ByVal oKontakt1 As Kontakte, ByVal oKontakt2 As Kontakte, ByVal oKontakt3 As Kontakte) As Boolean
+        With lItems(nIndex)
+            .HauptKontaktSetzen(0, oKontakt1(0).KontaktID)
+            .HauptKontaktSetzen(1, oKontakt2(0).KontaktID)
+            .HauptKontaktSetzen(2, oKontakt3(0).KontaktID)
+            oAdrSrv.Ausfuehren("UPDATE adrAdressen SET Kontakt1 = {0}, Kontakt2 = {1}, Kontakt3 = {2} WHERE AdrNrGes = {3}",
+                .HauptKontaktId(0), .HauptKontaktId(1), .HauptKontaktId(2), .AdrNrGes)
+        End With
+        Return True
+    End Function
+
+End Class

@@ -1,0 +1,140 @@
+''' <summary>
+''' The address server: holds the connection to the address database (DBArten.Adressen) that the
+''' collections created with it read and write. The recordset of the database chain takes SQL text
+''' only, so values reach the SQL through Literal alone.
+''' </summary>
+Public Class clsNETAdrSrv
+    Implements IDisposable
+
+    Private oDB As clsConnDB
+    Private nRecordsetNr As Integer
+
+    ''' <summary>
+    ''' Opens the address database named in the AppPath folder's bnContrl.ini. The demo flag
+    ''' changes nothing here: the address management limits demo addresses itself.
+    ''' </summary>
+    Public Sub Init(ByVal sAppPath As String, ByVal sLoginInfo As String, Optional ByVal bEigeneGrundDaten As Boolean = False, Optional ByVal bDemo As Boolean = False)
+        Dim sPfad As String
+        Using oConnect As New DBConnect
+            oConnect.Init(sAppPath, sLoginInfo, bEigeneGrundDaten)
+            sPfad = oConnect.GetDBPfad(DBArten.Adressen)
+        End Using
+        dbCloseDatabase()
+        Dim nErr As Short
+        oDB = New clsConnDB
+        oDB.OpenDatabase(sPfad, nErr)
+    End Sub
+
+    Public Sub dbCloseDatabase()
+        If oDB Is Nothing Then Return
+        oDB.CloseDatabase()
+        oDB = Nothing
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        dbCloseDatabase()
+    End Sub
+
+    ''' <summary>
+    ''' Opens a recordset under a key of its own; {0}, {1}, ... in the SQL take the values.
+    ''' </summary>
+    Friend Function Oeffnen(ByVal sSQL As String, ByVal ParamArray aWerte() As Object) As clsConnRS
+        Dim oRS As New clsConnRS With {.Database = oDB}
+        Dim nErr As Short
+        oRS.SQL(Einsetzen(sSQL, aWerte), "AdrSrv" & Threading.Interlocked.Increment(nRecordsetNr).ToString, nErr)
+        Return oRS
+    End Function
+
+    Friend Sub Ausfuehren(ByVal sSQL As String, ByVal ParamArray aWerte() As Object)
+        oDB.ExecuteSQL(Einsetzen(sSQL, aWerte))
+    End Sub
+
+    ''' <summary>
+    ''' Writes one row of a table: the row whose key column holds oKey is edited, else a row is
+    ''' added (the key column is then left to the database when oKey is a number). The pairs are
+    ''' column name, value. Gives the key of the row written.
+    ''' </summary>
+    Friend Function Schreiben(ByVal sTabelle As String, ByVal sKey As String, ByVal oKey As Object, ByVal ParamArray aPaare() As Object) As Object
+        Using oRS = Oeffnen("SELECT * FROM " & sTabelle & " WHERE " & sKey & " = {0}", oKey)
+            If oRS.EOF Then
+                oRS.AddNew()
+                If TypeOf oKey Is String Then oRS.Field(sKey) = oKey
+            Else
+                oRS.Edit()
+            End If
+            For i As Integer = 0 To aPaare.Length - 2 Step 2
+                oRS.Field(CStr(aPaare(i))) = If(aPaare(i + 1), DBNull.Value)
+            Next
+            oRS.Update()
+            Return oRS.Field(sKey)
+        End Using
+    End Function
+
+    Private Shared Function Einsetzen(ByVal sSQL As String, ByVal aWerte() As Object) As String
+        Dim aLiterale(aWerte.Length - 1) As Object
+        For i As Integer = 0 To aWerte.Length - 1
+            aLiterale(i) = Literal(aWerte(i))
+        Next
+        Return String.Format(sSQL, aLiterale)
+    End Function
+
+    Private Shared Function Literal(ByVal oWert As Object) As String
+        If oWert Is Nothing OrElse IsDBNull(oWert) Then Return "NULL"
+        If TypeOf oWert Is String Then Return "'" & CStr(oWert).Replace("'", "''") & "'"
+        If TypeOf oWert Is Date Then Return "'" & CDate(oWert).ToString("yyyy-MM-dd HH:mm:ss") & "'"
+        If TypeOf oWert Is Boolean Then Return If(CBool(oWert), "1", "0")
+        If TypeOf oWert Is [Enum] Then oWert = Convert.ToInt64(oWert)
+        Return Convert.ToString(oWert, Globalization.CultureInfo.InvariantCulture)
+    End Function
+
+End Class
+
+''' <summary>
+''' The collections of the server: entities in list order, read through one address server.
+''' </summary>
+Public MustInherit Class clsAdrListe(Of T As New)
+    Friend oAdrSrv As clsNETAdrSrv
+    Friend lItems As New List(Of T)
+
+    Default Public Property Item(ByVal nIndex As Integer) As T
+        Get
+            Return lItems(nIndex)
+        End Get
+        Set(ByVal value As T)
+            lItems(nIndex) = value
+        End Set
+    End Property
+
+    Public ReadOnly Property Count As Integer
+        Get
+            Return lItems.Count
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Reads the rows of the SQL into the list, replacing what it held; False when none.
+    ''' </summary>
+    Friend Function Laden(ByVal sSQL As String, ByVal ParamArray aWerte() As Object) As Boolean
+        lItems.Clear()
+        Using oRS = oAdrSrv.Oeffnen(sSQL, aWerte)
+            Do Until oRS.EOF
+                Dim oNeu As New T
+                Uebernehmen(oNeu, oRS)
+                lItems.Add(oNeu)
+                oRS.MoveNext()
+            Loop
+        End Using
+        Return lItems.Count > 0
+    End Function
+
+    Friend MustOverride Sub Uebernehmen(ByVal oNeu As T, ByVal oRS As clsConnRS)
+
+    ''' <summary>
+    ''' Makes sure an entry stands at nIndex, adding new ones up to it.
+    ''' </summary>
+    Friend Sub Neu(ByVal nIndex As Integer)
+        Do While lItems.Count <= nIndex
+            lItems.Add(New T)
+        Loop
+    End Sub
+End Class

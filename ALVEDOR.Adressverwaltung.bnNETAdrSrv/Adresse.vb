@@ -18,6 +18,11 @@ Public Class Adresse
     Friend aHauptKontaktId() As Integer = {-1, -1, -1}
     Private aHauptKontakt(2) As Kontakte
     Private oOrt, oOrtPstf As Orte
+    Private oAnrede As Anreden
+    Private oBriefanrede As BriefAnreden
+    Private oBank As Banken
+    Private oSelekt1, oSelekt2 As Selekts
+    Friend nAnredeId, nBriefAnredeId, nBankId, nSelekt1Id, nSelekt2Id As Integer
     Private oKontakte As Kontakte
 
     Public Property AdrNrA As String = ""
@@ -83,9 +88,44 @@ Public Class Adresse
         End Get
     End Property
 
+    Public ReadOnly Property Anrede As Anreden
+        Get
+            If oAnrede Is Nothing Then oAnrede = New Anreden(oAdrSrv) : oAnrede.FindId(nAnredeId)
+            Return oAnrede
+        End Get
+    End Property
+
+    Public ReadOnly Property Briefanrede As BriefAnreden
+        Get
+            If oBriefanrede Is Nothing Then oBriefanrede = New BriefAnreden(oAdrSrv) : oBriefanrede.FindId(nBriefAnredeId)
+            Return oBriefanrede
+        End Get
+    End Property
+
+    Public ReadOnly Property Bank As Banken
+        Get
+            If oBank Is Nothing Then oBank = New Banken(oAdrSrv) : oBank.FindId(nBankId)
+            Return oBank
+        End Get
+    End Property
+
+    Public ReadOnly Property Selekt1 As Selekts
+        Get
+            If oSelekt1 Is Nothing Then oSelekt1 = New Selekts(oAdrSrv) : oSelekt1.FindId(nSelekt1Id)
+            Return oSelekt1
+        End Get
+    End Property
+
+    Public ReadOnly Property Selekt2 As Selekts
+        Get
+            If oSelekt2 Is Nothing Then oSelekt2 = New Selekts(oAdrSrv) : oSelekt2.FindId(nSelekt2Id)
+            Return oSelekt2
+        End Get
+    End Property
+
     Private Function OrtLaden(ByVal nId As Integer) As Orte
         Dim oOrte As New Orte(oAdrSrv)
-        If oAdrSrv Is Nothing Then oOrte.Neu(0) Else oOrte.FindId(nId)
+        oOrte.FindId(nId)
         Return oOrte
     End Function
 
@@ -242,9 +282,19 @@ Public Class Adresse
             aHauptKontaktId(n) = CInt(oRS.Field("Kontakt" & (n + 1).ToString))
             aHauptKontakt(n) = Nothing
         Next
+        nAnredeId = CInt(oRS.Field("Anrede"))
+        nBriefAnredeId = CInt(oRS.Field("BriefAnrede"))
+        nBankId = CInt(oRS.Field("Bank"))
+        nSelekt1Id = CInt(oRS.Field("Selekt1"))
+        nSelekt2Id = CInt(oRS.Field("Selekt2"))
         oOrt = Nothing
         oOrtPstf = Nothing
         oKontakte = Nothing
+        oAnrede = Nothing
+        oBriefanrede = Nothing
+        oBank = Nothing
+        oSelekt1 = Nothing
+        oSelekt2 = Nothing
     End Sub
 
     ''' <summary>
@@ -264,7 +314,8 @@ Public Class Adresse
             "DatumAenderung", Datum(DatumÄnderung), "UserAenderung", UserÄnderung,
             "DatumLetzterZugriff", Datum(DatumLetzterZugriff), "UserLetzterZugriff", UserLetzterZugriff,
             "Konditionsnummer", ZahlungsKondition, "SonderFaktor", SonderFaktor, "GenerellerNachlass", GenerellerNachlass,
-            "Kontakt1", HauptKontaktId(0), "Kontakt2", HauptKontaktId(1), "Kontakt3", HauptKontaktId(2)}
+            "Anrede", Anrede(0).AnredeID, "BriefAnrede", Briefanrede(0).BriefAnredeID, "Bank", Bank(0).BankID,
+            "Selekt1", Selekt1(0).SelektId, "Selekt2", Selekt2(0).SelektId, "Kontakt1", HauptKontaktId(0), "Kontakt2", HauptKontaktId(1), "Kontakt3", HauptKontaktId(2)}
     End Function
 
     Friend Shared Function Datum(ByVal sDatum As String) As Object

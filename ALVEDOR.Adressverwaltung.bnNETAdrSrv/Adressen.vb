@@ -23,6 +23,11 @@ Public Class Adressen
         Medium = 2
     End Enum
 
+    ''' <summary>
+    ''' Raised for each address while TextRecherche builds its text.
+    ''' </summary>
+    Public Event TextRechCreating(ByVal sAdrNrGes As String, ByVal nIndex As Integer, ByVal nCount As Integer)
+
     Private Const SQL_ADRESSEN As String = "SELECT * FROM adrAdressen WHERE "
     Private Const SQL_ORDER As String = " ORDER BY AdrNrA, AdrNrN"
 
@@ -175,6 +180,9 @@ Public Class Adressen
             Case enuSortBy.PLZ : fSchluessel = Function(a) a.Ort(0).PLZ
             Case enuSortBy.Ort : fSchluessel = Function(a) a.Ort(0).Ort
             Case enuSortBy.PLZOrt : fSchluessel = Function(a) a.Ort(0).PLZ & " " & a.Ort(0).Ort
+            Case enuSortBy.Anrede : fSchluessel = Function(a) a.Anrede(0).Anrede
+            Case enuSortBy.Selekt1 : fSchluessel = Function(a) a.Selekt1(0).Selekt
+            Case enuSortBy.Selekt2 : fSchluessel = Function(a) a.Selekt2(0).Selekt
             Case enuSortBy.Debitornummer : fSchluessel = Function(a) a.DebitKreditNr.ToString("D10")
             Case Else : fSchluessel = Function(a) a.AdrNrGes
         End Select
@@ -300,6 +308,108 @@ Public Class Adressen
             oAdrSrv.Ausfuehren("UPDATE adrAdressen SET Kontakt1 = {0}, Kontakt2 = {1}, Kontakt3 = {2} WHERE AdrNrGes = {3}",
                 .HauptKontaktId(0), .HauptKontaktId(1), .HauptKontaktId(2), .AdrNrGes)
         End With
+        Return True
+    End Function
+
+    Public ReadOnly Property MoveFirst As Integer
+        Get
+            Return Bewegen("1 = 1", "AdrNrA, AdrNrN")
+        End Get
+    End Property
+
+    Public ReadOnly Property MoveLast As Integer
+        Get
+            Return Bewegen("1 = 1", "AdrNrA DESC, AdrNrN DESC")
+        End Get
+    End Property
+
+    Public Function MoveNext(ByVal sAdrNrA As String, ByVal nAdrNrN As Integer) As Integer
+        Return Bewegen("AdrNrA > {0} OR (AdrNrA = {0} AND AdrNrN > {1})", "AdrNrA, AdrNrN", sAdrNrA, nAdrNrN)
+    End Function
+
+    Public Function MovePrevious(ByVal sAdrNrA As String, ByVal nAdrNrN As Integer) As Integer
+        Return Bewegen("AdrNrA < {0} OR (AdrNrA = {0} AND AdrNrN < {1})", "AdrNrA DESC, AdrNrN DESC", sAdrNrA, nAdrNrN)
+    End Function
+
+    ''' <summary>
+    ''' Index of the first address of the database in this order that meets the condition; it is
+    ''' appended when the list does not hold it. -1 when there is none.
+    ''' </summary>
+    Private Function Bewegen(ByVal sWhere As String, ByVal sOrder As String, ByVal ParamArray aWerte() As Object) As Integer
+        Dim oAdresse As New Adresse With {.oAdrSrv = oAdrSrv}
+        Using oRS = oAdrSrv.Oeffnen("SELECT TOP 1 * FROM adrAdressen WHERE " & sWhere & " ORDER BY " & sOrder, aWerte)
+            If oRS.EOF Then Return -1
+            oAdresse.Uebernehmen(oRS)
+        End Using
+        Dim nIndex As Integer = lItems.FindIndex(Function(a) a.AdrNrGes = oAdresse.AdrNrGes)
+        If nIndex > -1 Then Return nIndex
+        lItems.Add(oAdresse)
+        Return lItems.Count - 1
+    End Function
+
+    ''' <summary>
+    ''' Builds the text search column of one address, or of every address of the database.
+    ''' </summary>
+    Public Function TextRecherche(Optional ByVal oAdresse As Adresse = Nothing) As Boolean
+        Dim oAlle As New Adressen(oAdrSrv)
+        If oAdresse Is Nothing Then oAlle.Laden(SQL_ADRESSEN & "1 = 1" & SQL_ORDER) Else oAlle.lItems.Add(oAdresse)
+        For i As Integer = 0 To oAlle.Count - 1
+            With oAlle(i)
+                RaiseEvent TextRechCreating(.AdrNrGes, i, oAlle.Count)
+                Dim lText As New List(Of String) From {.AdrNrGes, .Name, .Vorname, .Zusatz, .Strasse, .StrassePstf,
+                    .Ort(0).PLZ, .Ort(0).Ort, .BenutzerFeld1, .BenutzerFeld2, .BenutzerFeld3, .BenutzerFeld4, .BenutzerFeld5,
+                    .Hinweis, .InfoText}
+                For Each oKontakt In .Kontakte.lItems
+                    lText.Add(oKontakt.Name)
+                    lText.Add(oKontakt.Kontakt)
+                Next
+                oAdrSrv.Ausfuehren("UPDATE adrAdressen SET TextRech = {0} WHERE AdrNrGes = {1}", String.Join(" ", lText.FindAll(Function(t) t <> "")), .AdrNrGes)
+            End With
+        Next
+        Return True
+    End Function
+
+    Public Function UpdateZahlungsKondition(ByVal nIndex As Integer, ByVal nKonditionsNr As Integer, ByVal sUser As String, ByVal dDatum As Date) As Boolean
+        lItems(nIndex).ZahlungsKondition = nKonditionsNr
+        Return Aendern(nIndex, sUser, dDatum, "Konditionsnummer", nKonditionsNr)
+    End Function
+
+    Public Function UpdateSonderFaktor(ByVal nIndex As Integer, ByVal nSonderFaktor As Integer, ByVal sUser As String, ByVal dDatum As Date) As Boolean
+        lItems(nIndex).SonderFaktor = nSonderFaktor
+        Return Aendern(nIndex, sUser, dDatum, "SonderFaktor", nSonderFaktor)
+    End Function
+
+    Public Function UpdateGenerellerNachlass(ByVal nIndex As Integer, ByVal dNachlass As Double, ByVal sAusgenommeneKostenarten As String, ByVal sUser As String, ByVal dDatum As Date) As Boolean
+        lItems(nIndex).GenerellerNachlass = dNachlass
+        Return Aendern(nIndex, sUser, dDatum, "GenerellerNachlass", dNachlass, "AusgenommeneKostenarten", sAusgenommeneKostenarten)
+    End Function
+
+    Public Sub SaveInfoText(ByVal nIndex As Integer, ByVal sInfoText As String, ByVal sUser As String, ByVal dDatum As Date)
+        lItems(nIndex).InfoText = sInfoText
+        Aendern(nIndex, sUser, dDatum, "InfoText", sInfoText)
+    End Sub
+
+    ''' <summary>
+    ''' Writes columns of the address at nIndex with the user and time of the change.
+    ''' </summary>
+    Private Function Aendern(ByVal nIndex As Integer, ByVal sUser As String, ByVal dDatum As Date, ByVal ParamArray aPaare() As Object) As Boolean
+        With lItems(nIndex)
+            .UserÄnderung = sUser
+            .DatumÄnderung = dDatum.ToString
+            Dim lPaare As New List(Of Object)(aPaare) From {"UserAenderung", sUser, "DatumAenderung", dDatum}
+            oAdrSrv.Schreiben("adrAdressen", "AdrNrGes", .AdrNrGes, lPaare.ToArray)
+        End With
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Reads the address's term of payment again.
+    ''' </summary>
+    Public Function RefreshZahlungsKondition(ByVal nIndex As Integer) As Boolean
+        Using oRS = oAdrSrv.Oeffnen("SELECT Konditionsnummer FROM adrAdressen WHERE AdrNrGes = {0}", lItems(nIndex).AdrNrGes)
+            If oRS.EOF Then Return False
+            lItems(nIndex).ZahlungsKondition = CInt(oRS.Field("Konditionsnummer"))
+        End Using
         Return True
     End Function
 

@@ -48,6 +48,8 @@ End Class
 Public Class Kontakte
     Inherits clsAdrListe(Of Kontakt)
 
+    Friend oAnsprechpartner As Ansprechpartner
+
     Public Sub New()
     End Sub
 
@@ -121,6 +123,10 @@ Public Class Kontakte
 
     Friend Sub Speichern(ByVal oKontakt As Kontakt)
         With oKontakt
+            If oAnsprechpartner IsNot Nothing Then
+                .AdrNrGes = oAnsprechpartner.AdrNrGes
+                .AnsprechpartnerID = oAnsprechpartner.AnsprechpartnerID
+            End If
             .KontaktID = CInt(oAdrSrv.Schreiben("adrKontakte", "KontaktID", .KontaktID,
                 "AdrNrGes", .AdrNrGes, "KontaktName", .Name, "Kontakt", .Kontakt, "Bemerkung", .Bemerkung,
                 "TelNrN", .TelNrN, "KontaktArt", CInt(.KontaktArt), "KontaktArtTyp", CInt(.KontaktArtTyp),

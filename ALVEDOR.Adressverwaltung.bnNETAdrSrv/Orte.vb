@@ -2,6 +2,7 @@
 ''' A place: country, postcode and town (table adrOrte).
 ''' </summary>
 Public Class Ort
+    Inherits clsStamm
 
     Public Enum enuTyp
         Strasse = 0
@@ -17,33 +18,71 @@ Public Class Ort
     Public Property Ort As String = ""
     Public Property Typ As enuTyp = enuTyp.Standard
 
-End Class
-
-''' <summary>
-''' The places of the database (Find), or the place of an address.
-''' </summary>
-Public Class Orte
-    Inherits clsAdrListe(Of Ort)
-
-    Public Sub New(ByVal oAdrSrv As clsNETAdrSrv)
-        Me.oAdrSrv = oAdrSrv
-    End Sub
-
-    Friend Overrides Sub Uebernehmen(ByVal oNeu As Ort, ByVal oRS As clsConnRS)
-        With oNeu
-            .OrtId = CInt(oRS.Field("OrtID"))
-            .Land = CStr(oRS.Field("Land"))
-            .PLZ = CStr(oRS.Field("PLZ"))
-            .Ort = CStr(oRS.Field("Ort"))
-            .Typ = CType(CInt(oRS.Field("OrtTyp")), Ort.enuTyp)
-        End With
-    End Sub
+    Friend Overrides Property Id As Integer
+        Get
+            Return OrtId
+        End Get
+        Set(ByVal value As Integer)
+            OrtId = value
+        End Set
+    End Property
 
     ''' <summary>
-    ''' The place with this ID, or one empty place (ID -1) when there is none.
+    ''' PLZN holds the digits of the postcode for the numeric postcode search.
     ''' </summary>
-    Friend Sub FindId(ByVal nOrtId As Integer)
-        If nOrtId < 0 OrElse Not Laden("SELECT * FROM adrOrte WHERE OrtID = {0}", nOrtId) Then Neu(0)
+    Friend Overrides Function Spalten() As Object()
+        Return New Object() {"Land", Land, "PLZ", PLZ, "PLZN", New String(Array.FindAll(PLZ.ToCharArray, AddressOf Char.IsDigit)),
+            "Ort", Ort, "OrtTyp", CInt(Typ)}
+    End Function
+
+    Friend Overrides Sub Uebernehmen(ByVal oRS As clsConnRS)
+        OrtId = CInt(oRS.Field("OrtID"))
+        Land = CStr(oRS.Field("Land"))
+        PLZ = CStr(oRS.Field("PLZ"))
+        Ort = CStr(oRS.Field("Ort"))
+        Typ = CType(CInt(oRS.Field("OrtTyp")), enuTyp)
+    End Sub
+End Class
+
+Public Class Orte
+    Inherits clsStammListe(Of Ort)
+
+    Public Sub New(ByVal oAdrSrv As clsNETAdrSrv)
+        MyBase.New(oAdrSrv, "adrOrte", "OrtID")
     End Sub
 
+    Public Function Find() As Boolean
+        Suchen("1 = 1")
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' The places of this kind whose postcode starts with the text, in the country when one is given.
+    ''' </summary>
+    Public Function Find(ByVal sPLZ As String, ByVal sLand As String, ByVal nTyp As Ort.enuTyp) As Boolean
+        Return Suchen("PLZ LIKE {0} AND ({1} = '' OR Land = {1}) AND OrtTyp = {2}", sPLZ & "%", sLand, nTyp)
+    End Function
+
+    Public Function Exists(ByVal sLand As String, ByVal sPLZ As String, ByVal sOrt As String, ByVal nTyp As Ort.enuTyp, ByVal eSearchType As enuSearchType) As Integer
+        Return ErsteId("Land = {0} AND PLZ = {1} AND Ort = {2} AND OrtTyp = {3}", sLand, sPLZ, sOrt, nTyp)
+    End Function
+
+    Public Function AddressCount(ByVal nOrtId As Integer) As Integer
+        Return Anzahl("Ort", nOrtId) + Anzahl("OrtPstf", nOrtId)
+    End Function
+
+    ''' <summary>
+    ''' The country's name for its code (the code itself when it names no country).
+    ''' </summary>
+    Public Function GetLaenderBezeichnung(ByVal sLand As String) As String
+        Try
+            Return New Globalization.RegionInfo(sLand).NativeName
+        Catch ex As ArgumentException
+            Return sLand
+        End Try
+    End Function
+
+    Public Sub NewOrt()
+        NeuerEintrag()
+    End Sub
 End Class

@@ -138,3 +138,19 @@ Public MustInherit Class clsAdrListe(Of T As New)
         Loop
     End Sub
 End Class
+
+''' <summary>
+''' The typed DataSet of the address tables, as far as the address management names it: its
+''' names are imported only.
+''' </summary>
+Public Class dsAdressen
+    Inherits Data.DataSet
+
+    Public Class tblAdresseKontaktRow
+        Inherits Data.DataRow
+
+        Friend Sub New(ByVal oBuilder As Data.DataRowBuilder)
+            MyBase.New(oBuilder)
+        End Sub
+    End Class
+End Class

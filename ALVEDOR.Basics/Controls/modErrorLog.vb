@@ -21,8 +21,8 @@ Namespace Global.ALVEDOR.Common.bnNETBasis
             MessageAndError = 1
         End Enum
 
-        Public Sub ErrorLog(ByVal oError As Exception, ByVal sText As String, ByVal nLogType As enuLogType, ByVal nMessageType As enuMessageType,
-                            ByVal nIcon As MessageBoxIcon, ByVal sLoginInfo As String, ByVal sAppName As String, ByVal sLogFile As String)
+        Public Sub ErrorLog(ByVal oError As Exception, ByVal sText As String, Optional ByVal nLogType As enuLogType = enuLogType.Full, Optional ByVal nMessageType As enuMessageType = enuMessageType.MessageOnly,
+                            Optional ByVal nIcon As MessageBoxIcon = MessageBoxIcon.Error, Optional ByVal sLoginInfo As String = "", Optional ByVal sAppName As String = "", Optional ByVal sLogFile As String = "")
             Try
                 Dim sPfad As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "log")
                 Directory.CreateDirectory(sPfad)

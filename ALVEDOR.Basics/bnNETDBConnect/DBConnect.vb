@@ -26,7 +26,7 @@ Namespace bnNETDBConnect
       Next
     End Sub
 
-    Public Function GetDBPfad(ByVal art As DBArten) As String
+    Public Function GetDBPfad(Optional ByVal art As DBArten = DBArten.Adressdaten) As String
       Dim pfad As String = Nothing
       If _pfade.TryGetValue(art.ToString(), pfad) OrElse _pfade.TryGetValue("Standard", pfad) Then Return pfad
       Return ""

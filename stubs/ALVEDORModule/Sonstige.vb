@@ -315,6 +315,13 @@ Namespace Global.BnArtOrg
             Aufruf("Artikelorganisation", "CallDATAC950", KatBereich)
         End Sub
 
+        ''' <summary>Article choice: "Nummer|Kurztext" of the article entered, "" when cancelled.</summary>
+        Public Function ArtikelAuswahl(ByVal nLeft As Integer, ByVal nTop As Integer) As String
+            Dim sNr As String = InputBox("Artikelnummer:", "Artikelauswahl", "", nLeft, nTop)
+            If sNr = "" Then Return ""
+            Return sNr & "|" & InputBox("Kurztext des Artikels " & sNr & ":", "Artikelauswahl", "", nLeft, nTop)
+        End Function
+
     End Class
 
 End Namespace

@@ -553,8 +553,8 @@ Friend Class frmOptions
 
                         ' Keys are numbered by grid row, so row 1 writes "ADRESSArt1BGC" and
                         ' "ADRESSArt1FGC", each holding the ARGB value as text.
-                        .Schreiben("ADRESSArt" & iRow.ToString & "BGC", enumFeldtyp.As_String, wrngStyle.BackColor.ToArgb.ToString)
-                        .Schreiben("ADRESSArt" & iRow.ToString & "FGC", enumFeldtyp.As_String, wrngStyle.ForeColor.ToArgb.ToString)
+                        oClsBnNETGrdSrv.Schreiben("ADRESSArt" & iRow.ToString & "BGC", enumFeldtyp.As_String, wrngStyle.BackColor.ToArgb.ToString)
+                        oClsBnNETGrdSrv.Schreiben("ADRESSArt" & iRow.ToString & "FGC", enumFeldtyp.As_String, wrngStyle.ForeColor.ToArgb.ToString)
 
                         If oFrmPrivoLia.oClsAdress.tAdrArtFarben(iRow - 1).nBackColor <> System.Drawing.Color.White.ToArgb Then boolBgChange = True
                         If oFrmPrivoLia.oClsAdress.tAdrArtFarben(iRow - 1).nForeColor <> System.Drawing.Color.Black.ToArgb Then boolFgChange = True

@@ -78,6 +78,35 @@ Public Class AdrSrvTests
     Assert.Equal(0, kontakte.Count)
   End Sub
 
+  <Fact>
+  Public Sub SearchByExampleFullTextAndUmlautsNavigateBetweenAddresses()
+    Dim liste As New Adressen(_srv)
+    liste.Add(NeueAdresse("Jürgen Weiß " & _kuerzel & "x")(0), Adressen.enuAddressSave.CreateNewAddress, True)
+    liste.Add(NeueAdresse("Anna Schulz")(0), Adressen.enuAddressSave.CreateNewAddress, True)
+    Assert.True(liste.TextRecherche(liste(0)))
+
+    Dim treffer As New Adressen(_srv)
+    treffer.SearchTextRech("WEIß " & _kuerzel, Adressen.enuAddressRange.asVollständigeAdressliste)
+    Assert.Equal(1, treffer.Count)
+    Assert.Equal(_kuerzel & "1", treffer(0).AdrNrGes)
+    treffer.FindAdrNraAndInTextRech(_kuerzel.ToLower & "x " & _kuerzel & "2", Adressen.enuAddressRange.All)
+    Assert.Equal(2, treffer.Count)
+
+    Dim beispiel = New Adressen(_srv)
+    beispiel.NewAdresse()
+    beispiel(0).AdrNrA = _kuerzel
+    beispiel(0).Name = "anna"
+    Assert.True(beispiel.Search(beispiel(0), False, Adressen.enuAddressRange.asVollständigeAdressliste))
+    Assert.Equal(1, beispiel.Count)
+    Assert.Equal(_kuerzel & "2", beispiel(0).AdrNrGes)
+
+    Dim blaettern As New Adressen(_srv)
+    blaettern.Find(_kuerzel & "1", Adressen.enuAddressRange.Adresse)
+    Assert.Equal(1, blaettern.MoveNext(_kuerzel, 1))
+    Assert.Equal("Anna Schulz", blaettern(1).Name)
+    Assert.Equal(0, blaettern.MovePrevious(_kuerzel, 2))
+  End Sub
+
   Public Sub Dispose() Implements IDisposable.Dispose
     Dim reste As New Adressen(_srv)
     reste.FindLike(_kuerzel, Adressen.enuAddressRange.All)

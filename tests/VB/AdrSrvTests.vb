@@ -8,6 +8,7 @@ Public Class AdrSrvTests
 
   Private ReadOnly _kuerzel As String = "T" & Guid.NewGuid().ToString("N").Substring(0, 8).ToUpper
   Private ReadOnly _srv As New clsNETAdrSrv
+  Private ReadOnly _bnwin As String
 
   Public Sub New()
     Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
@@ -15,7 +16,8 @@ Public Class AdrSrvTests
     Do Until Directory.Exists(Path.Combine(dir.FullName, "bnwin"))
       dir = dir.Parent
     Loop
-    _srv.Init(Path.Combine(dir.FullName, "bnwin"), "1" & vbTab & "test", False, True)
+    _bnwin = Path.Combine(dir.FullName, "bnwin")
+    _srv.Init(_bnwin, "1" & vbTab & "test", False, True)
   End Sub
 
   ' An address as the import makes it: contacts with placeholder IDs, main contact 1 naming one.
@@ -105,6 +107,79 @@ Public Class AdrSrvTests
     Assert.Equal(1, blaettern.MoveNext(_kuerzel, 1))
     Assert.Equal("Anna Schulz", blaettern(1).Name)
     Assert.Equal(0, blaettern.MovePrevious(_kuerzel, 2))
+  End Sub
+
+  <Fact>
+  Public Sub ContactPersonWithContactsGoesWithItsAddress()
+    Dim liste As New Adressen(_srv)
+    liste.Add(NeueAdresse("Firma")(0), Adressen.enuAddressSave.CreateNewAddress, True)
+    Dim personen As New Ansprechpartnern(_srv)
+    Dim person As New Ansprechpartner(_srv) With {.AdrNrGes = _kuerzel & "1", .Vorname = "Eva", .Nachname = "Öztürk"}
+    person.Anrede(0).AnredeID = -1
+    Assert.True(personen.Add(person) > 0)
+    person.Kontakte.Add(New Kontakt With {.Kontakt = "eva@example.org", .KontaktArt = Kontakt.enuKontaktArt.eMail})
+
+    Dim gelesen As New Ansprechpartnern(_srv)
+    Assert.True(gelesen.Find(_kuerzel & "1"))
+    Assert.Equal("Eva Öztürk", gelesen(0).NameToString)
+    Assert.Equal(Kontakt.enuKontaktArt.Mail, gelesen(0).Kontakte(0).KontaktArt)
+    Assert.True(liste.Refresh(0))
+    Assert.Equal(3, liste(0).Kontakte.Count)
+
+    liste.Delete(0)
+    Assert.False(gelesen.Find(person.AnsprechpartnerID))
+  End Sub
+
+  <Fact>
+  Public Sub PlacesSelectionsBanksAndTermsAreLookedUp()
+    Dim orte As New Orte(_srv)
+    Dim ort As New Ort With {.Land = "D", .PLZ = "7" & _kuerzel.Substring(1, 4), .Ort = "Stuttgart", .Typ = Ort.enuTyp.Postfach}
+    Dim nOrtId As Integer = orte.Add(ort)
+    Assert.Equal(nOrtId, orte.Exists("D", ort.PLZ, "Stuttgart", Ort.enuTyp.CheckPostFach, enuSearchType.Exact))
+    Assert.False(orte.Find(ort.PLZ, "D", Ort.enuTyp.Strasse))
+    Assert.True(orte.Find(ort.PLZ.Substring(0, 3), "", Ort.enuTyp.Postfach))
+
+    Dim selekts As New Selekts(_srv)
+    selekts.NewSelekt(Selekts.enuSelektIndex.Selekt2)
+    selekts(0).Selekt = _kuerzel
+    Dim nSelektId As Integer = selekts.Add(selekts(0))
+    Assert.Equal(-1, selekts.Exists(_kuerzel, 1, enuSearchType.Exact))
+    Assert.Equal(nSelektId, selekts.Exists(_kuerzel, 2, enuSearchType.Exact))
+
+    Dim banken As New Banken(_srv)
+    Dim nBankId As Integer = banken.Add(New Bank With {.Bank = "Testbank", .BIC = _kuerzel})
+    Dim adresse = NeueAdresse("Kunde")
+    adresse(0).Ort(0).OrtId = nOrtId
+    adresse(0).Selekt2(0).SelektId = nSelektId
+    adresse(0).Bank(0).BankID = nBankId
+    Dim liste As New Adressen(_srv)
+    liste.Add(adresse(0), Adressen.enuAddressSave.CreateNewAddress, True)
+    Assert.Equal(1, orte.AddressCount(nOrtId))
+    Assert.Equal(1, selekts.AddressCount(nSelektId, 2))
+    Assert.True(banken.Find(_kuerzel))
+    Assert.Equal(1, banken.AddressCount(banken(0).BankID))
+
+    Dim konditionen As New Konditionen(_srv)
+    Dim nNr As Integer = 90000 + New Random().Next(9999)
+    konditionen.Update(New Kondition With {.KonditionsNr = nNr, .Skonto = 2.5, .SkontoTage = 10, .NettoTage = 30,
+                                           .SkontoArt = Konditionen.enuSkontoArt.zahlbarInNTagen})
+    liste.UpdateZahlungsKondition(0, nNr, "TEST", Now)
+    Dim gelesen As New Adressen(_srv)
+    gelesen.Find(_kuerzel & "1", Adressen.enuAddressRange.Adresse)
+    Assert.True(konditionen.Find(gelesen(0).ZahlungsKondition))
+    Assert.Equal(2.5, konditionen(0).Skonto)
+    Assert.Equal("Stuttgart", gelesen(0).Ort(0).Ort)
+    Assert.Equal("TEST", gelesen(0).UserÄnderung)
+
+    liste.Delete(0)
+    Using con As New ALVEDOR.Basics.bnNETDBConnect.DBConnect, db As New ALVEDOR.Basics.bnNETDbConn.clsConnDB
+      con.Init(_bnwin, "", False)
+      db.OpenDatabase(con.GetDBPfad(ALVEDOR.Basics.bnNETDBConnect.DBArten.Adressen), 0)
+      db.ExecuteSQL("DELETE FROM adrKonditionen WHERE KonditionsNr = " & nNr.ToString)
+    End Using
+    orte.Delete(orte.IndexFromId(nOrtId))
+    selekts.Delete(selekts.IndexFromId(nSelektId))
+    banken.Delete(0)
   End Sub
 
   Public Sub Dispose() Implements IDisposable.Dispose

@@ -219,26 +219,30 @@ Public Class Adressen
     End Enum
 
     ''' <summary>
-    ''' Writes a new address (its running number is the next free one for its letters).
+    ''' Writes a new address (its running number is the next free one for its letters); the
+    ''' caller stores its contacts afterwards.
     ''' </summary>
     Public Function Add(ByVal oAdresse As Adresse, ByVal eSave As enuAddressSave, ByVal bInListe As Boolean) As Boolean
-        Return Speichern(oAdresse, bInListe)
+        Return Speichern(oAdresse, bInListe, False)
     End Function
 
     Public Function Update(ByVal oAdresse As Adresse, ByVal eSave As enuAddressSave, ByVal bInListe As Boolean) As Boolean
-        Return Speichern(oAdresse, bInListe)
-    End Function
-
-    Public Function Save(ByVal oAdresse As Adresse, ByVal eSave As enuAddressSave, ByVal bInListe As Boolean) As Boolean
-        Return Speichern(oAdresse, bInListe)
+        Return Speichern(oAdresse, bInListe, False)
     End Function
 
     ''' <summary>
-    ''' Writes the address row and its contacts. Contacts with a negative ID are new; a main
-    ''' contact that names such an ID gets the new contact's ID. The address then replaces its
-    ''' entry in the list, or is appended.
+    ''' Writes an address with its contacts (the import's path).
     ''' </summary>
-    Private Function Speichern(ByVal oAdresse As Adresse, ByVal bInListe As Boolean) As Boolean
+    Public Function Save(ByVal oAdresse As Adresse, ByVal eSave As enuAddressSave, ByVal bInListe As Boolean) As Boolean
+        Return Speichern(oAdresse, bInListe, True)
+    End Function
+
+    ''' <summary>
+    ''' Writes the address row, with bKontakte its contacts too. Contacts with a negative ID are
+    ''' new; a main contact that names such an ID gets the new contact's ID. The address then
+    ''' replaces its entry in the list, or is appended.
+    ''' </summary>
+    Private Function Speichern(ByVal oAdresse As Adresse, ByVal bInListe As Boolean, ByVal bKontakte As Boolean) As Boolean
         oAdresse.oAdrSrv = oAdrSrv
         Dim oKontakte As Kontakte = oAdresse.Kontakte
         If oAdresse.AdrNrN < 0 Then
@@ -248,7 +252,7 @@ Public Class Adressen
         End If
         Dim dNeu As New Dictionary(Of Integer, Integer)
         oKontakte.oAdrSrv = oAdrSrv
-        For Each oKontakt In oKontakte.lItems
+        For Each oKontakt In If(bKontakte, oKontakte.lItems, New List(Of Kontakt))
             Dim nAlt As Integer = oKontakt.KontaktID
             oKontakt.AdrNrGes = oAdresse.AdrNrGes
             If nAlt < 0 Then oKontakt.KontaktID = -1

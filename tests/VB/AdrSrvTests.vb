@@ -48,7 +48,7 @@ Public Class AdrSrvTests
   Public Sub AddFindUpdateDeleteAddressWithContacts()
     Dim neu = NeueAdresse("Müller GmbH")
     Dim liste As New Adressen(_srv)
-    Assert.True(liste.Add(neu(0), Adressen.enuAddressSave.CreateNewAddress, True))
+    Assert.True(liste.Save(neu(0), Adressen.enuAddressSave.Medium, True))
     Assert.Equal(_kuerzel & "1", neu(0).AdrNrGes)
 
     Dim gefunden As New Adressen(_srv)
@@ -83,8 +83,8 @@ Public Class AdrSrvTests
   <Fact>
   Public Sub SearchByExampleFullTextAndUmlautsNavigateBetweenAddresses()
     Dim liste As New Adressen(_srv)
-    liste.Add(NeueAdresse("Jürgen Weiß " & _kuerzel & "x")(0), Adressen.enuAddressSave.CreateNewAddress, True)
-    liste.Add(NeueAdresse("Anna Schulz")(0), Adressen.enuAddressSave.CreateNewAddress, True)
+    liste.Save(NeueAdresse("Jürgen Weiß " & _kuerzel & "x")(0), Adressen.enuAddressSave.Medium, True)
+    liste.Save(NeueAdresse("Anna Schulz")(0), Adressen.enuAddressSave.Medium, True)
     Assert.True(liste.TextRecherche(liste(0)))
 
     Dim treffer As New Adressen(_srv)
@@ -110,7 +110,7 @@ Public Class AdrSrvTests
   End Sub
 
   <Fact>
-  Public Sub ContactPersonWithContactsGoesWithItsAddress()
+  Public Sub ContactPersonWithContactsGoesWithItsAddressAddLeavesContactsToTheCaller()
     Dim liste As New Adressen(_srv)
     liste.Add(NeueAdresse("Firma")(0), Adressen.enuAddressSave.CreateNewAddress, True)
     Dim personen As New Ansprechpartnern(_srv)
@@ -124,7 +124,7 @@ Public Class AdrSrvTests
     Assert.Equal("Eva Öztürk", gelesen(0).NameToString)
     Assert.Equal(Kontakt.enuKontaktArt.Mail, gelesen(0).Kontakte(0).KontaktArt)
     Assert.True(liste.Refresh(0))
-    Assert.Equal(3, liste(0).Kontakte.Count)
+    Assert.Equal(1, liste(0).Kontakte.Count)
 
     liste.Delete(0)
     Assert.False(gelesen.Find(person.AnsprechpartnerID))

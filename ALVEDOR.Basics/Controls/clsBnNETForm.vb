@@ -71,7 +71,7 @@ Namespace Controls.bnNETForm
         End Sub
 
         Private Function KopfButton(ByVal sText As String, ByVal sName As String) As Button
-            Return New Button With {.Name = "btnKopf" & sName, .Text = sText, .Size = New Size(22, 20), .Visible = False,
+            Return New Button With {.Name = "btnKopf" & sName, .Text = sText, .Size = New Size(28, 22), .Padding = Padding.Empty, .Visible = False,
                                     .TabStop = False, .CausesValidation = False, .Anchor = AnchorStyles.Top Or AnchorStyles.Right}
         End Function
 

@@ -153,3 +153,21 @@ CREATE TABLE IF NOT EXISTS WartGeraeteEbenen (ID INT AUTO_INCREMENT PRIMARY KEY,
 CREATE TABLE IF NOT EXISTS benWildcards (ID INT AUTO_INCREMENT PRIMARY KEY, Anmeldekuerzel VARCHAR(50), Art VARCHAR(20), Wildcard VARCHAR(100));
 CREATE TABLE IF NOT EXISTS SonderFaktorKostenarten (
   KostenArt INT PRIMARY KEY, Bezeichnung VARCHAR(100), Material VARCHAR(50), MaterialFaktor DOUBLE, Lohn DOUBLE);
+
+-- Address management (005) beyond the address server: preferred days, status texts, history, order positions, discount groups.
+CREATE TABLE IF NOT EXISTS adrWunschtermin (
+  AdrNrGes VARCHAR(20) PRIMARY KEY, Montag BOOLEAN, MontagArt INT, Dienstag BOOLEAN, DienstagArt INT,
+  Mittwoch BOOLEAN, MittwochArt INT, Donnerstag BOOLEAN, DonnerstagArt INT, Freitag BOOLEAN, FreitagArt INT,
+  Samstag BOOLEAN, SamstagArt INT, Sonntag BOOLEAN, SonntagArt INT, Gueltigkeit BOOLEAN,
+  GueltigkeitVon DATETIME, GueltigkeitBis DATETIME);
+CREATE TABLE IF NOT EXISTS ProjektStatus (Id INT PRIMARY KEY, ProjektstatusText VARCHAR(100));
+CREATE TABLE IF NOT EXISTS RegieStatus (Id INT PRIMARY KEY, RegiestatusText VARCHAR(100));
+CREATE TABLE IF NOT EXISTS HistRech (RechNr VARCHAR(20) PRIMARY KEY, AdrKuerz VARCHAR(20));
+CREATE TABLE IF NOT EXISTS HistRechFw (ID INT AUTO_INCREMENT PRIMARY KEY, RechNr VARCHAR(20));
+CREATE TABLE IF NOT EXISTS HistAuftr (
+  ProjNr VARCHAR(20) PRIMARY KEY, ProjAdr VARCHAR(20), RechAdr VARCHAR(20), ArchAdr VARCHAR(20), BauHrAdr VARCHAR(20));
+CREATE TABLE IF NOT EXISTS WartAuftragPos (
+  ID INT AUTO_INCREMENT PRIMARY KEY, PosProj VARCHAR(20), PosGP DECIMAL(19,4), PosSAKZ VARCHAR(1), PosSASZ VARCHAR(1));
+CREATE TABLE IF NOT EXISTS RabTab (RabGr VARCHAR(20) PRIMARY KEY, RabBesch VARCHAR(255), RabWert DOUBLE);
+-- Sales restriction of the orders tab (bnContrl.ini [ProjektVerwaltung] Vertrieb_Restriktion).
+ALTER TABLE Projekt ADD COLUMN IF NOT EXISTS Vertrieb VARCHAR(100);

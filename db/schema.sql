@@ -86,6 +86,53 @@ CREATE TABLE IF NOT EXISTS Abteilungen (
   Bezeichnung varchar(100)
 );
 
+-- Address server (ALVEDOR.Adressverwaltung.bnNETAdrSrv) and the address management's own queries (005 modSQL).
+CREATE TABLE IF NOT EXISTS adrAdressen (
+  AdrNrGes VARCHAR(20) PRIMARY KEY, AdrNrA VARCHAR(20), AdrNrN INT, AdressArt INT DEFAULT 0,
+  Anrede INT DEFAULT -1, BriefAnrede INT DEFAULT -1, Name VARCHAR(100), Vorname VARCHAR(100), Zusatz VARCHAR(100),
+  Strasse VARCHAR(100), Ort INT DEFAULT -1, StrassePstf VARCHAR(100), OrtPstf INT DEFAULT -1,
+  SperrVermerk INT DEFAULT 0, SperrVermerkText VARCHAR(255), Hinweis TEXT, HinweisRtf TEXT,
+  Kontakt1 INT DEFAULT -1, Kontakt2 INT DEFAULT -1, Kontakt3 INT DEFAULT -1,
+  BenutzerFeld1 VARCHAR(100), BenutzerFeld2 VARCHAR(100), BenutzerFeld3 VARCHAR(100), BenutzerFeld4 VARCHAR(100),
+  BenutzerFeld5 VARCHAR(100), RechnungsMail VARCHAR(255), UmsatzSteuerID VARCHAR(50), MwStPflicht BOOLEAN DEFAULT 0,
+  MahnSperre BOOLEAN DEFAULT 0, DebitKreditNr INT DEFAULT -1, EigeneKundenNr VARCHAR(50), KreditLimit DOUBLE DEFAULT 0,
+  KST VARCHAR(50), Selekt1 INT DEFAULT -1, Selekt2 INT DEFAULT -1, IBAN VARCHAR(50), KtoNr VARCHAR(50),
+  Bank INT DEFAULT -1, AbteilungsNr INT DEFAULT 0, FibuStatus INT DEFAULT 0, InfoText TEXT,
+  DatumErfasst DATETIME, UserErfasst VARCHAR(50), DatumAenderung DATETIME, UserAenderung VARCHAR(50),
+  DatumLetzterZugriff DATETIME, UserLetzterZugriff VARCHAR(50), Konditionsnummer INT DEFAULT -1,
+  SonderFaktor INT DEFAULT 0, GenerellerNachlass DOUBLE DEFAULT 0, AusgenommeneKostenarten VARCHAR(255), TextRech TEXT);
+CREATE TABLE IF NOT EXISTS adrKontakte (
+  KontaktID INT AUTO_INCREMENT PRIMARY KEY, AdrNrGes VARCHAR(20), KontaktArt INT DEFAULT -1, KontaktArtTyp INT DEFAULT -1,
+  Kontakt VARCHAR(255), KontaktName VARCHAR(100), Bemerkung VARCHAR(255), TelNrN VARCHAR(50), AnsprechpartnerID INT DEFAULT -1);
+CREATE TABLE IF NOT EXISTS adrOrte (
+  OrtID INT AUTO_INCREMENT PRIMARY KEY, Land VARCHAR(10), PLZ VARCHAR(20), PLZN VARCHAR(20), Ort VARCHAR(100), OrtTyp INT DEFAULT 0);
+CREATE TABLE IF NOT EXISTS adrAnsprechpartner (
+  AnsprechpartnerID INT AUTO_INCREMENT PRIMARY KEY, AdrNrGes VARCHAR(20), Anrede INT DEFAULT -1, Vorname VARCHAR(100),
+  Nachname VARCHAR(100), Zusatz VARCHAR(100), Bemerkung VARCHAR(255), BenutzerFeld1 VARCHAR(100), BenutzerFeld2 VARCHAR(100),
+  BenutzerFeld3 VARCHAR(100), BenutzerFeld4 VARCHAR(100), BenutzerFeld5 VARCHAR(100));
+CREATE TABLE IF NOT EXISTS adrAnreden (
+  AnredeID INT AUTO_INCREMENT PRIMARY KEY, Anrede VARCHAR(100), BriefAnredeID INT DEFAULT -1, Status INT DEFAULT 0);
+CREATE TABLE IF NOT EXISTS adrBriefAnreden (
+  BriefAnredeID INT AUTO_INCREMENT PRIMARY KEY, BriefAnrede VARCHAR(255), Status INT DEFAULT 0);
+CREATE TABLE IF NOT EXISTS adrSelekts (SelektID INT AUTO_INCREMENT PRIMARY KEY, Selekt VARCHAR(100), SelektIndex INT);
+CREATE TABLE IF NOT EXISTS adrBanken (BankID INT AUTO_INCREMENT PRIMARY KEY, Bank VARCHAR(100), BIC VARCHAR(20), BLZ VARCHAR(20));
+CREATE TABLE IF NOT EXISTS adrVerteiler (VerteilerID INT AUTO_INCREMENT PRIMARY KEY, Verteiler VARCHAR(100));
+CREATE TABLE IF NOT EXISTS adrAdressVerteiler (ID INT AUTO_INCREMENT PRIMARY KEY, AdrNrGes VARCHAR(20), VerteilerId INT);
+CREATE TABLE IF NOT EXISTS adrKonditionen (
+  KonditionsNr INT PRIMARY KEY, KondNr INT AS (KonditionsNr) VIRTUAL, Skonto DOUBLE DEFAULT 0, SkontoTage INT DEFAULT 0,
+  NettoTage INT DEFAULT 0, SkontoArt INT DEFAULT 0, SkontoText VARCHAR(255), SkontoTextAngebot VARCHAR(255),
+  SkontoKurzText VARCHAR(100), MahnSperre BOOLEAN DEFAULT 0, NichtSkontoFaehigeKostenArten VARCHAR(255), SkontoUmfang INT DEFAULT 0);
+CREATE TABLE IF NOT EXISTS adrRabatt (
+  RabattKey VARCHAR(40) PRIMARY KEY, AdrNrGes VARCHAR(20), Katalog VARCHAR(50), RabattGruppe VARCHAR(50), Rabatt DOUBLE DEFAULT 0);
+CREATE TABLE IF NOT EXISTS adrRabatte (RabattKey VARCHAR(40) PRIMARY KEY, AdrNrGes VARCHAR(20));
+CREATE TABLE IF NOT EXISTS adrSonderPreise (
+  SonderPreisKey VARCHAR(40) PRIMARY KEY, AdrNrGes VARCHAR(20), ArtikelNr VARCHAR(50), Preis DOUBLE DEFAULT 0,
+  GueltigBis DATETIME);
+CREATE TABLE IF NOT EXISTS adrSonderFaktoren (
+  ID INT AUTO_INCREMENT PRIMARY KEY, AdrNrGes VARCHAR(20), KostenArt INT, Material INT DEFAULT 0, Lohn INT DEFAULT 0,
+  SonderFaktor DOUBLE DEFAULT 0);
+CREATE TABLE IF NOT EXISTS adrVerknuepfungen (
+  VerknuepfungsKey VARCHAR(40) PRIMARY KEY, Parent VARCHAR(20), Child VARCHAR(20), Bemerkung VARCHAR(255));
 -- Tables the module stand-ins (stubs/ALVEDORModule) read and write; columns as the address management uses them.
 CREATE TABLE IF NOT EXISTS wflowArten (ArtId INT PRIMARY KEY, Art VARCHAR(100));
 CREATE TABLE IF NOT EXISTS wflowAktivitaeten (
@@ -107,3 +154,21 @@ CREATE TABLE IF NOT EXISTS WartGeraeteEbenen (ID INT AUTO_INCREMENT PRIMARY KEY,
 CREATE TABLE IF NOT EXISTS benWildcards (ID INT AUTO_INCREMENT PRIMARY KEY, Anmeldekuerzel VARCHAR(50), Art VARCHAR(20), Wildcard VARCHAR(100));
 CREATE TABLE IF NOT EXISTS SonderFaktorKostenarten (
   KostenArt INT PRIMARY KEY, Bezeichnung VARCHAR(100), Material VARCHAR(50), MaterialFaktor DOUBLE, Lohn DOUBLE);
+
+-- Address management (005) beyond the address server: preferred days, status texts, history, order positions, discount groups.
+CREATE TABLE IF NOT EXISTS adrWunschtermin (
+  AdrNrGes VARCHAR(20) PRIMARY KEY, Montag BOOLEAN, MontagArt INT, Dienstag BOOLEAN, DienstagArt INT,
+  Mittwoch BOOLEAN, MittwochArt INT, Donnerstag BOOLEAN, DonnerstagArt INT, Freitag BOOLEAN, FreitagArt INT,
+  Samstag BOOLEAN, SamstagArt INT, Sonntag BOOLEAN, SonntagArt INT, Gueltigkeit BOOLEAN,
+  GueltigkeitVon DATETIME, GueltigkeitBis DATETIME);
+CREATE TABLE IF NOT EXISTS ProjektStatus (Id INT PRIMARY KEY, ProjektstatusText VARCHAR(100));
+CREATE TABLE IF NOT EXISTS RegieStatus (Id INT PRIMARY KEY, RegiestatusText VARCHAR(100));
+CREATE TABLE IF NOT EXISTS HistRech (RechNr VARCHAR(20) PRIMARY KEY, AdrKuerz VARCHAR(20));
+CREATE TABLE IF NOT EXISTS HistRechFw (ID INT AUTO_INCREMENT PRIMARY KEY, RechNr VARCHAR(20));
+CREATE TABLE IF NOT EXISTS HistAuftr (
+  ProjNr VARCHAR(20) PRIMARY KEY, ProjAdr VARCHAR(20), RechAdr VARCHAR(20), ArchAdr VARCHAR(20), BauHrAdr VARCHAR(20));
+CREATE TABLE IF NOT EXISTS WartAuftragPos (
+  ID INT AUTO_INCREMENT PRIMARY KEY, PosProj VARCHAR(20), PosGP DECIMAL(19,4), PosSAKZ VARCHAR(1), PosSASZ VARCHAR(1));
+CREATE TABLE IF NOT EXISTS RabTab (RabGr VARCHAR(20) PRIMARY KEY, RabBesch VARCHAR(255), RabWert DOUBLE);
+-- Sales restriction of the orders tab (bnContrl.ini [ProjektVerwaltung] Vertrieb_Restriktion).
+ALTER TABLE Projekt ADD COLUMN IF NOT EXISTS Vertrieb VARCHAR(100);

@@ -64,6 +64,7 @@ Public Class Adresse
     Public Property ZahlungsKondition As Integer = -1
     Public Property SonderFaktor As Integer
     Public Property GenerellerNachlass As Double
+    Public Property AusgenommeneKostenarten As String = ""
 
     ''' <summary>
     ''' The address code: letters and running number.
@@ -278,6 +279,7 @@ Public Class Adresse
         ZahlungsKondition = CInt(oRS.Field("Konditionsnummer"))
         SonderFaktor = CInt(oRS.Field("SonderFaktor"))
         GenerellerNachlass = CDbl(oRS.Field("GenerellerNachlass"))
+        AusgenommeneKostenarten = CStr(oRS.Field("AusgenommeneKostenarten"))
         For n As Integer = 0 To 2
             aHauptKontaktId(n) = CInt(oRS.Field("Kontakt" & (n + 1).ToString))
             aHauptKontakt(n) = Nothing
@@ -314,6 +316,7 @@ Public Class Adresse
             "DatumAenderung", Datum(DatumÄnderung), "UserAenderung", UserÄnderung,
             "DatumLetzterZugriff", Datum(DatumLetzterZugriff), "UserLetzterZugriff", UserLetzterZugriff,
             "Konditionsnummer", ZahlungsKondition, "SonderFaktor", SonderFaktor, "GenerellerNachlass", GenerellerNachlass,
+            "AusgenommeneKostenarten", AusgenommeneKostenarten,
             "Anrede", Anrede(0).AnredeID, "BriefAnrede", Briefanrede(0).BriefAnredeID, "Bank", Bank(0).BankID,
             "Selekt1", Selekt1(0).SelektId, "Selekt2", Selekt2(0).SelektId, "Kontakt1", HauptKontaktId(0), "Kontakt2", HauptKontaktId(1), "Kontakt3", HauptKontaktId(2)}
     End Function

@@ -385,6 +385,7 @@ Public Class Adressen
 
     Public Function UpdateGenerellerNachlass(ByVal nIndex As Integer, ByVal dNachlass As Double, ByVal sAusgenommeneKostenarten As String, ByVal sUser As String, ByVal dDatum As Date) As Boolean
         lItems(nIndex).GenerellerNachlass = dNachlass
+        lItems(nIndex).AusgenommeneKostenarten = sAusgenommeneKostenarten
         Return Aendern(nIndex, sUser, dDatum, "GenerellerNachlass", dNachlass, "AusgenommeneKostenarten", sAusgenommeneKostenarten)
     End Function
 

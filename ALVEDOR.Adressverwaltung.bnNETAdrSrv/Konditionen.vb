@@ -6,7 +6,7 @@ Public Class Kondition
     Public Property Skonto As Double
     Public Property SkontoTage As Integer
     Public Property NettoTage As Integer
-    Public Property SkontoArt As Konditionen.enuSkontoArt
+    Public Property SkontoArt As Integer
     Public Property SkontoText As String = ""
     Public Property SkontoTextAngebot As String = ""
     Public Property SkontoKurzText As String = ""
@@ -35,7 +35,7 @@ Public Class Konditionen
             .Skonto = CDbl(oRS.Field("Skonto"))
             .SkontoTage = CInt(oRS.Field("SkontoTage"))
             .NettoTage = CInt(oRS.Field("NettoTage"))
-            .SkontoArt = CType(CInt(oRS.Field("SkontoArt")), enuSkontoArt)
+            .SkontoArt = CInt(oRS.Field("SkontoArt"))
             .SkontoText = CStr(oRS.Field("SkontoText"))
             .SkontoTextAngebot = CStr(oRS.Field("SkontoTextAngebot"))
             .SkontoKurzText = CStr(oRS.Field("SkontoKurzText"))
@@ -58,7 +58,7 @@ Public Class Konditionen
     Public Sub Update(ByVal oKondition As Kondition)
         With oKondition
             oAdrSrv.Schreiben("adrKonditionen", "KonditionsNr", .KonditionsNr, "KonditionsNr", .KonditionsNr, "Skonto", .Skonto,
-                "SkontoTage", .SkontoTage, "NettoTage", .NettoTage, "SkontoArt", CInt(.SkontoArt), "SkontoText", .SkontoText,
+                "SkontoTage", .SkontoTage, "NettoTage", .NettoTage, "SkontoArt", .SkontoArt, "SkontoText", .SkontoText,
                 "SkontoTextAngebot", .SkontoTextAngebot, "SkontoKurzText", .SkontoKurzText, "MahnSperre", .MahnSperre,
                 "NichtSkontoFaehigeKostenArten", .NichtSkontoFaehigeKostenArten, "SkontoUmfang", .SkontoUmfang)
         End With
@@ -134,6 +134,7 @@ Public Class SonderPreis
     Public Property SonderPreisKey As String = ""
     Public Property AdrNrGes As String = ""
     Public Property ArtikelNr As String = ""
+    Public Property ArtikelKurztext As String = ""
     Public Property SonderPreis As Double
     Public Property GueltigBis As String = ""
 End Class
@@ -150,6 +151,7 @@ Public Class SonderPreise
             .SonderPreisKey = CStr(oRS.Field("SonderPreisKey"))
             .AdrNrGes = CStr(oRS.Field("AdrNrGes"))
             .ArtikelNr = CStr(oRS.Field("ArtikelNr"))
+            .ArtikelKurztext = CStr(oRS.Field("ArtikelKurztext"))
             .SonderPreis = CDbl(oRS.Field("Preis"))
             .GueltigBis = CStr(oRS.Field("GueltigBis"))
         End With
@@ -174,7 +176,7 @@ Public Class SonderPreise
     Public Function Update(ByVal oSonderPreis As SonderPreis) As Boolean
         With oSonderPreis
             oAdrSrv.Schreiben("adrSonderPreise", "SonderPreisKey", .SonderPreisKey, "AdrNrGes", .AdrNrGes,
-                "ArtikelNr", .ArtikelNr, "Preis", .SonderPreis, "GueltigBis", Adresse.Datum(.GueltigBis))
+                "ArtikelNr", .ArtikelNr, "ArtikelKurztext", .ArtikelKurztext, "Preis", .SonderPreis, "GueltigBis", Adresse.Datum(.GueltigBis))
         End With
         Return True
     End Function

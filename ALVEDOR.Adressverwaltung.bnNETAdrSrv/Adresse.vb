@@ -315,7 +315,8 @@ Public Class Adresse
             "InfoText", InfoText, "DatumErfasst", Datum(DatumErfasst), "UserErfasst", UserErfasst,
             "DatumAenderung", Datum(DatumÄnderung), "UserAenderung", UserÄnderung,
             "DatumLetzterZugriff", Datum(DatumLetzterZugriff), "UserLetzterZugriff", UserLetzterZugriff,
-            "Konditionsnummer", ZahlungsKondition, "SonderFaktor", SonderFaktor, "GenerellerNachlass", GenerellerNachlass, "AusgenommeneKostenarten", AusgenommeneKostenarten,
+            "Konditionsnummer", ZahlungsKondition, "SonderFaktor", SonderFaktor, "GenerellerNachlass", GenerellerNachlass,
+            "AusgenommeneKostenarten", AusgenommeneKostenarten,
             "Anrede", Anrede(0).AnredeID, "BriefAnrede", Briefanrede(0).BriefAnredeID, "Bank", Bank(0).BankID,
             "Selekt1", Selekt1(0).SelektId, "Selekt2", Selekt2(0).SelektId, "Kontakt1", HauptKontaktId(0), "Kontakt2", HauptKontaktId(1), "Kontakt3", HauptKontaktId(2)}
     End Function

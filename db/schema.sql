@@ -86,27 +86,6 @@ CREATE TABLE IF NOT EXISTS Abteilungen (
   Bezeichnung varchar(100)
 );
 
--- Tables the module stand-ins (stubs/ALVEDORModule) read and write; columns as the address management uses them.
-CREATE TABLE IF NOT EXISTS wflowArten (ArtId INT PRIMARY KEY, Art VARCHAR(100));
-CREATE TABLE IF NOT EXISTS wflowAktivitaeten (
-  AktivitaetenId INT AUTO_INCREMENT PRIMARY KEY, AdrNrGes VARCHAR(20), Vorgang INT, VorgangsNr VARCHAR(50), Art INT, Status INT,
-  Betreff VARCHAR(255), Eigentuemer VARCHAR(100), DatumErfasst DATETIME, DatumAenderung DATETIME, DatumFaellig DATETIME);
-CREATE TABLE IF NOT EXISTS arcBezuege (ID INT AUTO_INCREMENT PRIMARY KEY, Bezugsart INT, BezugsNr VARCHAR(50), Dokument VARCHAR(255));
-CREATE TABLE IF NOT EXISTS Rechnung (
-  RechNr VARCHAR(20) PRIMARY KEY, ProjNr VARCHAR(20), AuftrNr VARCHAR(20), RechArt VARCHAR(20), Betreff VARCHAR(255), AdrKuerz VARCHAR(20),
-  ZahlungStatus INT, Mahnstatus INT, BruttoWert DECIMAL(19,4), ZahlBetr DECIMAL(19,4), RestBetrag DECIMAL(19,4),
-  MahnDat1 DATETIME, MahnDat2 DATETIME, MahnDat3 DATETIME, MahnDat4 DATETIME, ErstDat DATETIME, ErhRech VARCHAR(50));
-CREATE TABLE IF NOT EXISTS Angebot (
-  AngebotsNr VARCHAR(20) PRIMARY KEY, ProjektNr VARCHAR(20), Betreff VARCHAR(255), AngArt VARCHAR(20), AngAdresse VARCHAR(20),
-  AngStatus INT, AAngStatus INT, BAngStatus INT, ErstellungsDatum DATETIME);
-CREATE TABLE IF NOT EXISTS WartAnlagen (
-  AnlagenNr VARCHAR(20) PRIMARY KEY, Bezeichnung VARCHAR(255), AnlagenAdr VARCHAR(20), EigentuemerAdr VARCHAR(20), MieterAdr VARCHAR(20),
-  HausverwalterAdr VARCHAR(20), HausmeisterAdr VARCHAR(20), PaechterAdr VARCHAR(20), RechnungsAdr VARCHAR(20), Brennstoffart VARCHAR(50),
-  Selekt VARCHAR(50), AbteilungsNr INT);
-CREATE TABLE IF NOT EXISTS WartGeraeteEbenen (ID INT AUTO_INCREMENT PRIMARY KEY, AnlagenNr VARCHAR(20), Ebene INT, EbeneBeschr VARCHAR(255));
-CREATE TABLE IF NOT EXISTS benWildcards (ID INT AUTO_INCREMENT PRIMARY KEY, Anmeldekuerzel VARCHAR(50), Art VARCHAR(20), Wildcard VARCHAR(100));
-CREATE TABLE IF NOT EXISTS SonderFaktorKostenarten (
-  KostenArt INT PRIMARY KEY, Bezeichnung VARCHAR(100), Material VARCHAR(50), MaterialFaktor DOUBLE, Lohn DOUBLE);
 -- Address server (ALVEDOR.Adressverwaltung.bnNETAdrSrv) and the address management's own queries (005 modSQL).
 CREATE TABLE IF NOT EXISTS adrAdressen (
   AdrNrGes VARCHAR(20) PRIMARY KEY, AdrNrA VARCHAR(20), AdrNrN INT, AdressArt INT DEFAULT 0,
@@ -147,7 +126,8 @@ CREATE TABLE IF NOT EXISTS adrRabatt (
   RabattKey VARCHAR(40) PRIMARY KEY, AdrNrGes VARCHAR(20), Katalog VARCHAR(50), RabattGruppe VARCHAR(50), Rabatt DOUBLE DEFAULT 0);
 CREATE TABLE IF NOT EXISTS adrRabatte (RabattKey VARCHAR(40) PRIMARY KEY, AdrNrGes VARCHAR(20));
 CREATE TABLE IF NOT EXISTS adrSonderPreise (
-  SonderPreisKey VARCHAR(40) PRIMARY KEY, AdrNrGes VARCHAR(20), ArtikelNr VARCHAR(50), Preis DOUBLE DEFAULT 0,
+  SonderPreisKey VARCHAR(40) PRIMARY KEY, AdrNrGes VARCHAR(20), ArtikelNr VARCHAR(50), ArtikelKurztext VARCHAR(255),
+  Preis DOUBLE DEFAULT 0,
   GueltigBis DATETIME);
 ALTER TABLE adrSonderPreise ADD COLUMN IF NOT EXISTS ArtikelKurztext VARCHAR(255);
 CREATE TABLE IF NOT EXISTS adrSonderFaktoren (
@@ -155,3 +135,42 @@ CREATE TABLE IF NOT EXISTS adrSonderFaktoren (
   SonderFaktor DOUBLE DEFAULT 0);
 CREATE TABLE IF NOT EXISTS adrVerknuepfungen (
   VerknuepfungsKey VARCHAR(40) PRIMARY KEY, Parent VARCHAR(20), Child VARCHAR(20), Bemerkung VARCHAR(255));
+-- Tables the module stand-ins (stubs/ALVEDORModule) read and write; columns as the address management uses them.
+CREATE TABLE IF NOT EXISTS wflowArten (ArtId INT PRIMARY KEY, Art VARCHAR(100));
+CREATE TABLE IF NOT EXISTS wflowAktivitaeten (
+  AktivitaetenId INT AUTO_INCREMENT PRIMARY KEY, AdrNrGes VARCHAR(20), Vorgang INT, VorgangsNr VARCHAR(50), Art INT, Status INT,
+  Betreff VARCHAR(255), Eigentuemer VARCHAR(100), DatumErfasst DATETIME, DatumAenderung DATETIME, DatumFaellig DATETIME);
+CREATE TABLE IF NOT EXISTS arcBezuege (ID INT AUTO_INCREMENT PRIMARY KEY, Bezugsart INT, BezugsNr VARCHAR(50), Dokument VARCHAR(255));
+CREATE TABLE IF NOT EXISTS Rechnung (
+  RechNr VARCHAR(20) PRIMARY KEY, ProjNr VARCHAR(20), AuftrNr VARCHAR(20), RechArt VARCHAR(20), Betreff VARCHAR(255), AdrKuerz VARCHAR(20),
+  ZahlungStatus INT, Mahnstatus INT, BruttoWert DECIMAL(19,4), ZahlBetr DECIMAL(19,4), RestBetrag DECIMAL(19,4),
+  MahnDat1 DATETIME, MahnDat2 DATETIME, MahnDat3 DATETIME, MahnDat4 DATETIME, ErstDat DATETIME, ErhRech VARCHAR(50));
+CREATE TABLE IF NOT EXISTS Angebot (
+  AngebotsNr VARCHAR(20) PRIMARY KEY, ProjektNr VARCHAR(20), Betreff VARCHAR(255), AngArt VARCHAR(20), AngAdresse VARCHAR(20),
+  AngStatus INT, AAngStatus INT, BAngStatus INT, ErstellungsDatum DATETIME);
+CREATE TABLE IF NOT EXISTS WartAnlagen (
+  AnlagenNr VARCHAR(20) PRIMARY KEY, Bezeichnung VARCHAR(255), AnlagenAdr VARCHAR(20), EigentuemerAdr VARCHAR(20), MieterAdr VARCHAR(20),
+  HausverwalterAdr VARCHAR(20), HausmeisterAdr VARCHAR(20), PaechterAdr VARCHAR(20), RechnungsAdr VARCHAR(20), Brennstoffart VARCHAR(50),
+  Selekt VARCHAR(50), AbteilungsNr INT);
+CREATE TABLE IF NOT EXISTS WartGeraeteEbenen (ID INT AUTO_INCREMENT PRIMARY KEY, AnlagenNr VARCHAR(20), Ebene INT, EbeneBeschr VARCHAR(255));
+CREATE TABLE IF NOT EXISTS benWildcards (ID INT AUTO_INCREMENT PRIMARY KEY, Anmeldekuerzel VARCHAR(50), Art VARCHAR(20), Wildcard VARCHAR(100));
+CREATE TABLE IF NOT EXISTS SonderFaktorKostenarten (
+  KostenArt INT PRIMARY KEY, Bezeichnung VARCHAR(100), Material VARCHAR(50), MaterialFaktor DOUBLE, Lohn DOUBLE);
+
+-- Address management (005) beyond the address server: preferred days, status texts, history, order positions, discount groups.
+CREATE TABLE IF NOT EXISTS adrWunschtermin (
+  AdrNrGes VARCHAR(20) PRIMARY KEY, Montag BOOLEAN, MontagArt INT, Dienstag BOOLEAN, DienstagArt INT,
+  Mittwoch BOOLEAN, MittwochArt INT, Donnerstag BOOLEAN, DonnerstagArt INT, Freitag BOOLEAN, FreitagArt INT,
+  Samstag BOOLEAN, SamstagArt INT, Sonntag BOOLEAN, SonntagArt INT, Gueltigkeit BOOLEAN,
+  GueltigkeitVon DATETIME, GueltigkeitBis DATETIME);
+CREATE TABLE IF NOT EXISTS ProjektStatus (Id INT PRIMARY KEY, ProjektstatusText VARCHAR(100));
+CREATE TABLE IF NOT EXISTS RegieStatus (Id INT PRIMARY KEY, RegiestatusText VARCHAR(100));
+CREATE TABLE IF NOT EXISTS HistRech (RechNr VARCHAR(20) PRIMARY KEY, AdrKuerz VARCHAR(20));
+CREATE TABLE IF NOT EXISTS HistRechFw (ID INT AUTO_INCREMENT PRIMARY KEY, RechNr VARCHAR(20));
+CREATE TABLE IF NOT EXISTS HistAuftr (
+  ProjNr VARCHAR(20) PRIMARY KEY, ProjAdr VARCHAR(20), RechAdr VARCHAR(20), ArchAdr VARCHAR(20), BauHrAdr VARCHAR(20));
+CREATE TABLE IF NOT EXISTS WartAuftragPos (
+  ID INT AUTO_INCREMENT PRIMARY KEY, PosProj VARCHAR(20), PosGP DECIMAL(19,4), PosSAKZ VARCHAR(1), PosSASZ VARCHAR(1));
+CREATE TABLE IF NOT EXISTS RabTab (RabGr VARCHAR(20) PRIMARY KEY, RabBesch VARCHAR(255), RabWert DOUBLE);
+-- Sales restriction of the orders tab (bnContrl.ini [ProjektVerwaltung] Vertrieb_Restriktion).
+ALTER TABLE Projekt ADD COLUMN IF NOT EXISTS Vertrieb VARCHAR(100);

@@ -21,8 +21,10 @@ namespace C1.Win.C1List
         public Color Color { get; set; }
     }
 
-    public class C1Combo : ComboBox
+    public class C1Combo : ComboBox, System.ComponentModel.ISupportInitialize
     {
+        public void BeginInit() { }
+        public void EndInit() { }
         readonly ToolTip toolTip = new ToolTip();
         readonly List<string[]> rows = new List<string[]>();
         int shownIndex = -1, willChangeTo = -1;

@@ -27,8 +27,10 @@ namespace C1.Win.Calendar
         public bool ShowWeekNumbers { get; set; }
     }
 
-    public class C1DateEdit : DateTimePicker
+    public class C1DateEdit : DateTimePicker, System.ComponentModel.ISupportInitialize
     {
+        public void BeginInit() { }
+        public void EndInit() { }
         bool isNull, droppedDown;
         FormatTypeEnum formatType;
         string customFormat;

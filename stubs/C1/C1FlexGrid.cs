@@ -677,7 +677,8 @@ namespace C1.Win.C1FlexGrid
         }
 
         protected override void OnGotFocus(EventArgs e) { base.OnGotFocus(e); Invalidate(); }
-        protected override void OnLostFocus(EventArgs e) { base.OnLostFocus(e); Invalidate(); }
+        // Mono sends the kill-focus of a window while its form is torn down; the grid passes none on then.
+        protected override void OnLostFocus(EventArgs e) { if (FindForm()?.Disposing == true) return; base.OnLostFocus(e); Invalidate(); }
 
         // ---- ISupportInitialize ----
         public void BeginInit() { initializing = true; }

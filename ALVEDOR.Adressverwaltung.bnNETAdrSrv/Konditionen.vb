@@ -19,10 +19,10 @@ Public Class Konditionen
     Inherits clsAdrListe(Of Kondition)
 
     Public Enum enuSkontoArt
-        Nichts = 0
-        zahlbarInNTagen = 1
-        zahlbarAmNTagDesMonats = 2
-        zahlbarInNWerktagen = 3
+        Nichts = -1
+        zahlbarInNTagen = 0
+        zahlbarAmNTagDesMonats = 1
+        zahlbarInNWerktagen = 2
     End Enum
 
     Public Sub New(ByVal oAdrSrv As clsNETAdrSrv)
@@ -53,7 +53,7 @@ Public Class Konditionen
     End Function
 
     ''' <summary>
-    ''' Writes the term under its number, as a new one when the number is not stored yet.
+    ''' Writes the term under its number, as a new one when the number is not stored yet, and into the list.
     ''' </summary>
     Public Sub Update(ByVal oKondition As Kondition)
         With oKondition
@@ -61,6 +61,8 @@ Public Class Konditionen
                 "SkontoTage", .SkontoTage, "NettoTage", .NettoTage, "SkontoArt", .SkontoArt, "SkontoText", .SkontoText,
                 "SkontoTextAngebot", .SkontoTextAngebot, "SkontoKurzText", .SkontoKurzText, "MahnSperre", .MahnSperre,
                 "NichtSkontoFaehigeKostenArten", .NichtSkontoFaehigeKostenArten, "SkontoUmfang", .SkontoUmfang)
+            Dim i As Integer = lItems.FindIndex(Function(k) k.KonditionsNr = oKondition.KonditionsNr)
+            If i > -1 Then lItems(i) = oKondition
         End With
     End Sub
 End Class

@@ -174,3 +174,6 @@ CREATE TABLE IF NOT EXISTS WartAuftragPos (
 CREATE TABLE IF NOT EXISTS RabTab (RabGr VARCHAR(20) PRIMARY KEY, RabBesch VARCHAR(255), RabWert DOUBLE);
 -- Sales restriction of the orders tab (bnContrl.ini [ProjektVerwaltung] Vertrieb_Restriktion).
 ALTER TABLE Projekt ADD COLUMN IF NOT EXISTS Vertrieb VARCHAR(100);
+-- The payment-terms editor keeps a fixed set of numbered terms (it changes and empties them, never adds one).
+INSERT IGNORE INTO adrKonditionen (KonditionsNr, SkontoArt, SkontoText, SkontoTextAngebot, SkontoKurzText, NichtSkontoFaehigeKostenArten, SkontoUmfang)
+  WITH RECURSIVE n (i) AS (SELECT 0 UNION ALL SELECT i + 1 FROM n WHERE i < 99) SELECT i, -1, '', '', '', '', -1 FROM n;

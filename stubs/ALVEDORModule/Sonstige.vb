@@ -304,15 +304,18 @@ End Namespace
 
 Namespace Global.BnArtOrg
 
-    ''' <summary>Article organisation: catalogue range and article database as last chosen.</summary>
+    ''' <summary>Article organisation: catalogue range as last chosen, article database of the program.</summary>
     Public Class clsDATAC
 
         Public Property KatBereich As String = ""
         Public Property Katbereich_Kompl As String = ""
-        Public Property Database_Name_A As String = ""
+        Public Property Database_Name_A As String = DbPfad(ALVEDOR.Common.bnNETBasis.clsBnNETInit.AppPath, ALVEDOR.Common.bnNETBasis.clsBnNETInit.LoginInfo,
+                                                                   ALVEDOR.Common.bnNETBasis.clsBnNETInit.EigeneGrundDaten, DBArten.Daten)
 
+        ''' <summary>Catalogue choice: the catalogue range entered becomes the current one.</summary>
         Public Sub CallDATAC950(ByVal nLeft As Integer, ByVal nTop As Integer)
-            Aufruf("Artikelorganisation", "CallDATAC950", KatBereich)
+            Dim sBereich As String = InputBox("Katalogbereich:", "Artikelorganisation", KatBereich, nLeft, nTop)
+            If sBereich <> "" Then KatBereich = sBereich : Katbereich_Kompl = sBereich
         End Sub
 
         ''' <summary>Article choice: "Nummer|Kurztext" of the article entered, "" when cancelled.</summary>
@@ -329,10 +332,10 @@ End Namespace
 Namespace Global.bnNetAdrClient
 
     Public Enum enuKonditionsArt
-        KEINE = 0
-        TAGE = 1
-        MONATSTAG = 2
-        WERKTAGE = 3
+        KEINE = -1
+        TAGE = 0
+        MONATSTAG = 1
+        WERKTAGE = 2
     End Enum
 
 End Namespace

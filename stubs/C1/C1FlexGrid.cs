@@ -630,7 +630,7 @@ namespace C1.Win.C1FlexGrid
             {
                 int c = ht.Type == HitTestTypeEnum.RowHeader ? Math.Max(col, Cols.Fixed) : ht.Column;
                 if (SelectionMode == SelectionModeEnum.ListBox && (ModifierKeys & Keys.Control) != 0) Rows[ht.Row].Selected = !Rows[ht.Row].Selected;
-                else if (SelectionMode == SelectionModeEnum.ListBox) foreach (Row r in Rows.list) r.Selected = false;
+                else if (SelectionMode == SelectionModeEnum.ListBox) { foreach (Row r in Rows.list) r.Selected = false; Rows[ht.Row].Selected = true; }
                 bool multi = (ModifierKeys & Keys.Shift) != 0 && SelectionMode != SelectionModeEnum.Cell && SelectionMode != SelectionModeEnum.Row;
                 if (multi) Select(row, col, ht.Row, c); else Select(ht.Row, c);
                 if (e.Button == MouseButtons.Left && ht.Type == HitTestTypeEnum.Cell && row == ht.Row && col == c)

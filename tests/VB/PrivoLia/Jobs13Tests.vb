@@ -90,4 +90,29 @@ Public Class Jobs13Tests
     Assert.Equal("0049 711 4711", oK(0).Kontakt)
   End Sub
 
+
+  <Fact>
+  Public Sub F3_RabattgruppeAusRabTabWirdNachlass()
+    Dim frm = Oeffnen()
+    frm.tabDetails.SelectedTab = frm.tabDetailsPgZahlungsVereinbarungen
+    frm.tabZahlungsKonditionen.SelectedTab = frm.tabZahlungsKonditionenPgNachlässe
+    Antworten(Sub(dlg)
+                Dim g = CType(dlg.Controls.Find("C1fgRabattGruppen", True)(0), C1FlexGrid)
+                g.Rows(g.FindRow("J13KA01", 1, 0, False)).Selected = True
+                CType(dlg.Controls.Find("btnOK", True)(0), Button).PerformClick()
+              End Sub)
+    frm.C1fgNachlässe.Row = 1
+    frm.oClsAdress.RabattGruppeGet()
+    With frm.C1fgNachlässe
+      Assert.Equal("J13K", .GetData(1, .Cols("Katalog").Index))
+      Assert.Equal("A01", .GetData(1, .Cols("RabattGruppe").Index))
+      Assert.Equal("Dreizehn Gruppe A", .GetData(1, .Cols("Bezeichnung").Index))
+      .SetData(1, .Cols("KundenNachlass").Index, "3,50")
+    End With
+    Assert.True(frm.oClsAdress.AddressSave())
+    Dim oRab As New Rabatte(_srv)
+    oRab.Find(_adr(0).AdrNrGes)
+    Assert.Equal(3.5, oRab(0).Rabatt)
+  End Sub
+
 End Class

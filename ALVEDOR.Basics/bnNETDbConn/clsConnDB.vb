@@ -29,6 +29,27 @@ Namespace bnNETDbConn
       Connection.ExecuteSql(sqlCommand)
     End Sub
 
+    ''' <summary>
+    ''' New SQL with values: each ? in the text takes the next value as a parameter. The wrapper's
+    ''' rewrites of Access SQL are for given SQL and are left out.
+    ''' </summary>
+    Public Sub ExecuteSQL(ByVal sqlCommand As String, ByVal ParamArray werte() As Object)
+      NewCommand(sqlCommand, werte).Execute()
+    End Sub
+
+    ''' <summary>
+    ''' An ADO Command with the values as its parameters, on the wrapper's ADO connection (so inside
+    ''' its transaction). The wrapper keeps that connection private and opens SQL text only.
+    ''' </summary>
+    Friend Function NewCommand(ByVal sqlCommand As String, ByVal werte() As Object) As ADODB.Command
+      Dim adoConnection = GetType(Connection).GetField("_dbCon", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Connection)
+      Dim command As New ADODB.Command With {.ActiveConnection = adoConnection, .CommandText = sqlCommand}
+      For Each wert In werte
+        command.Parameters.Append(command.CreateParameter(, ADODB.DataTypeEnum.adVariant, , , wert))
+      Next
+      Return command
+    End Function
+
     Public Sub Begintrans()
       Connection.Begintrans()
     End Sub

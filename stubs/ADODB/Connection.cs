@@ -122,7 +122,7 @@ namespace ADODB
             }
         }
 
-        /// <summary>Runs one command with parameters @p0.. on the transaction's connection or a connection of its own.</summary>
+        /// <summary>Runs one command with parameters @p0.. (or ?, in order) on the transaction's connection or a connection of its own.</summary>
         internal T Run<T>(string sql, IList<object> args, Func<MySqlCommand, T> work)
         {
             var own = _tx == null ? new MySqlConnection(OpenedConnectionString) : null;

@@ -6,6 +6,7 @@ namespace ADODB
     public enum CursorLocationEnum { adUseNone = 1, adUseServer = 2, adUseClient = 3 }
     public enum ObjectStateEnum { adStateClosed = 0, adStateOpen = 1 }
     public enum AffectEnum { adAffectCurrent = 1, adAffectGroup = 2, adAffectAll = 3 }
+    public enum ParameterDirectionEnum { adParamUnknown = 0, adParamInput = 1, adParamOutput = 2, adParamInputOutput = 3, adParamReturnValue = 4 }
     public enum ResyncEnum { adResyncUnderlyingValues = 1, adResyncAllValues = 2 }
     public enum DataTypeEnum
     {

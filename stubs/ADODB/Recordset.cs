@@ -1,6 +1,6 @@
-// Stand-in for ADODB.Recordset (ADO client cursor, optimistic locking) over MariaDB: the rows are
-// fetched at Open; AddNew/field changes + Update, Delete and Resync go back to the row's table,
-// matched on its key columns or, where the SELECT holds none, on the values read.
+// Stand-in for ADODB.Recordset (ADO client cursor, optimistic locking) over MariaDB: the rows of the
+// SQL text or Command are fetched at Open; AddNew/field changes + Update, Delete and Resync go back
+// to the row's table, matched on its key columns or, where the SELECT holds none, on the values read.
 using System;
 using System.Collections.Generic;
 using System.Data;
@@ -95,10 +95,11 @@ namespace ADODB
 
         public void Open(object Source, object ActiveConnection, CursorTypeEnum CursorType = CursorTypeEnum.adOpenUnspecified, LockTypeEnum LockType = LockTypeEnum.adLockUnspecified, int Options = -1)
         {
-            _con = (Connection)ActiveConnection;
+            var command = Source as Command;
+            _con = command != null ? command.ActiveConnection : (Connection)ActiveConnection;
             var fields = new Fields();
             var rows = new List<Row>();
-            _con.Run(TSql.Translate(Source.ToString()), null, cmd =>
+            _con.Run(TSql.Translate(command != null ? command.CommandText : Source.ToString()), command != null ? command.Values : null, cmd =>
             {
                 using (var reader = cmd.ExecuteReader())
                 {

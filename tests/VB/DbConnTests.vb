@@ -106,6 +106,26 @@ Public Class DbConnTests
   End Sub
 
   <Fact>
+  Public Sub ValuesAsParametersKeepQuotesAndDatesAndNullRules()
+    Dim err As Short = 1
+    Dim von = #12/24/2023 10:05:00 AM#
+    _db.ExecuteSQL("INSERT INTO MontStrgTermine (Kurzbezeichnung, Beschreibung, TerminVon) VALUES (?, ?, ?)", _key, "O'Neill ?", von)
+    Using rs As New clsConnRS With {.Database = _db}
+      rs.SQL("SELECT * FROM MontStrgTermine WHERE Kurzbezeichnung = ? AND Beschreibung = ? AND TerminVon = ?", "param", err, 0, _key, "O'Neill ?", von)
+      Assert.Equal(0, err)
+      Assert.Equal(1, rs.RecordCount)
+      Assert.Equal(von, rs("TerminVon"))
+      Assert.Equal("", rs.Field("TerminBis"))
+      Assert.Equal(0, rs.Field("PictureIndex"))
+      rs.Edit()
+      rs.Field("Beschreibung") = ""
+      rs.Update()
+      rs.SQL("SELECT TerminID FROM MontStrgTermine WHERE Kurzbezeichnung = ? AND Beschreibung IS NULL", "null", err, 0, _key)
+      Assert.Equal(1, rs.RecordCount)
+    End Using
+  End Sub
+
+  <Fact>
   Public Sub RolledBackTransactionLeavesNoRow()
     _db.Begintrans()
     _db.ExecuteSQL("INSERT INTO MontStrgTermine (Kurzbezeichnung) VALUES ('" & _key & "')")

@@ -71,21 +71,14 @@ Public Class Adressen
     ''' The addresses with one of these codes; True when there is one.
     ''' </summary>
     Public Function Find(ByVal aAdrNrGes() As String, ByVal eRange As enuAddressRange) As Boolean
-        Dim aWerte(aAdrNrGes.Length) As Object
-        Dim sIn As String = "{0}"
-        aWerte(0) = ""
-        For i As Integer = 0 To aAdrNrGes.Length - 1
-            sIn &= ", {" & (i + 1).ToString & "}"
-            aWerte(i + 1) = aAdrNrGes(i)
-        Next
-        Return Laden(SQL_ADRESSEN & "AdrNrGes IN (" & sIn & ")" & SQL_ORDER, aWerte)
+        Return Laden(SQL_ADRESSEN & "AdrNrGes IN (''" & String.Concat(Linq.Enumerable.Repeat(", ?", aAdrNrGes.Length)) & ")" & SQL_ORDER, aAdrNrGes)
     End Function
 
     ''' <summary>
     ''' The addresses whose codes lie from sVon to sBis (an empty end leaves that side open).
     ''' </summary>
     Public Function Find(ByVal sVon As String, ByVal sBis As String, ByVal eRange As enuAddressRange) As Boolean
-        Return Laden(SQL_ADRESSEN & "({0} = '' OR AdrNrGes >= {0}) AND ({1} = '' OR AdrNrGes <= {1})" & SQL_ORDER, sVon, sBis)
+        Return Laden(SQL_ADRESSEN & "(? = '' OR AdrNrGes >= ?) AND (? = '' OR AdrNrGes <= ?)" & SQL_ORDER, sVon, sVon, sBis, sBis)
     End Function
 
     ''' <summary>
@@ -95,7 +88,7 @@ Public Class Adressen
         Dim aTerme() As String = sAdrNrA.Split(","c)
         Dim sWhere As String = "1 = 0"
         For i As Integer = 0 To aTerme.Length - 1
-            sWhere &= " OR AdrNrGes LIKE {" & i.ToString & "}"
+            sWhere &= " OR AdrNrGes LIKE ?"
             aTerme(i) &= "%"
         Next
         Laden(SQL_ADRESSEN & sWhere & SQL_ORDER, aTerme)
@@ -111,7 +104,7 @@ Public Class Adressen
         Dim aWerte(aTerme.Length * 2 - 1) As Object
         Dim sWhere As String = "1 = 0"
         For i As Integer = 0 To aTerme.Length - 1
-            sWhere &= " OR AdrNrGes LIKE {" & (2 * i).ToString & "} OR TextRech LIKE {" & (2 * i + 1).ToString & "}"
+            sWhere &= " OR AdrNrGes LIKE ? OR TextRech LIKE ?"
             aWerte(2 * i) = aTerme(i) & "%"
             aWerte(2 * i + 1) = "%" & aTerme(i) & "%"
         Next
@@ -123,7 +116,7 @@ Public Class Adressen
     ''' The addresses whose text search column holds the expression.
     ''' </summary>
     Public Function SearchTextRech(ByVal sSuchBegriff As String, ByVal eRange As enuAddressRange) As Boolean
-        Laden(SQL_ADRESSEN & "TextRech LIKE {0}" & SQL_ORDER, "%" & sSuchBegriff & "%")
+        Laden(SQL_ADRESSEN & "TextRech LIKE ?" & SQL_ORDER, "%" & sSuchBegriff & "%")
         Return True
     End Function
 
@@ -143,12 +136,12 @@ Public Class Adressen
             "(SELECT Ort FROM adrOrte WHERE OrtID = adrAdressen.Ort)", oBeispiel.Ort(0).Ort}
         For i As Integer = 0 To aFelder.Length - 2 Step 2
             If CStr(aFelder(i + 1)) <> "" Then
-                sWhere &= " AND " & CStr(aFelder(i)) & " LIKE {" & lWerte.Count.ToString & "}"
+                sWhere &= " AND " & CStr(aFelder(i)) & " LIKE ?"
                 lWerte.Add(CStr(aFelder(i + 1)) & "%")
             End If
         Next
         If oBeispiel.DebitKreditNr <> -1 Then
-            sWhere &= " AND DebitKreditNr = {" & lWerte.Count.ToString & "}"
+            sWhere &= " AND DebitKreditNr = ?"
             lWerte.Add(oBeispiel.DebitKreditNr)
         End If
         Dim lAlt As New List(Of Adresse)(lItems)
@@ -165,7 +158,7 @@ Public Class Adressen
     ''' </summary>
     Public Sub AdresseEinschraenken(ByVal sEinschraenkung As String)
         Dim lErlaubt As New List(Of String)
-        Using oRS = oAdrSrv.Oeffnen("SELECT AdrNrGes FROM adrAdressen WHERE " & sEinschraenkung.Replace("{", "{{").Replace("}", "}}"))
+        Using oRS = oAdrSrv.Oeffnen("SELECT AdrNrGes FROM adrAdressen WHERE " & sEinschraenkung)
             Do Until oRS.EOF
                 lErlaubt.Add(CStr(oRS.Field("AdrNrGes")))
                 oRS.MoveNext()
@@ -246,7 +239,7 @@ Public Class Adressen
         oAdresse.oAdrSrv = oAdrSrv
         Dim oKontakte As Kontakte = oAdresse.Kontakte
         If oAdresse.AdrNrN < 0 Then
-            Using oRS = oAdrSrv.Oeffnen("SELECT MAX(AdrNrN) AS Nr FROM adrAdressen WHERE AdrNrA = {0}", oAdresse.AdrNrA)
+            Using oRS = oAdrSrv.Oeffnen("SELECT MAX(AdrNrN) AS Nr FROM adrAdressen WHERE AdrNrA = ?", oAdresse.AdrNrA)
                 oAdresse.AdrNrN = If(IsNumeric(oRS.Field("Nr")), CInt(oRS.Field("Nr")) + 1, 1)
             End Using
         End If
@@ -278,7 +271,7 @@ Public Class Adressen
     Public Sub Delete(ByVal nIndex As Integer, Optional ByVal bListOnly As Boolean = False)
         If Not bListOnly Then
             For Each sTabelle In {"adrKontakte", "adrAnsprechpartner", "adrAdressVerteiler", "adrAdressen"}
-                oAdrSrv.Ausfuehren("DELETE FROM " & sTabelle & " WHERE AdrNrGes = {0}", lItems(nIndex).AdrNrGes)
+                oAdrSrv.Ausfuehren("DELETE FROM " & sTabelle & " WHERE AdrNrGes = ?", lItems(nIndex).AdrNrGes)
             Next
         End If
         lItems.RemoveAt(nIndex)
@@ -289,7 +282,7 @@ Public Class Adressen
     ''' </summary>
     Public Function Refresh(Optional ByVal nIndex As Integer = -1) As Boolean
         For i As Integer = If(nIndex = -1, 0, nIndex) To If(nIndex = -1, lItems.Count - 1, nIndex)
-            Using oRS = oAdrSrv.Oeffnen(SQL_ADRESSEN & "AdrNrGes = {0}", lItems(i).AdrNrGes)
+            Using oRS = oAdrSrv.Oeffnen(SQL_ADRESSEN & "AdrNrGes = ?", lItems(i).AdrNrGes)
                 If oRS.EOF Then Return False
                 lItems(i).oAdrSrv = oAdrSrv
                 lItems(i).Uebernehmen(oRS)
@@ -299,7 +292,7 @@ Public Class Adressen
     End Function
 
     Public Sub UpdateLetzterZugriff(ByVal nIndex As Integer, ByVal sUser As String, ByVal dDatum As Date)
-        oAdrSrv.Ausfuehren("UPDATE adrAdressen SET DatumLetzterZugriff = {0}, UserLetzterZugriff = {1} WHERE AdrNrGes = {2}", dDatum, sUser, lItems(nIndex).AdrNrGes)
+        oAdrSrv.Ausfuehren("UPDATE adrAdressen SET DatumLetzterZugriff = ?, UserLetzterZugriff = ? WHERE AdrNrGes = ?", dDatum, sUser, lItems(nIndex).AdrNrGes)
         lItems(nIndex).DatumLetzterZugriff = dDatum.ToString
         lItems(nIndex).UserLetzterZugriff = sUser
     End Sub
@@ -309,7 +302,7 @@ Public Class Adressen
             .HauptKontaktSetzen(0, oKontakt1(0).KontaktID)
             .HauptKontaktSetzen(1, oKontakt2(0).KontaktID)
             .HauptKontaktSetzen(2, oKontakt3(0).KontaktID)
-            oAdrSrv.Ausfuehren("UPDATE adrAdressen SET Kontakt1 = {0}, Kontakt2 = {1}, Kontakt3 = {2} WHERE AdrNrGes = {3}",
+            oAdrSrv.Ausfuehren("UPDATE adrAdressen SET Kontakt1 = ?, Kontakt2 = ?, Kontakt3 = ? WHERE AdrNrGes = ?",
                 .HauptKontaktId(0), .HauptKontaktId(1), .HauptKontaktId(2), .AdrNrGes)
         End With
         Return True
@@ -328,11 +321,11 @@ Public Class Adressen
     End Property
 
     Public Function MoveNext(ByVal sAdrNrA As String, ByVal nAdrNrN As Integer) As Integer
-        Return Bewegen("AdrNrA > {0} OR (AdrNrA = {0} AND AdrNrN > {1})", "AdrNrA, AdrNrN", sAdrNrA, nAdrNrN)
+        Return Bewegen("AdrNrA > ? OR (AdrNrA = ? AND AdrNrN > ?)", "AdrNrA, AdrNrN", sAdrNrA, sAdrNrA, nAdrNrN)
     End Function
 
     Public Function MovePrevious(ByVal sAdrNrA As String, ByVal nAdrNrN As Integer) As Integer
-        Return Bewegen("AdrNrA < {0} OR (AdrNrA = {0} AND AdrNrN < {1})", "AdrNrA DESC, AdrNrN DESC", sAdrNrA, nAdrNrN)
+        Return Bewegen("AdrNrA < ? OR (AdrNrA = ? AND AdrNrN < ?)", "AdrNrA DESC, AdrNrN DESC", sAdrNrA, sAdrNrA, nAdrNrN)
     End Function
 
     ''' <summary>
@@ -367,7 +360,7 @@ Public Class Adressen
                     lText.Add(oKontakt.Name)
                     lText.Add(oKontakt.Kontakt)
                 Next
-                oAdrSrv.Ausfuehren("UPDATE adrAdressen SET TextRech = {0} WHERE AdrNrGes = {1}", String.Join(" ", lText.FindAll(Function(t) t <> "")), .AdrNrGes)
+                oAdrSrv.Ausfuehren("UPDATE adrAdressen SET TextRech = ? WHERE AdrNrGes = ?", String.Join(" ", lText.FindAll(Function(t) t <> "")), .AdrNrGes)
             End With
         Next
         Return True
@@ -411,7 +404,7 @@ Public Class Adressen
     ''' Reads the address's term of payment again.
     ''' </summary>
     Public Function RefreshZahlungsKondition(ByVal nIndex As Integer) As Boolean
-        Using oRS = oAdrSrv.Oeffnen("SELECT Konditionsnummer FROM adrAdressen WHERE AdrNrGes = {0}", lItems(nIndex).AdrNrGes)
+        Using oRS = oAdrSrv.Oeffnen("SELECT Konditionsnummer FROM adrAdressen WHERE AdrNrGes = ?", lItems(nIndex).AdrNrGes)
             If oRS.EOF Then Return False
             lItems(nIndex).ZahlungsKondition = CInt(oRS.Field("Konditionsnummer"))
         End Using

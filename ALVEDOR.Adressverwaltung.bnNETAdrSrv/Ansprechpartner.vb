@@ -54,7 +54,7 @@ Public Class Ansprechpartner
         Get
             If oKontakte Is Nothing Then
                 oKontakte = New Kontakte(oAdrSrv) With {.oAnsprechpartner = Me}
-                If AnsprechpartnerID > -1 Then oKontakte.Laden("SELECT * FROM adrKontakte WHERE AnsprechpartnerID = {0} ORDER BY KontaktID", AnsprechpartnerID)
+                If AnsprechpartnerID > -1 Then oKontakte.Laden("SELECT * FROM adrKontakte WHERE AnsprechpartnerID = ? ORDER BY KontaktID", AnsprechpartnerID)
             End If
             Return oKontakte
         End Get
@@ -107,22 +107,22 @@ Public Class Ansprechpartnern
     ''' The contact persons of an address.
     ''' </summary>
     Public Function Find(ByVal sAdrNrGes As String) As Boolean
-        Return Suchen("AdrNrGes = {0}", sAdrNrGes)
+        Return Suchen("AdrNrGes = ?", sAdrNrGes)
     End Function
 
     ''' <summary>
     ''' The contact person with this ID.
     ''' </summary>
     Public Function Find(ByVal nAnsprechpartnerId As Integer) As Boolean
-        Return Suchen("AnsprechpartnerID = {0}", nAnsprechpartnerId)
+        Return Suchen("AnsprechpartnerID = ?", nAnsprechpartnerId)
     End Function
 
     ''' <summary>
     ''' Deletes the contact person with this ID and its contacts.
     ''' </summary>
     Public Overloads Sub Delete(ByVal nAnsprechpartnerId As Integer)
-        oAdrSrv.Ausfuehren("DELETE FROM adrKontakte WHERE AnsprechpartnerID = {0}", nAnsprechpartnerId)
-        oAdrSrv.Ausfuehren("DELETE FROM adrAnsprechpartner WHERE AnsprechpartnerID = {0}", nAnsprechpartnerId)
+        oAdrSrv.Ausfuehren("DELETE FROM adrKontakte WHERE AnsprechpartnerID = ?", nAnsprechpartnerId)
+        oAdrSrv.Ausfuehren("DELETE FROM adrAnsprechpartner WHERE AnsprechpartnerID = ?", nAnsprechpartnerId)
         lItems.RemoveAll(Function(a) a.AnsprechpartnerID = nAnsprechpartnerId)
     End Sub
 End Class

@@ -49,7 +49,7 @@ Public Class Konditionen
     ''' All terms of payment, or the one with this number.
     ''' </summary>
     Public Function Find(Optional ByVal nKonditionsNr As Integer = -1) As Boolean
-        Return Laden("SELECT * FROM adrKonditionen WHERE {0} = -1 OR KonditionsNr = {0} ORDER BY KonditionsNr", nKonditionsNr)
+        Return Laden("SELECT * FROM adrKonditionen WHERE ? = -1 OR KonditionsNr = ? ORDER BY KonditionsNr", nKonditionsNr, nKonditionsNr)
     End Function
 
     ''' <summary>
@@ -94,7 +94,7 @@ Public Class Rabatte
     End Sub
 
     Public Sub Find(ByVal sAdrNrGes As String)
-        Laden("SELECT * FROM adrRabatt WHERE AdrNrGes = {0} ORDER BY Katalog, RabattGruppe", sAdrNrGes)
+        Laden("SELECT * FROM adrRabatt WHERE AdrNrGes = ? ORDER BY Katalog, RabattGruppe", sAdrNrGes)
     End Sub
 
     Public Sub NewRabatt()
@@ -121,7 +121,7 @@ Public Class Rabatte
     End Function
 
     Public Function Delete(ByVal nIndex As Integer) As Boolean
-        oAdrSrv.Ausfuehren("DELETE FROM adrRabatt WHERE RabattKey = {0}", lItems(nIndex).RabattKey)
+        oAdrSrv.Ausfuehren("DELETE FROM adrRabatt WHERE RabattKey = ?", lItems(nIndex).RabattKey)
         lItems.RemoveAt(nIndex)
         Return True
     End Function
@@ -158,7 +158,7 @@ Public Class SonderPreise
     End Sub
 
     Public Sub Find(ByVal sAdrNrGes As String)
-        Laden("SELECT * FROM adrSonderPreise WHERE AdrNrGes = {0} ORDER BY ArtikelNr", sAdrNrGes)
+        Laden("SELECT * FROM adrSonderPreise WHERE AdrNrGes = ? ORDER BY ArtikelNr", sAdrNrGes)
     End Sub
 
     Public Sub NewSonderPreis()
@@ -182,7 +182,7 @@ Public Class SonderPreise
     End Function
 
     Public Function Delete(ByVal nIndex As Integer) As Boolean
-        oAdrSrv.Ausfuehren("DELETE FROM adrSonderPreise WHERE SonderPreisKey = {0}", lItems(nIndex).SonderPreisKey)
+        oAdrSrv.Ausfuehren("DELETE FROM adrSonderPreise WHERE SonderPreisKey = ?", lItems(nIndex).SonderPreisKey)
         lItems.RemoveAt(nIndex)
         Return True
     End Function
@@ -217,7 +217,7 @@ Public Class SonderFaktoren
     End Sub
 
     Public Function Find(ByVal sAdrNrGes As String) As Boolean
-        Return Laden("SELECT * FROM adrSonderFaktoren WHERE AdrNrGes = {0} ORDER BY KostenArt", sAdrNrGes)
+        Return Laden("SELECT * FROM adrSonderFaktoren WHERE AdrNrGes = ? ORDER BY KostenArt", sAdrNrGes)
     End Function
 
     ''' <summary>
@@ -235,7 +235,7 @@ Public Class SonderFaktoren
     ''' Deletes every factor of the address.
     ''' </summary>
     Public Sub Delete(ByVal sAdrNrGes As String)
-        oAdrSrv.Ausfuehren("DELETE FROM adrSonderFaktoren WHERE AdrNrGes = {0}", sAdrNrGes)
+        oAdrSrv.Ausfuehren("DELETE FROM adrSonderFaktoren WHERE AdrNrGes = ?", sAdrNrGes)
         lItems.RemoveAll(Function(f) f.AdrNrGes = sAdrNrGes)
     End Sub
 End Class

@@ -62,7 +62,7 @@ Public Class Kontakte
     End Sub
 
     Public Sub Find(ByVal sAdrNrGes As String)
-        Laden("SELECT * FROM adrKontakte WHERE AdrNrGes = {0} ORDER BY KontaktID", sAdrNrGes)
+        Laden("SELECT * FROM adrKontakte WHERE AdrNrGes = ? ORDER BY KontaktID", sAdrNrGes)
     End Sub
 
     Friend Overrides Sub Uebernehmen(ByVal oNeu As Kontakt, ByVal oRS As clsConnRS)
@@ -104,7 +104,7 @@ Public Class Kontakte
     End Function
 
     Public Function Delete(ByVal nIndex As Integer) As Boolean
-        oAdrSrv.Ausfuehren("DELETE FROM adrKontakte WHERE KontaktID = {0}", lItems(nIndex).KontaktID)
+        oAdrSrv.Ausfuehren("DELETE FROM adrKontakte WHERE KontaktID = ?", lItems(nIndex).KontaktID)
         lItems.RemoveAt(nIndex)
         Return True
     End Function

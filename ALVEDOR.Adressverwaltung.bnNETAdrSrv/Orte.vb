@@ -60,11 +60,11 @@ Public Class Orte
     ''' The places of this kind whose postcode starts with the text, in the country when one is given.
     ''' </summary>
     Public Function Find(ByVal sPLZ As String, ByVal sLand As String, ByVal nTyp As Ort.enuTyp) As Boolean
-        Return Suchen("PLZ LIKE {0} AND ({1} = '' OR Land = {1}) AND OrtTyp = {2}", sPLZ & "%", sLand, nTyp)
+        Return Suchen("PLZ LIKE ? AND (? = '' OR Land = ?) AND OrtTyp = ?", sPLZ & "%", sLand, sLand, nTyp)
     End Function
 
     Public Function Exists(ByVal sLand As String, ByVal sPLZ As String, ByVal sOrt As String, ByVal nTyp As Ort.enuTyp, ByVal eSearchType As enuSearchType) As Integer
-        Return ErsteId("Land = {0} AND PLZ = {1} AND Ort = {2} AND OrtTyp = {3}", sLand, sPLZ, sOrt, nTyp)
+        Return ErsteId("Land = ? AND PLZ = ? AND Ort = ? AND OrtTyp = ?", sLand, sPLZ, sOrt, nTyp)
     End Function
 
     Public Function AddressCount(ByVal nOrtId As Integer) As Integer

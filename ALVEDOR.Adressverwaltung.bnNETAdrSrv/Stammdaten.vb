@@ -40,7 +40,7 @@ Public MustInherit Class clsStammListe(Of T As {clsStamm, New})
     ''' The entry with this ID, or one empty entry (ID -1) when there is none.
     ''' </summary>
     Friend Sub FindId(ByVal nId As Integer)
-        If oAdrSrv Is Nothing OrElse nId < 0 OrElse Not Suchen(sKey & " = {0}", nId) Then Neu(0)
+        If oAdrSrv Is Nothing OrElse nId < 0 OrElse Not Suchen(sKey & " = ?", nId) Then Neu(0)
     End Sub
 
     ''' <summary>
@@ -56,7 +56,7 @@ Public MustInherit Class clsStammListe(Of T As {clsStamm, New})
     ''' Number of addresses whose column holds this ID.
     ''' </summary>
     Friend Function Anzahl(ByVal sSpalte As String, ByVal nId As Integer) As Integer
-        Using oRS = oAdrSrv.Oeffnen("SELECT COUNT(*) AS Anzahl FROM adrAdressen WHERE " & sSpalte & " = {0}", nId)
+        Using oRS = oAdrSrv.Oeffnen("SELECT COUNT(*) AS Anzahl FROM adrAdressen WHERE " & sSpalte & " = ?", nId)
             Return CInt(oRS.Field("Anzahl"))
         End Using
     End Function
@@ -83,7 +83,7 @@ Public MustInherit Class clsStammListe(Of T As {clsStamm, New})
     End Function
 
     Public Function Delete(ByVal nIndex As Integer) As Boolean
-        oAdrSrv.Ausfuehren("DELETE FROM " & sTabelle & " WHERE " & sKey & " = {0}", lItems(nIndex).Id)
+        oAdrSrv.Ausfuehren("DELETE FROM " & sTabelle & " WHERE " & sKey & " = ?", lItems(nIndex).Id)
         lItems.RemoveAt(nIndex)
         Return True
     End Function
@@ -153,7 +153,7 @@ Public Class Anreden
     ''' The salutations offered for selection.
     ''' </summary>
     Public Function Find() As Boolean
-        Suchen("Status = {0}", Anrede.enuStatus.Active)
+        Suchen("Status = ?", Anrede.enuStatus.Active)
         Return True
     End Function
 
@@ -163,7 +163,7 @@ Public Class Anreden
     End Function
 
     Public Function Exists(ByVal sAnrede As String, ByVal eSearchType As enuSearchType) As Integer
-        Return ErsteId("Anrede = {0}", sAnrede)
+        Return ErsteId("Anrede = ?", sAnrede)
     End Function
 
     Public Function AddressCount(ByVal nAnredeId As Integer) As Integer
@@ -174,7 +174,7 @@ Public Class Anreden
     ''' Takes the deleted letter salutation away from every salutation that suggests it.
     ''' </summary>
     Public Function ResetBriefAnredeId(ByVal nBriefAnredeId As Integer) As Boolean
-        oAdrSrv.Ausfuehren("UPDATE adrAnreden SET BriefAnredeID = -1 WHERE BriefAnredeID = {0}", nBriefAnredeId)
+        oAdrSrv.Ausfuehren("UPDATE adrAnreden SET BriefAnredeID = -1 WHERE BriefAnredeID = ?", nBriefAnredeId)
         For Each oAnrede In lItems.FindAll(Function(a) a.BriefAnredeID = nBriefAnredeId)
             oAnrede.BriefAnredeID = -1
         Next
@@ -244,7 +244,7 @@ Public Class BriefAnreden
     End Sub
 
     Public Function Find() As Boolean
-        Suchen("Status = {0}", BriefAnrede.enuStatus.Active)
+        Suchen("Status = ?", BriefAnrede.enuStatus.Active)
         Return True
     End Function
 
@@ -254,7 +254,7 @@ Public Class BriefAnreden
     End Function
 
     Public Function Exists(ByVal sBriefAnrede As String, ByVal eSearchType As enuSearchType) As Integer
-        Return ErsteId("BriefAnrede = {0}", sBriefAnrede)
+        Return ErsteId("BriefAnrede = ?", sBriefAnrede)
     End Function
 
     Public Function AddressCount(ByVal nBriefAnredeId As Integer) As Integer
@@ -309,12 +309,12 @@ Public Class Selekts
     End Sub
 
     Public Function Find(ByVal nSelektIndex As enuSelektIndex) As Boolean
-        Suchen("SelektIndex = {0}", nSelektIndex)
+        Suchen("SelektIndex = ?", nSelektIndex)
         Return True
     End Function
 
     Public Function Exists(ByVal sSelekt As String, ByVal nSelektIndex As Integer, ByVal eSearchType As enuSearchType) As Integer
-        Return ErsteId("Selekt = {0} AND SelektIndex = {1}", sSelekt, nSelektIndex)
+        Return ErsteId("Selekt = ? AND SelektIndex = ?", sSelekt, nSelektIndex)
     End Function
 
     Public Function AddressCount(ByVal nSelektId As Integer, ByVal nSelektIndex As Integer) As Integer
@@ -370,11 +370,11 @@ Public Class Banken
     ''' All banks, or those whose BIC starts with the text.
     ''' </summary>
     Public Function Find(Optional ByVal sBIC As String = "") As Boolean
-        Return Suchen("BIC LIKE {0}", sBIC & "%") OrElse sBIC = ""
+        Return Suchen("BIC LIKE ?", sBIC & "%") OrElse sBIC = ""
     End Function
 
     Public Function Exists(ByVal sBIC As String, ByVal sBank As String, ByVal eSearchType As enuSearchType) As Integer
-        Return ErsteId("BIC = {0} AND Bank = {1}", sBIC, sBank)
+        Return ErsteId("BIC = ? AND Bank = ?", sBIC, sBank)
     End Function
 
     Public Function AddressCount(ByVal nBankId As Integer) As Integer

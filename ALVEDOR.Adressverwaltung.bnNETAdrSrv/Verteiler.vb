@@ -42,7 +42,7 @@ Public Class Verteilern
     End Sub
 
     Public Function Exists(ByVal sVerteiler As String, ByVal eSearchType As enuSearchType) As Integer
-        Return ErsteId("Verteiler = {0}", sVerteiler)
+        Return ErsteId("Verteiler = ?", sVerteiler)
     End Function
 
     Public Sub NewVerteiler()
@@ -79,7 +79,7 @@ Public Class AdressVerteilern
     ''' The distribution lists of an address.
     ''' </summary>
     Public Function Find(ByVal sAdrNrGes As String) As Boolean
-        Laden(SQL_VERTEILER & "av.AdrNrGes = {0} ORDER BY v.Verteiler", sAdrNrGes)
+        Laden(SQL_VERTEILER & "av.AdrNrGes = ? ORDER BY v.Verteiler", sAdrNrGes)
         Return True
     End Function
 
@@ -87,12 +87,12 @@ Public Class AdressVerteilern
     ''' The addresses on a distribution list.
     ''' </summary>
     Public Function Find(ByVal nVerteilerId As Integer) As Boolean
-        Laden(SQL_VERTEILER & "v.VerteilerID = {0} ORDER BY av.AdrNrGes", nVerteilerId)
+        Laden(SQL_VERTEILER & "v.VerteilerID = ? ORDER BY av.AdrNrGes", nVerteilerId)
         Return True
     End Function
 
     Public Function Exists(ByVal sAdrNrGes As String, ByVal nVerteilerId As Integer, ByVal eSearchType As enuSearchType) As Boolean
-        Using oRS = oAdrSrv.Oeffnen("SELECT AdrNrGes FROM adrAdressVerteiler WHERE AdrNrGes = {0} AND VerteilerId = {1}", sAdrNrGes, nVerteilerId)
+        Using oRS = oAdrSrv.Oeffnen("SELECT AdrNrGes FROM adrAdressVerteiler WHERE AdrNrGes = ? AND VerteilerId = ?", sAdrNrGes, nVerteilerId)
             Return Not oRS.EOF
         End Using
     End Function
@@ -103,7 +103,7 @@ Public Class AdressVerteilern
     End Sub
 
     Public Sub Delete(ByVal sAdrNrGes As String, ByVal nVerteilerId As Integer)
-        oAdrSrv.Ausfuehren("DELETE FROM adrAdressVerteiler WHERE AdrNrGes = {0} AND VerteilerId = {1}", sAdrNrGes, nVerteilerId)
+        oAdrSrv.Ausfuehren("DELETE FROM adrAdressVerteiler WHERE AdrNrGes = ? AND VerteilerId = ?", sAdrNrGes, nVerteilerId)
         lItems.RemoveAll(Function(a) a.AdrNrGes = sAdrNrGes AndAlso a.Verteiler(0).VerteilerID = nVerteilerId)
     End Sub
 

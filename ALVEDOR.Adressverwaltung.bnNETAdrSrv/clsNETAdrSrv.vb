@@ -1,7 +1,6 @@
 ''' <summary>
 ''' The address server: holds the connection to the address database (DBArten.Adressen) that the
-''' collections created with it read and write. The recordset of the database chain takes SQL text
-''' only, so values reach the SQL through Literal alone.
+''' collections created with it read and write.
 ''' </summary>
 Public Class clsNETAdrSrv
     Implements IDisposable
@@ -36,17 +35,17 @@ Public Class clsNETAdrSrv
     End Sub
 
     ''' <summary>
-    ''' Opens a recordset under a key of its own; {0}, {1}, ... in the SQL take the values.
+    ''' Opens a recordset under a key of its own; each ? in the SQL takes the next value.
     ''' </summary>
     Friend Function Oeffnen(ByVal sSQL As String, ByVal ParamArray aWerte() As Object) As clsConnRS
         Dim oRS As New clsConnRS With {.Database = oDB}
         Dim nErr As Short
-        oRS.SQL(Einsetzen(sSQL, aWerte), "AdrSrv" & Threading.Interlocked.Increment(nRecordsetNr).ToString, nErr)
+        oRS.SQL(sSQL, "AdrSrv" & Threading.Interlocked.Increment(nRecordsetNr).ToString, nErr, 0, aWerte)
         Return oRS
     End Function
 
     Friend Sub Ausfuehren(ByVal sSQL As String, ByVal ParamArray aWerte() As Object)
-        oDB.ExecuteSQL(Einsetzen(sSQL, aWerte))
+        oDB.ExecuteSQL(sSQL, aWerte)
     End Sub
 
     ''' <summary>
@@ -55,7 +54,7 @@ Public Class clsNETAdrSrv
     ''' column name, value. Gives the key of the row written.
     ''' </summary>
     Friend Function Schreiben(ByVal sTabelle As String, ByVal sKey As String, ByVal oKey As Object, ByVal ParamArray aPaare() As Object) As Object
-        Using oRS = Oeffnen("SELECT * FROM " & sTabelle & " WHERE " & sKey & " = {0}", oKey)
+        Using oRS = Oeffnen("SELECT * FROM " & sTabelle & " WHERE " & sKey & " = ?", oKey)
             If oRS.EOF Then
                 oRS.AddNew()
                 If TypeOf oKey Is String Then oRS.Field(sKey) = oKey
@@ -68,23 +67,6 @@ Public Class clsNETAdrSrv
             oRS.Update()
             Return oRS.Field(sKey)
         End Using
-    End Function
-
-    Private Shared Function Einsetzen(ByVal sSQL As String, ByVal aWerte() As Object) As String
-        Dim aLiterale(aWerte.Length - 1) As Object
-        For i As Integer = 0 To aWerte.Length - 1
-            aLiterale(i) = Literal(aWerte(i))
-        Next
-        Return String.Format(sSQL, aLiterale)
-    End Function
-
-    Private Shared Function Literal(ByVal oWert As Object) As String
-        If oWert Is Nothing OrElse IsDBNull(oWert) Then Return "NULL"
-        If TypeOf oWert Is String Then Return "'" & CStr(oWert).Replace("'", "''") & "'"
-        If TypeOf oWert Is Date Then Return "'" & CDate(oWert).ToString("yyyy-MM-dd HH:mm:ss") & "'"
-        If TypeOf oWert Is Boolean Then Return If(CBool(oWert), "1", "0")
-        If TypeOf oWert Is [Enum] Then oWert = Convert.ToInt64(oWert)
-        Return Convert.ToString(oWert, Globalization.CultureInfo.InvariantCulture)
     End Function
 
 End Class

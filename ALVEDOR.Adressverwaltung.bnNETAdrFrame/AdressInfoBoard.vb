@@ -20,8 +20,8 @@ Namespace privoLiaInfoBoard.Ui
             Controls.Add(lblInfo)
         End Sub
 
-        ' Rows are read whole and compared here, so no value goes into the SQL text.
-        Private Shared Function Zeilen(ByVal eArt As DBArten, ByVal sSQL As String, ByVal sSpalte As String, ByVal sAdrNrGes As String,
+        ' The rows of the SQL for this address (its ? takes the code), with the columns aWerte.
+        Private Shared Function Zeilen(ByVal eArt As DBArten, ByVal sSQL As String, ByVal sAdrNrGes As String,
                                        ByVal ParamArray aWerte() As String) As List(Of Object())
             Dim oListe As New List(Of Object())
             Dim nErr As Short
@@ -29,11 +29,9 @@ Namespace privoLiaInfoBoard.Ui
                 oConnect.Init(clsBnNETInit.AppPath, clsBnNETInit.LoginInfo, clsBnNETInit.EigeneGrundDaten)
                 oDB.OpenDatabase(oConnect.GetDBPfad(eArt), nErr)
                 oRS.Database = oDB
-                oRS.SQL(sSQL, "InfoBoard", nErr)
+                oRS.SQL(sSQL, "InfoBoard", nErr, 0, sAdrNrGes)
                 Do While nErr = 0 AndAlso Not oRS.EOF
-                    If String.Equals(CStr(oRS.Field(sSpalte)).TrimEnd, sAdrNrGes.TrimEnd, StringComparison.OrdinalIgnoreCase) Then
-                        oListe.Add(aWerte.Select(Function(s) oRS.Field(s)).ToArray)
-                    End If
+                    oListe.Add(aWerte.Select(Function(s) oRS.Field(s)).ToArray)
                     oRS.MoveNext()
                 Loop
                 oDB.CloseDatabase()
@@ -42,10 +40,10 @@ Namespace privoLiaInfoBoard.Ui
         End Function
 
         Public Sub SetAdresskürzel(ByVal sAdrNrGes As String)
-            Dim oRechnungen = Zeilen(DBArten.Journal, "SELECT AdrKuerz, RestBetrag FROM Rechnung", "AdrKuerz", sAdrNrGes, "RestBetrag").
+            Dim oRechnungen = Zeilen(DBArten.Journal, "SELECT RestBetrag FROM Rechnung WHERE AdrKuerz = ?", sAdrNrGes, "RestBetrag").
                 Where(Function(r) CDec(r(0)) > 0).ToList
-            Dim nAngebote As Integer = Zeilen(DBArten.Journal, "SELECT AngAdresse FROM Angebot", "AngAdresse", sAdrNrGes).Count
-            Dim nAktivitäten As Integer = Zeilen(DBArten.WorkFlow, "SELECT AdrNrGes, Status FROM wflowAktivitaeten", "AdrNrGes", sAdrNrGes, "Status").
+            Dim nAngebote As Integer = Zeilen(DBArten.Journal, "SELECT AngAdresse FROM Angebot WHERE AngAdresse = ?", sAdrNrGes).Count
+            Dim nAktivitäten As Integer = Zeilen(DBArten.WorkFlow, "SELECT Status FROM wflowAktivitaeten WHERE AdrNrGes = ?", sAdrNrGes, "Status").
                 Where(Function(r) CInt(r(0)) < 300).Count
             lblInfo.Text = "Offene Rechnungen: " & oRechnungen.Count & " (" & oRechnungen.Sum(Function(r) CDec(r(0))).ToString("N2") & ")" & vbNewLine &
                            "Angebote: " & nAngebote & vbNewLine &

@@ -246,14 +246,8 @@ Public Class clsBnNETRessources
 
             Dim oRS As Object = oAssembly.CreateInstance("ALVEDOR.Basics.bnNETDbConn.clsConnRS")
             oRS.Database = oDB
-            oRS.SQL("SELECT Personal.BenutzerID,Personal.PersonalNr FROM Personal where Personal.BenutzerID is not NULL", "KorrBenutzer", nErr)
-            Do While nErr = 0 AndAlso Not oRS.EOF()
-                If UCase(Trim(CStr(oRS.Field("BenutzerID")))) = UCase(Trim(sBenutzerkuerzel)) Then
-                    sKorrBenutzer = CStr(oRS.Field("PersonalNr"))
-                    Exit Do
-                End If
-                oRS.MoveNext()
-            Loop
+            oRS.SQL("SELECT Personal.PersonalNr FROM Personal WHERE Personal.BenutzerID = ?", "KorrBenutzer", nErr, 0, Trim(sBenutzerkuerzel))
+            If nErr = 0 AndAlso Not oRS.EOF() Then sKorrBenutzer = CStr(oRS.Field("PersonalNr"))
             oRS.Dispose()
         Catch ex As Exception
             clsBnNETErrorLog.ErrorLog(ex, "Benutzer", "Fehler beim Ermitteln der Personalnummer zum Benutzer '" & sBenutzerkuerzel & "'!", MessageBoxIcon.Error)

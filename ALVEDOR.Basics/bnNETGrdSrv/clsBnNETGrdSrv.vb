@@ -14,7 +14,7 @@ Namespace bnNETGrdSrv
     Public Class clsBnNETGrdSrv
         Implements IDisposable
 
-        Private Const SQL_GRDFELDE As String = "SELECT GrdNummer, GrdInhalt FROM GrdFelde"
+        Private Const SQL_GRDFELDE As String = "SELECT GrdNummer, GrdInhalt FROM GrdFelde WHERE GrdNummer = ?"
 
         Private m_sDbPfad As String = ""
 
@@ -32,15 +32,6 @@ Namespace bnNETGrdSrv
             End Try
         End Function
 
-        ' The key is looked up in the rows read, so no value goes into the SQL text.
-        Private Function Suchen(ByVal oRS As clsConnRS, ByVal sFeld As String) As Boolean
-            Do Until oRS.EOF
-                If String.Equals(CStr(oRS.Field("GrdNummer")), sFeld, StringComparison.OrdinalIgnoreCase) Then Return True
-                oRS.MoveNext()
-            Loop
-            Return False
-        End Function
-
         ''' <summary>The value stored under sFeld; "" when there is none.</summary>
         Public Function Lesen(ByVal sFeld As String, Optional ByVal eFeldtyp As enumFeldtyp = enumFeldtyp.As_String) As String
             Dim nErr As Short
@@ -48,8 +39,8 @@ Namespace bnNETGrdSrv
                 oDB.OpenDatabase(m_sDbPfad, nErr)
                 If nErr <> 0 Then Return ""
                 oRS.Database = oDB
-                oRS.SQL(SQL_GRDFELDE, "GrdFelde", nErr)
-                If nErr <> 0 OrElse Not Suchen(oRS, sFeld) Then Return ""
+                oRS.SQL(SQL_GRDFELDE, "GrdFelde", nErr, 0, sFeld)
+                If nErr <> 0 OrElse oRS.EOF Then Return ""
                 Return CStr(oRS.Field("GrdInhalt"))
             End Using
         End Function
@@ -61,9 +52,9 @@ Namespace bnNETGrdSrv
                 oDB.OpenDatabase(m_sDbPfad, nErr)
                 If nErr <> 0 Then Return False
                 oRS.Database = oDB
-                oRS.SQL(SQL_GRDFELDE, "GrdFelde", nErr)
+                oRS.SQL(SQL_GRDFELDE, "GrdFelde", nErr, 0, sFeld)
                 If nErr <> 0 Then Return False
-                If Suchen(oRS, sFeld) Then
+                If Not oRS.EOF Then
                     oRS.Edit()
                 Else
                     oRS.AddNew()

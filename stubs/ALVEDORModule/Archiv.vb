@@ -41,8 +41,7 @@ Namespace Global.ALVEDOR.Archiv.bnNETArchivSrv
 
         ''' <summary>True when an archive entry refers to the filter's reference.</summary>
         Public Function getArchivItemsVorhanden(ByVal oFilter As clsInitAnzeigefilter) As Boolean
-            Return Zeilen(m_sDbPfad, "SELECT Bezugsart, BezugsNr FROM arcBezuege", "Bezugsart", "BezugsNr").
-                Any(Function(z) CInt(z("Bezugsart")) = oFilter.Bezugsart AndAlso Gleich(z("BezugsNr"), oFilter.BezugsNr))
+            Return Zeilen(m_sDbPfad, "SELECT BezugsNr FROM arcBezuege WHERE Bezugsart = ? AND BezugsNr = ?", {}, oFilter.Bezugsart, oFilter.BezugsNr).Any
         End Function
 
         Public Sub Dispose()

@@ -14,12 +14,12 @@ Namespace Global.JOURNALVERWALTUNG
         Public Function VorgangVorhanden(ByVal sAppPath As String, ByVal sLoginInfo As String, ByVal bEigeneGrundDaten As Boolean,
                                          ByVal nVorgangsArt As Integer, ByVal sAdrNrGes As String, ByVal bMeldung As Boolean) As Boolean
             Dim sJournal As String = DbPfad(sAppPath, sLoginInfo, bEigeneGrundDaten, DBArten.Journal)
-            If Zeilen(sJournal, "SELECT AdrKuerz FROM Rechnung", "AdrKuerz").Any(Function(z) Gleich(z("AdrKuerz"), sAdrNrGes)) Then Return True
-            If Zeilen(sJournal, "SELECT AngAdresse FROM Angebot", "AngAdresse").Any(Function(z) Gleich(z("AngAdresse"), sAdrNrGes)) Then Return True
+            If Zeilen(sJournal, "SELECT AdrKuerz FROM Rechnung WHERE AdrKuerz = ?", {}, sAdrNrGes).Any Then Return True
+            If Zeilen(sJournal, "SELECT AngAdresse FROM Angebot WHERE AngAdresse = ?", {}, sAdrNrGes).Any Then Return True
             For Each eArt As DBArten In {DBArten.Projekt, DBArten.Regie}
                 Dim sTabelle As String = If(eArt = DBArten.Projekt, "Projekt", "Regie")
-                If Zeilen(DbPfad(sAppPath, sLoginInfo, bEigeneGrundDaten, eArt), "SELECT ProjAdr, RechAdr FROM " & sTabelle, "ProjAdr", "RechAdr").
-                    Any(Function(z) Gleich(z("ProjAdr"), sAdrNrGes) OrElse Gleich(z("RechAdr"), sAdrNrGes)) Then Return True
+                If Zeilen(DbPfad(sAppPath, sLoginInfo, bEigeneGrundDaten, eArt), "SELECT ProjAdr FROM " & sTabelle & " WHERE ProjAdr = ? OR RechAdr = ?", {},
+                          sAdrNrGes, sAdrNrGes).Any Then Return True
             Next
             Return False
         End Function

@@ -111,8 +111,8 @@ Namespace Global.BNWARTSRV
             Set(ByVal value As String)
                 m_sAnlagenNr = value
                 clsGeraeteDaten.clsGeraeteEbenen.Clear()
-                For Each z In Zeilen(m_sDbPfad, "SELECT AnlagenNr, Ebene, EbeneBeschr FROM WartGeraeteEbenen ORDER BY Ebene", "AnlagenNr", "EbeneBeschr")
-                    If Gleich(z("AnlagenNr"), value) Then clsGeraeteDaten.clsGeraeteEbenen.Add(New clsGeraeteEbene With {.EbeneBeschr = CStr(z("EbeneBeschr"))})
+                For Each z In Zeilen(m_sDbPfad, "SELECT EbeneBeschr FROM WartGeraeteEbenen WHERE AnlagenNr = ? ORDER BY Ebene", {"EbeneBeschr"}, value)
+                    clsGeraeteDaten.clsGeraeteEbenen.Add(New clsGeraeteEbene With {.EbeneBeschr = CStr(z("EbeneBeschr"))})
                 Next
             End Set
         End Property
@@ -124,13 +124,8 @@ Namespace Global.BNWARTSRV
                 oDB.OpenDatabase(m_sDbPfad, nErr)
                 If nErr <> 0 Then Throw New InvalidOperationException("Wartungsdatenbank nicht erreichbar")
                 oRS.Database = oDB
-                oRS.SQL("SELECT AnlagenNr, AnlagenAdr, RechnungsAdr, AbteilungsNr FROM WartAnlagen", "WartAnlagen", nErr)
-                Dim bGefunden As Boolean = False
-                Do Until bGefunden OrElse oRS.EOF
-                    bGefunden = Gleich(oRS.Field("AnlagenNr"), m_sAnlagenNr)
-                    If Not bGefunden Then oRS.MoveNext()
-                Loop
-                If bGefunden Then
+                oRS.SQL("SELECT AnlagenNr, AnlagenAdr, RechnungsAdr, AbteilungsNr FROM WartAnlagen WHERE AnlagenNr = ?", "WartAnlagen", nErr, 0, m_sAnlagenNr)
+                If Not oRS.EOF Then
                     oRS.Edit()
                 Else
                     oRS.AddNew()

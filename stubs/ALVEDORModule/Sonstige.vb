@@ -116,8 +116,8 @@ Namespace Global.ALVEDOR.Common.Benutzerverwaltung.bnNETBenVerwSrv.Servers
             Dim oBenutzer As New clsBenutzer
             Dim sPfad As String = DbPfad(ALVEDOR.Common.bnNETBasis.clsBnNETInit.AppPath, ALVEDOR.Common.bnNETBasis.clsBnNETInit.LoginInfo,
                                          ALVEDOR.Common.bnNETBasis.clsBnNETInit.EigeneGrundDaten, DBArten.Benutzerverwaltung)
-            For Each z In Zeilen(sPfad, "SELECT Anmeldekuerzel, Art, Wildcard FROM benWildcards", "Anmeldekuerzel", "Art", "Wildcard")
-                If Gleich(z("Anmeldekuerzel"), sBenutzerID) Then oBenutzer.Wildcards.Add(New KeyValuePair(Of String, String)(CStr(z("Art")), CStr(z("Wildcard"))))
+            For Each z In Zeilen(sPfad, "SELECT Art, Wildcard FROM benWildcards WHERE Anmeldekuerzel = ?", {"Art", "Wildcard"}, sBenutzerID)
+                oBenutzer.Wildcards.Add(New KeyValuePair(Of String, String)(CStr(z("Art")), CStr(z("Wildcard"))))
             Next
             Return oBenutzer
         End Function
@@ -293,7 +293,7 @@ Namespace Global.bnAxNETSdfSrv
         Public ReadOnly Property GetSonderFaktoren As String
             Get
                 Return String.Join("|~|", Zeilen(m_sDbPfad, "SELECT KostenArt, Bezeichnung, Material, MaterialFaktor, Lohn FROM SonderFaktorKostenarten ORDER BY KostenArt",
-                                                 "KostenArt", "Bezeichnung", "Material", "MaterialFaktor", "Lohn").
+                                                 {"KostenArt", "Bezeichnung", "Material", "MaterialFaktor", "Lohn"}).
                                    Select(Function(z) String.Join("|", z.Values.Select(Function(v) CStr(v)))))
             End Get
         End Property

@@ -29,7 +29,7 @@ Namespace Global.ALVEDOR.WorkFlow.bnNETWFlowSrv
         End Sub
 
         Friend Function ArtenLesen() As List(Of AktivitaetsArt)
-            Return Zeilen(DbPfadWorkFlow, "SELECT ArtId, Art FROM wflowArten ORDER BY Art", "ArtId", "Art").
+            Return Zeilen(DbPfadWorkFlow, "SELECT ArtId, Art FROM wflowArten ORDER BY Art", {"ArtId", "Art"}).
                 Select(Function(z) New AktivitaetsArt With {.ArtId = CInt(z("ArtId")), .Art = CStr(z("Art"))}).ToList
         End Function
 
@@ -94,8 +94,8 @@ Namespace Global.ALVEDOR.WorkFlow.bnNETWFlowSrv
         Private Function Alle() As List(Of Aktivitaet)
             Dim oArten As Dictionary(Of Integer, String) = m_oSrv.ArtenLesen().ToDictionary(Function(a) a.ArtId, Function(a) a.Art)
             Dim oListe As New List(Of Aktivitaet)
-            For Each z In Zeilen(m_oSrv.DbPfadWorkFlow, SQL_AKTIVITAETEN, "AktivitaetenId", "AdrNrGes", "Vorgang", "VorgangsNr", "Art", "Status",
-                                 "Betreff", "Eigentuemer", "DatumErfasst", "DatumAenderung", "DatumFaellig")
+            For Each z In Zeilen(m_oSrv.DbPfadWorkFlow, SQL_AKTIVITAETEN, {"AktivitaetenId", "AdrNrGes", "Vorgang", "VorgangsNr", "Art", "Status",
+                                 "Betreff", "Eigentuemer", "DatumErfasst", "DatumAenderung", "DatumFaellig"})
                 Dim a As New Aktivitaet With {.AktivitaetenId = CInt(z("AktivitaetenId")), .Vorgang = CInt(z("Vorgang")), .VorgangsNr = CStr(z("VorgangsNr")),
                                               .Status = CInt(z("Status")), .Betreff = CStr(z("Betreff")), .Eigentümer = CStr(z("Eigentuemer")),
                                               .DatumErfasst = CStr(z("DatumErfasst")), .DatumÄnderung = CStr(z("DatumAenderung")), .DatumFaellig = CStr(z("DatumFaellig")),

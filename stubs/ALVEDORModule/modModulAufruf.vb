@@ -33,17 +33,16 @@ Friend Module modModulAufruf
     End Function
 
     ''' <summary>
-    ''' The rows of a query as column -> value. Callers filter the rows themselves, so no value goes
-    ''' into the SQL text.
+    ''' The rows of a query as column -> value; each ? in the SQL takes the next of aWerte.
     ''' </summary>
-    Friend Function Zeilen(ByVal sDbPfad As String, ByVal sSQL As String, ByVal ParamArray aSpalten() As String) As List(Of Dictionary(Of String, Object))
+    Friend Function Zeilen(ByVal sDbPfad As String, ByVal sSQL As String, ByVal aSpalten() As String, ByVal ParamArray aWerte() As Object) As List(Of Dictionary(Of String, Object))
         Dim oListe As New List(Of Dictionary(Of String, Object))
         Dim nErr As Short
         Using oDB As New clsConnDB, oRS As New clsConnRS
             oDB.OpenDatabase(sDbPfad, nErr)
             If nErr <> 0 Then Throw New InvalidOperationException("Datenbank nicht erreichbar: " & sDbPfad)
             oRS.Database = oDB
-            oRS.SQL(sSQL, "Zeilen", nErr)
+            oRS.SQL(sSQL, "Zeilen", nErr, 0, aWerte)
             If nErr <> 0 Then Throw New InvalidOperationException("Abfrage fehlgeschlagen: " & sSQL)
             Do Until oRS.EOF
                 Dim oZeile As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)

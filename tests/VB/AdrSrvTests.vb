@@ -175,7 +175,7 @@ Public Class AdrSrvTests
     Using con As New ALVEDOR.Basics.bnNETDBConnect.DBConnect, db As New ALVEDOR.Basics.bnNETDbConn.clsConnDB
       con.Init(_bnwin, "", False)
       db.OpenDatabase(con.GetDBPfad(ALVEDOR.Basics.bnNETDBConnect.DBArten.Adressen), 0)
-      db.ExecuteSQL("DELETE FROM adrKonditionen WHERE KonditionsNr = " & nNr.ToString)
+      db.ExecuteSQL("DELETE FROM adrKonditionen WHERE KonditionsNr = ?", nNr)
     End Using
     orte.Delete(orte.IndexFromId(nOrtId))
     selekts.Delete(selekts.IndexFromId(nSelektId))

@@ -152,8 +152,8 @@ Public Class DbConnTests
   End Sub
 
   Public Sub Dispose() Implements IDisposable.Dispose
-    _db.ExecuteSQL("DELETE FROM MontStrgPers WHERE PersNr = '" & _key & "'")
-    _db.ExecuteSQL("DELETE FROM MontStrgTermine WHERE Kurzbezeichnung = '" & _key & "'")
+    _db.ExecuteSQL("DELETE FROM MontStrgPers WHERE PersNr = ?", _key)
+    _db.ExecuteSQL("DELETE FROM MontStrgTermine WHERE Kurzbezeichnung = ?", _key)
     _db.Dispose()
   End Sub
 End Class

@@ -95,7 +95,7 @@ Public Class DbConnTests
   Public Sub JoinedSelectWithBareStarAndTrueFalseLiterals()
     Using rs As New clsConnRS With {.Database = _db}
       Dim id = Termin(#3/1/2024#, rs)
-      _db.ExecuteSQL("INSERT INTO MontStrgPers (fkTerminID, PersNr, PersArt) VALUES (" & id & ", '" & _key & "', 1)")
+      _db.ExecuteSQL("INSERT INTO MontStrgPers (fkTerminID, PersNr, PersArt) VALUES (?, ?, 1)", id, _key)
       _db.ExecuteSQL("UPDATE MontStrgTermine SET Private = 'True' WHERE TerminID = " & id)
       rs.SQL("SELECT MontStrgTermine.*, MontStrgPers.PersNr, *FROM MontStrgTermine INNER JOIN MontStrgPers ON MontstrgTermine.TerminID = MontStrgPers.fkTerminID " &
              "WHERE MontStrgPers.PersNr = '" & _key & "' AND CAST(MontStrgTermine.TerminID AS nvarchar) = '" & id & "' AND Private <> 'False';", "join", 0)

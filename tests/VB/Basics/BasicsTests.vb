@@ -22,11 +22,11 @@ Public Class BasicsTests
     Return Path.Combine(dir.FullName, "bnwin")
   End Function
 
-  Private Shared Sub Ausführen(ByVal sql As String)
+  Private Shared Sub Ausführen(ByVal sql As String, ByVal ParamArray werte() As Object)
     Using con As New DBConnect, db As New clsConnDB
       con.Init(AppPath, "1" & vbTab & "test", False)
       db.OpenDatabase(con.GetDBPfad(DBArten.GRD_DB), 0)
-      db.ExecuteSQL(sql)
+      db.ExecuteSQL(sql, werte)
     End Using
   End Sub
 
@@ -40,14 +40,14 @@ Public Class BasicsTests
       Assert.True(grd.Schreiben(_key, enumFeldtyp.Checkbox, "0"))
       Assert.Equal("0", grd.Lesen(_key, enumFeldtyp.Checkbox))
     Finally
-      Ausführen("DELETE FROM GrdFelde WHERE GrdNummer = '" & _key & "'")
+      Ausführen("DELETE FROM GrdFelde WHERE GrdNummer = ?", _key)
     End Try
   End Sub
 
   <Fact>
   Public Sub AbteilungWirdÜberNummerGewählt()
     Dim nr As Integer = 900000 + New Random().Next(99999)
-    Ausführen("INSERT INTO Abteilungen (AbteilungsNr, Bezeichnung) VALUES (" & nr & ", 'ALVEDOR Service " & _key & "')")
+    Ausführen("INSERT INTO Abteilungen (AbteilungsNr, Bezeichnung) VALUES (?, ?)", nr, "ALVEDOR Service " & _key)
     Try
       Dim cbo As New bnNETcboAbteilung
       Using con As New DBConnect
@@ -60,7 +60,7 @@ Public Class BasicsTests
       cbo.bnAbteilungsnummer = "-5"
       Assert.Equal("", cbo.bnAbteilungsnummer)
     Finally
-      Ausführen("DELETE FROM Abteilungen WHERE AbteilungsNr = " & nr)
+      Ausführen("DELETE FROM Abteilungen WHERE AbteilungsNr = ?", nr)
     End Try
   End Sub
 

@@ -206,7 +206,7 @@ Public Class BnNETBasisTests
             clsBnNETRessources.GETKorrBenutzer(sKuerzel, sPersNr, "")
             Assert.Equal("", sPersNr)
         Finally
-            rs.SQL("SELECT * FROM Personal WHERE PersonalNr = 900111", "weg", 0)
+            rs.SQL("SELECT * FROM Personal WHERE PersonalNr = ?", "weg", 0, 0, 900111)
             rs.Delete()
             oDB.CloseDatabase()
         End Try

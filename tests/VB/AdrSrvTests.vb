@@ -2,7 +2,7 @@ Imports System.IO
 Imports ALVEDOR.Adressverwaltung.bnNETAdrSrv
 Imports Xunit
 
-' Runs the address server against the shared MariaDB server (scripts/db-start.sh) with bnwin/bnContrl.ini.
+' Runs the address server against the shared MariaDB server (scripts/db-start.sh) with bnwin/bncontrl.ini.
 Public Class AdrSrvTests
   Implements IDisposable
 

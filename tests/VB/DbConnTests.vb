@@ -3,7 +3,7 @@ Imports ALVEDOR.Basics.bnNETDbConn
 Imports ALVEDOR.Basics.bnNETDBConnect
 Imports Xunit
 
-' Runs clsConnDB/clsConnRS against the shared MariaDB server (scripts/db-start.sh) with the paths of bnwin/bnContrl.ini.
+' Runs clsConnDB/clsConnRS against the shared MariaDB server (scripts/db-start.sh) with the paths of bnwin/bncontrl.ini.
 Public Class DbConnTests
   Implements IDisposable
 

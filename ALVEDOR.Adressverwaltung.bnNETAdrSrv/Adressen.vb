@@ -224,7 +224,7 @@ Public Class Adressen
     End Function
 
     ''' <summary>
-    ''' Writes an address with its contacts (the import's path).
+    ''' Writes an address with its contacts and its places not yet stored (the import's path).
     ''' </summary>
     Public Function Save(ByVal oAdresse As Adresse, ByVal eSave As enuAddressSave, ByVal bInListe As Boolean) As Boolean
         Return Speichern(oAdresse, bInListe, True)
@@ -255,6 +255,12 @@ Public Class Adressen
         For n As Integer = 0 To 2
             Dim nId As Integer = oAdresse.HauptKontaktId(n)
             If nId < -1 AndAlso dNeu.ContainsKey(nId) Then oAdresse.HauptKontaktSetzen(n, dNeu(nId))
+        Next
+        For Each oOrte As Orte In If(bKontakte, {oAdresse.Ort, oAdresse.OrtPstf}, New Orte() {})
+            With oOrte(0)
+                If .OrtId < 0 AndAlso .Ort <> "" Then .OrtId = oOrte.Exists(.Land, .PLZ, .Ort, .Typ, enuSearchType.Exact)
+                If .OrtId < 0 AndAlso .Ort <> "" Then oOrte.Add(oOrte(0))
+            End With
         Next
         oAdrSrv.Schreiben("adrAdressen", "AdrNrGes", oAdresse.AdrNrGes, oAdresse.Spalten())
         If bInListe Then

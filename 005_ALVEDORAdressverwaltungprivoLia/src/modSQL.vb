@@ -180,7 +180,7 @@ Module modSQL
                 "FROM adrAdressen adr, adrOrte, " & _
                 "(SELECT adrAdressen.AdrNrGes, adrSelekts.selekt FROM adrAdressen, adrSelekts WHERE adrAdressen.Selekt1 = adrSelekts.SelektId) selekt1, " & _
                 "(SELECT adrAdressen.AdrNrGes, adrSelekts.selekt FROM adrAdressen, adrSelekts WHERE adrAdressen.Selekt2 = adrSelekts.SelektId) selekt2 " & _
-                "" & sWhere & _
+                "" & If(sWhere = "", "WHERE 1 = 1 ", sWhere) & _
                 "AND adr.AdrNrGes = selekt1.AdrNrGes And adr.AdrNrGes = selekt2.AdrNrGes " & _
                 "AND adr.Ort = adrOrte.OrtId " & _
                 "" & sOrderBy

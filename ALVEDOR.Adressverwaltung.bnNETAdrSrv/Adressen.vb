@@ -120,10 +120,16 @@ Public Class Adressen
     End Function
 
     ''' <summary>
-    ''' The addresses whose text search column holds the expression.
+    ''' The addresses whose text search column holds each of the space-separated words.
     ''' </summary>
     Public Function SearchTextRech(ByVal sSuchBegriff As String, ByVal eRange As enuAddressRange) As Boolean
-        Laden(SQL_ADRESSEN & "TextRech LIKE {0}" & SQL_ORDER, "%" & sSuchBegriff & "%")
+        Dim aTerme() As String = sSuchBegriff.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
+        Dim sWhere As String = "1 = 1"
+        For i As Integer = 0 To aTerme.Length - 1
+            sWhere &= " AND TextRech LIKE {" & i.ToString & "}"
+            aTerme(i) = "%" & aTerme(i) & "%"
+        Next
+        Laden(SQL_ADRESSEN & sWhere & SQL_ORDER, aTerme)
         Return True
     End Function
 
@@ -264,6 +270,7 @@ Public Class Adressen
             If nId < -1 AndAlso dNeu.ContainsKey(nId) Then oAdresse.HauptKontaktSetzen(n, dNeu(nId))
         Next
         oAdrSrv.Schreiben("adrAdressen", "AdrNrGes", oAdresse.AdrNrGes, oAdresse.Spalten())
+        TextRechSchreiben(oAdresse)
         If bInListe Then
             Dim nIndex As Integer = lItems.FindIndex(Function(a) a.AdrNrGes = oAdresse.AdrNrGes)
             If nIndex > -1 Then lItems(nIndex) = oAdresse Else lItems.Add(oAdresse)
@@ -358,20 +365,24 @@ Public Class Adressen
         Dim oAlle As New Adressen(oAdrSrv)
         If oAdresse Is Nothing Then oAlle.Laden(SQL_ADRESSEN & "1 = 1" & SQL_ORDER) Else oAlle.lItems.Add(oAdresse)
         For i As Integer = 0 To oAlle.Count - 1
-            With oAlle(i)
-                RaiseEvent TextRechCreating(.AdrNrGes, i, oAlle.Count)
-                Dim lText As New List(Of String) From {.AdrNrGes, .Name, .Vorname, .Zusatz, .Strasse, .StrassePstf,
-                    .Ort(0).PLZ, .Ort(0).Ort, .BenutzerFeld1, .BenutzerFeld2, .BenutzerFeld3, .BenutzerFeld4, .BenutzerFeld5,
-                    .Hinweis, .InfoText}
-                For Each oKontakt In .Kontakte.lItems
-                    lText.Add(oKontakt.Name)
-                    lText.Add(oKontakt.Kontakt)
-                Next
-                oAdrSrv.Ausfuehren("UPDATE adrAdressen SET TextRech = {0} WHERE AdrNrGes = {1}", String.Join(" ", lText.FindAll(Function(t) t <> "")), .AdrNrGes)
-            End With
+            RaiseEvent TextRechCreating(oAlle(i).AdrNrGes, i, oAlle.Count)
+            TextRechSchreiben(oAlle(i))
         Next
         Return True
     End Function
+
+    Private Sub TextRechSchreiben(ByVal oAdresse As Adresse)
+        With oAdresse
+            Dim lText As New List(Of String) From {.AdrNrGes, .Name, .Vorname, .Zusatz, .Strasse, .StrassePstf,
+                .Ort(0).PLZ, .Ort(0).Ort, .BenutzerFeld1, .BenutzerFeld2, .BenutzerFeld3, .BenutzerFeld4, .BenutzerFeld5,
+                .Hinweis, .InfoText}
+            For Each oKontakt In .Kontakte.lItems
+                lText.Add(oKontakt.Name)
+                lText.Add(oKontakt.Kontakt)
+            Next
+            oAdrSrv.Ausfuehren("UPDATE adrAdressen SET TextRech = {0} WHERE AdrNrGes = {1}", String.Join(" ", lText.FindAll(Function(t) t <> "")), .AdrNrGes)
+        End With
+    End Sub
 
     Public Function UpdateZahlungsKondition(ByVal nIndex As Integer, ByVal nKonditionsNr As Integer, ByVal sUser As String, ByVal dDatum As Date) As Boolean
         lItems(nIndex).ZahlungsKondition = nKonditionsNr

@@ -300,6 +300,7 @@ Partial Class frmPrivoLia
         Me.C1fgAdressen.KeyActionEnter = C1.Win.C1FlexGrid.KeyActionEnum.None
         Me.C1fgAdressen.Location = New System.Drawing.Point(2, 498)
         Me.C1fgAdressen.Name = "C1fgAdressen"
+        Me.C1fgAdressen.Rows.Count = 1
         Me.C1fgAdressen.SelectionMode = C1.Win.C1FlexGrid.SelectionModeEnum.Row
         Me.C1fgAdressen.ShowCellLabels = True
         Me.C1fgAdressen.Size = New System.Drawing.Size(830, 160)

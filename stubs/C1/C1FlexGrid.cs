@@ -335,6 +335,7 @@ namespace C1.Win.C1FlexGrid
         internal void RowsChanged(GridChangedTypeEnum type)
         {
             if (row >= Rows.Count) row = selRow = Rows.Count > Rows.Fixed ? Rows.Count - 1 : -1;
+            if (editor != null && editRow >= Rows.Count) FinishEditing(true);
             LayoutChanged();
             OnGridChanged(type);
         }

@@ -233,6 +233,9 @@ Public Class Adressen
     End Function
 
     Public Function Update(ByVal oAdresse As Adresse, ByVal eSave As enuAddressSave, ByVal bInListe As Boolean) As Boolean
+        ' The form's address knows nothing of its capture; the listed one keeps it.
+        Dim oAlt As Adresse = lItems.Find(Function(a) a.AdrNrGes = oAdresse.AdrNrGes)
+        If oAlt IsNot Nothing AndAlso oAdresse.DatumErfasst = "" Then oAdresse.DatumErfasst = oAlt.DatumErfasst : oAdresse.UserErfasst = oAlt.UserErfasst
         Return Speichern(oAdresse, bInListe, False)
     End Function
 

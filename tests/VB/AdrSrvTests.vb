@@ -2,7 +2,7 @@ Imports System.IO
 Imports ALVEDOR.Adressverwaltung.bnNETAdrSrv
 Imports Xunit
 
-' Runs the address server against the shared MariaDB server (scripts/db-start.sh) with bnwin/bnContrl.ini.
+' Runs the address server against the shared MariaDB server (scripts/db-start.sh) with bnwin/bncontrl.ini.
 Public Class AdrSrvTests
   Implements IDisposable
 
@@ -175,7 +175,7 @@ Public Class AdrSrvTests
     Using con As New ALVEDOR.Basics.bnNETDBConnect.DBConnect, db As New ALVEDOR.Basics.bnNETDbConn.clsConnDB
       con.Init(_bnwin, "", False)
       db.OpenDatabase(con.GetDBPfad(ALVEDOR.Basics.bnNETDBConnect.DBArten.Adressen), 0)
-      db.ExecuteSQL("DELETE FROM adrKonditionen WHERE KonditionsNr = " & nNr.ToString)
+      db.ExecuteSQL("DELETE FROM adrKonditionen WHERE KonditionsNr = ?", nNr)
     End Using
     orte.Delete(orte.IndexFromId(nOrtId))
     selekts.Delete(selekts.IndexFromId(nSelektId))

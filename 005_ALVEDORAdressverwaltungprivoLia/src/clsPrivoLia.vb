@@ -251,7 +251,7 @@ Public Class clsPrivoLia
         ' caller again.
         bNoÜbernahemEvent = False
         Call InitParams(False, False, "", False)
-        Call FormShow(bModal)
+        Return FormShow(bModal)
     End Function
 
     ' Funktion für das Bereitstellen der Adressverwaltungs-Windows
@@ -264,33 +264,33 @@ Public Class clsPrivoLia
     Public Function AdressVerwaltung(ByVal bModal As Boolean, ByVal sAdressen As String) As Boolean
         bNoÜbernahemEvent = False
         Call InitParams(False, False, sAdressen, False)
-        Call FormShow(bModal)
+        Return FormShow(bModal)
     End Function
 
     Public Function AdressVerwaltung(ByVal bModal As Boolean, ByVal sAdressen As String, ByVal bÜbernahme As Boolean) As Boolean
         bNoÜbernahemEvent = False
         ' Unlike the other Boolean overloads, this one shows the contact tab.
         Call InitParams(bÜbernahme, False, sAdressen, True)
-        Call FormShow(bModal)
+        Return FormShow(bModal)
     End Function
 
 
     Public Function AdressVerwaltung(ByVal modal As Boolean, ByVal adressen As String, ByVal uebernahme As Uebernahme) As Boolean
         bNoÜbernahemEvent = False
         Call InitParams(uebernahme, False, adressen, False)
-        Call FormShow(modal)
+        Return FormShow(modal)
     End Function
 
     Public Function AdressVerwaltung(ByVal modal As Boolean, ByVal adressen As String, ByVal uebernahme As Uebernahme, ByVal ansprechpartnerRegisterAnzeigen As Boolean) As Boolean
         bNoÜbernahemEvent = False
         Call InitParams(uebernahme, False, adressen, ansprechpartnerRegisterAnzeigen)
-        Call FormShow(modal)
+        Return FormShow(modal)
     End Function
 
     Public Function AdressVerwaltung(ByVal bModal As Boolean, ByVal sAdressen As String, ByVal bÜbernahme As Boolean, ByVal bTerminAnzeige As Boolean) As Boolean
         bNoÜbernahemEvent = False
         Call InitParams(bÜbernahme, bTerminAnzeige, sAdressen, False)
-        Call FormShow(bModal)
+        Return FormShow(bModal)
     End Function
 
     ' Funktion für das Bereitstellen der Adressverwaltungs-Windows mit übergebener Adress-Number
@@ -303,20 +303,20 @@ Public Class clsPrivoLia
     Public Function AdressVerwaltung(ByVal bModal As Boolean, ByVal bÜbernahme As Boolean) As Boolean
         bNoÜbernahemEvent = False
         Call InitParams(bÜbernahme, False, "", False)
-        Call FormShow(bModal)
+        Return FormShow(bModal)
     End Function
 
     Public Function AdressVerwaltung(ByVal bModal As Boolean, ByVal bÜbernahme As Boolean, ByVal bTerminAnzeige As Boolean) As Boolean
         bNoÜbernahemEvent = False
         Call InitParams(bÜbernahme, bTerminAnzeige, "", False)
-        Call FormShow(bModal)
+        Return FormShow(bModal)
     End Function
 
     Public Function AdressVerwaltung(ByVal bModal As Boolean, ByVal bÜbernahme As Boolean, ByVal bAufragsAufruf As Boolean, ByVal sParam As String) As Boolean
         bNoÜbernahemEvent = False
         ' sParam decides whether the order-takeover menu item is shown.
         Call InitParams(bÜbernahme, False, False, Nothing, "", bAufragsAufruf, False, sParam)
-        Call FormShow(bModal)
+        Return FormShow(bModal)
     End Function
 
     Public Function adressVerwaltungNeuanlage(ByVal modal As Boolean, ByVal adressObjekt As Adresse) As Boolean
@@ -328,13 +328,13 @@ Public Class clsPrivoLia
         ' The second positional argument, True, is neuAnlage. adressObjekt reaches the form as
         ' initAdressObjekt.
         Call Me.InitParams(bÜbernahme, True, bTerminAnzeige, adressObjekt, "", bAufragsAufruf, bImport, "")
-        Call Me.FormShow(modal)
+        Return Me.FormShow(modal)
     End Function
 
     Public Function AdressVerwaltungImport(ByVal bModal As Boolean, ByVal sAdressen As String, ByVal bÜbernahme As Boolean) As Boolean
         bNoÜbernahemEvent = False
         Call InitParams(bÜbernahme, False, False, Nothing, sAdressen, False, True, "")
-        Call FormShow(bModal)
+        Return FormShow(bModal)
     End Function
 
 
@@ -377,7 +377,7 @@ Public Class clsPrivoLia
         End With
     End Sub
 
-    Private Sub FormShow(ByVal bModal As Boolean)
+    Private Function FormShow(ByVal bModal As Boolean) As Boolean
         If bModal Then
             ' The modal field is Nothing after each close, so FormInit creates a fresh dialog.
             ' ShowDialog blocks until that dialog is closed.
@@ -410,7 +410,8 @@ Public Class clsPrivoLia
                 oFrmPrivoLia.Show()
             End If
         End If
-    End Sub
+        Return True
+    End Function
 
     ''' <summary>
     ''' ByRef writes a newly created form back into the WithEvents field, and that assignment is
@@ -513,6 +514,7 @@ Public Class clsPrivoLia
         If nKonditionsNr <> -1 Then
             RaiseEvent KonditionsNrChanged(nKonditionsNr)
         End If
+        Return True
     End Function
 
     Public Function ShowKonditionen(ByVal nKonditionsNr As Integer) As Boolean
@@ -528,6 +530,7 @@ Public Class clsPrivoLia
         If nNewKonditionsNr <> nKonditionsNr Then
             RaiseEvent KonditionsNrChanged(nNewKonditionsNr)
         End If
+        Return True
     End Function
 
     ''' <summary>
@@ -616,6 +619,7 @@ Public Class clsPrivoLia
         ' The dialog is disposed as soon as ShowDialog returns.
         oFrmWunschtermin.Dispose()
         oFrmWunschtermin = Nothing
+        Return True
     End Function
 
 

@@ -113,10 +113,16 @@ Public Class Adressen
     End Function
 
     ''' <summary>
-    ''' The addresses whose text search column holds the expression.
+    ''' The addresses whose text search column holds each of the space-separated words.
     ''' </summary>
     Public Function SearchTextRech(ByVal sSuchBegriff As String, ByVal eRange As enuAddressRange) As Boolean
-        Laden(SQL_ADRESSEN & "TextRech LIKE ?" & SQL_ORDER, "%" & sSuchBegriff & "%")
+        Dim aTerme() As String = sSuchBegriff.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
+        Dim sWhere As String = "1 = 1"
+        For i As Integer = 0 To aTerme.Length - 1
+            sWhere &= " AND TextRech LIKE ?"
+            aTerme(i) = "%" & aTerme(i) & "%"
+        Next
+        Laden(SQL_ADRESSEN & sWhere & SQL_ORDER, aTerme)
         Return True
     End Function
 
@@ -220,6 +226,9 @@ Public Class Adressen
     End Function
 
     Public Function Update(ByVal oAdresse As Adresse, ByVal eSave As enuAddressSave, ByVal bInListe As Boolean) As Boolean
+        ' The form's address knows nothing of its capture; the listed one keeps it.
+        Dim oAlt As Adresse = lItems.Find(Function(a) a.AdrNrGes = oAdresse.AdrNrGes)
+        If oAlt IsNot Nothing AndAlso oAdresse.DatumErfasst = "" Then oAdresse.DatumErfasst = oAlt.DatumErfasst : oAdresse.UserErfasst = oAlt.UserErfasst
         Return Speichern(oAdresse, bInListe, False)
     End Function
 
@@ -263,6 +272,7 @@ Public Class Adressen
             End With
         Next
         oAdrSrv.Schreiben("adrAdressen", "AdrNrGes", oAdresse.AdrNrGes, oAdresse.Spalten())
+        TextRechSchreiben(oAdresse)
         If bInListe Then
             Dim nIndex As Integer = lItems.FindIndex(Function(a) a.AdrNrGes = oAdresse.AdrNrGes)
             If nIndex > -1 Then lItems(nIndex) = oAdresse Else lItems.Add(oAdresse)
@@ -357,20 +367,24 @@ Public Class Adressen
         Dim oAlle As New Adressen(oAdrSrv)
         If oAdresse Is Nothing Then oAlle.Laden(SQL_ADRESSEN & "1 = 1" & SQL_ORDER) Else oAlle.lItems.Add(oAdresse)
         For i As Integer = 0 To oAlle.Count - 1
-            With oAlle(i)
-                RaiseEvent TextRechCreating(.AdrNrGes, i, oAlle.Count)
-                Dim lText As New List(Of String) From {.AdrNrGes, .Name, .Vorname, .Zusatz, .Strasse, .StrassePstf,
-                    .Ort(0).PLZ, .Ort(0).Ort, .BenutzerFeld1, .BenutzerFeld2, .BenutzerFeld3, .BenutzerFeld4, .BenutzerFeld5,
-                    .Hinweis, .InfoText}
-                For Each oKontakt In .Kontakte.lItems
-                    lText.Add(oKontakt.Name)
-                    lText.Add(oKontakt.Kontakt)
-                Next
-                oAdrSrv.Ausfuehren("UPDATE adrAdressen SET TextRech = ? WHERE AdrNrGes = ?", String.Join(" ", lText.FindAll(Function(t) t <> "")), .AdrNrGes)
-            End With
+            RaiseEvent TextRechCreating(oAlle(i).AdrNrGes, i, oAlle.Count)
+            TextRechSchreiben(oAlle(i))
         Next
         Return True
     End Function
+
+    Private Sub TextRechSchreiben(ByVal oAdresse As Adresse)
+        With oAdresse
+            Dim lText As New List(Of String) From {.AdrNrGes, .Name, .Vorname, .Zusatz, .Strasse, .StrassePstf,
+                .Ort(0).PLZ, .Ort(0).Ort, .BenutzerFeld1, .BenutzerFeld2, .BenutzerFeld3, .BenutzerFeld4, .BenutzerFeld5,
+                .Hinweis, .InfoText}
+            For Each oKontakt In .Kontakte.lItems
+                lText.Add(oKontakt.Name)
+                lText.Add(oKontakt.Kontakt)
+            Next
+            oAdrSrv.Ausfuehren("UPDATE adrAdressen SET TextRech = ? WHERE AdrNrGes = ?", String.Join(" ", lText.FindAll(Function(t) t <> "")), .AdrNrGes)
+        End With
+    End Sub
 
     Public Function UpdateZahlungsKondition(ByVal nIndex As Integer, ByVal nKonditionsNr As Integer, ByVal sUser As String, ByVal dDatum As Date) As Boolean
         lItems(nIndex).ZahlungsKondition = nKonditionsNr

@@ -1,0 +1,375 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports ALVEDOR.Adressverwaltung.bnNETAdrSrv
+Imports ALVEDOR.Adressverwaltung.privoLia
+Imports ALVEDOR.Basics
+Imports ALVEDOR.Basics.bnNETGrdSrv
+Imports C1.Win.C1FlexGrid
+Imports Xunit
+
+' Jobs of issue 14 (journal tabs, other modules, preferred days, import, export and print,
+' options) in the running address management: clsPrivoLia opens the main window as its host does
+' (Xvfb display, shared MariaDB server, bnwin/ as AppPath); the tests work its controls, and a
+' timer works the dialogs it opens and answers its message boxes.
+<Collection("bnNETBasis")>
+Public Class Jobs14Tests
+  Implements IDisposable
+
+  Private ReadOnly _srv As New clsNETAdrSrv
+  Private ReadOnly _appPath As String
+  Private ReadOnly _kuerzel As String = "V" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper
+  Private ReadOnly _modulLog As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "log", "Module.log")
+  Private WithEvents _privoLia As New clsPrivoLia
+  Private WithEvents _tmr As New Timer With {.Interval = 100}
+  Private ReadOnly _meldungen As New List(Of String)
+  Private _dialog As Action(Of Form)
+  Private _dialogName As String
+  Private _form As Form
+
+  Public Sub New()
+    Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+    Dim dir = New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+    Do Until Directory.Exists(Path.Combine(dir.FullName, "bnwin"))
+      dir = dir.Parent
+    Loop
+    _appPath = Path.Combine(dir.FullName, "bnwin") & Path.DirectorySeparatorChar
+    _srv.Init(_appPath, "1" & vbTab & "test", False, True)
+    Assert.True(_privoLia.Init(_appPath, "FIRMA" & vbTab & "ADMIN", False, False, "", False))
+    _tmr.Start()
+  End Sub
+
+  Public Sub Dispose() Implements IDisposable.Dispose
+    _privoLia.SchliesseProgramm()
+    _tmr.Stop()
+    Application.DoEvents()
+    For Each sSQL In {"DELETE FROM Rechnung WHERE AdrKuerz LIKE ?", "DELETE FROM Angebot WHERE AngAdresse LIKE ?",
+                      "DELETE FROM Projekt WHERE ProjAdr LIKE ?", "DELETE FROM WartAnlagen WHERE AnlagenAdr LIKE ?",
+                      "DELETE FROM adrWunschtermin WHERE AdrNrGes LIKE ?", "DELETE FROM adrKontakte WHERE AdrNrGes LIKE ?",
+                      "DELETE FROM adrAdressen WHERE AdrNrGes LIKE ?"}
+      Sql(sSQL, _kuerzel & "%")
+    Next
+  End Sub
+
+  Private Sub Sql(ByVal sSQL As String, ByVal ParamArray aWerte() As Object)
+    _srv.GetType.GetMethod("Ausfuehren", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(_srv, New Object() {sSQL, aWerte})
+  End Sub
+
+  ' Stores an address as another workstation would; gives its AdrNrGes.
+  Private Function Anlegen(ByVal sName As String) As String
+    Dim oNeu As New Adressen(_srv)
+    oNeu.NewAdresse()
+    oNeu(0).AdrNrA = _kuerzel
+    oNeu(0).Name = sName
+    Assert.True(oNeu.Add(oNeu(0), Adressen.enuAddressSave.CreateNewAddress, False))
+    Return oNeu(0).AdrNrGes
+  End Function
+
+  ' Opens the main window with these addresses as the host does and waits until it shows them.
+  Private Sub Oeffnen(ByVal sAdressen As String)
+    _privoLia.AdressVerwaltung(False, sAdressen)
+    _form = Warten(Function() Application.OpenForms("frmPrivoLia"))
+    Warten(Function() If(Ctl(Of C1FlexGrid)("C1fgAdressen").Rows.Count > 1 AndAlso Not Ctl(Of TextBox)("txtSuche").Font.Italic, _form, Nothing))
+  End Sub
+
+  Private Function Ctl(Of T As Control)(ByVal sName As String, Optional ByVal oForm As Form = Nothing) As T
+    Return CType(If(oForm, _form).Controls.Find(sName, True)(0), T)
+  End Function
+
+  ' Shows a tab of the detail area and gives its grid.
+  Private Function Register(ByVal sTab As String, ByVal sGrid As String) As C1FlexGrid
+    Dim oTabs As TabControl = Ctl(Of TabControl)("tabDetails")
+    oTabs.SelectedTab = CType(Ctl(Of Control)(sTab), TabPage)
+    Application.DoEvents()
+    Return Ctl(Of C1FlexGrid)(sGrid)
+  End Function
+
+  ' Calls an event handler of the main window as a click of the user does.
+  Private Sub Ereignis(ByVal sHandler As String)
+    _form.GetType.GetMethod(sHandler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(_form, New Object() {_form, EventArgs.Empty})
+    Application.DoEvents()
+  End Sub
+
+  ' Module calls since the test began, as the stand-ins log them.
+  Private Function Modulaufrufe(ByVal nVorher As Integer) As String
+    Return String.Join(vbLf, If(File.Exists(_modulLog), File.ReadAllLines(_modulLog), {}).Skip(nVorher))
+  End Function
+
+  Private Function ModulLogZeilen() As Integer
+    Return If(File.Exists(_modulLog), File.ReadAllLines(_modulLog).Length, 0)
+  End Function
+
+  ' Works the dialog named _dialogName with _dialog, answers message boxes with OK/Yes and keeps their text.
+  Private Sub _tmr_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles _tmr.Tick
+    For Each oForm As Form In Application.OpenForms
+      Dim fText As FieldInfo = oForm.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+      If fText IsNot Nothing AndAlso oForm.Visible Then
+        _meldungen.Add(CStr(fText.GetValue(oForm)))
+        oForm.DialogResult = DialogResult.Yes
+        Return
+      End If
+    Next
+    Dim oDialog As Form = If(_dialog Is Nothing, Nothing, Application.OpenForms(_dialogName))
+    If oDialog IsNot Nothing AndAlso oDialog.Visible Then
+      Dim aDialog = _dialog
+      _dialog = Nothing
+      oDialog.BeginInvoke(Sub() aDialog(oDialog))
+    End If
+  End Sub
+
+  Private Shared Function Warten(Of T As Class)(ByVal fBedingung As Func(Of T)) As T
+    Dim dEnde As Date = Now.AddSeconds(30)
+    Do
+      Application.DoEvents()
+      Dim oErgebnis As T = fBedingung()
+      If oErgebnis IsNot Nothing Then Return oErgebnis
+      Threading.Thread.Sleep(20)
+    Loop While Now < dEnde
+    Throw New TimeoutException()
+  End Function
+
+  ' J1: the invoices tab lists the address's invoices with their payment status; a double click
+  ' opens the invoice journal on the chosen invoice.
+  <Fact>
+  Public Sub J1_RechnungenUndRechnungsjournal()
+    Dim sAdr As String = Anlegen("Rechnung KG")
+    Sql("INSERT INTO Rechnung (RechNr, ProjNr, Betreff, AdrKuerz, ZahlungStatus, Mahnstatus, BruttoWert, ZahlBetr, RestBetrag, ErstDat) VALUES (?, 'P1', 'Heizung', ?, 1, 0, 238, 100, 138, ?)",
+        _kuerzel & "R", sAdr, Today)
+    Oeffnen(sAdr)
+    Dim oGrid As C1FlexGrid = Register("tabDetailsPgRechnungsJournal", "C1fgRechnungen")
+    Assert.Equal(2, oGrid.Rows.Count)
+    Assert.Equal("Teilzahlung eingegangen", CStr(oGrid(1, "Status")))
+    Assert.Equal(138D, CDec(oGrid(1, "Betrag")))
+    Dim nLog As Integer = ModulLogZeilen()
+    oGrid.Row = 1
+    Ereignis("C1fgRechnungen_DoubleClick")
+    Assert.Contains("SHOW(alle_vorgangsarten, " & sAdr & ", " & _kuerzel & "R)", Modulaufrufe(nLog))
+  End Sub
+
+  ' J2: the quotes tab shows each quote with the status text of its project kind.
+  <Fact>
+  Public Sub J2_AngeboteMitStatustext()
+    Dim sAdr As String = Anlegen("Angebot KG")
+    Sql("INSERT INTO Angebot (AngebotsNr, ProjektNr, Betreff, AngArt, AngAdresse, AngStatus, AAngStatus, BAngStatus, ErstellungsDatum) VALUES (?, 'P1', 'Bad', 'P', ?, 1, 1, 1, ?)",
+        _kuerzel & "A", sAdr, Today)
+    Oeffnen(sAdr)
+    Dim oGrid As C1FlexGrid = Register("tabDetailsPgAngebotsJournal", "C1fgAngebote")
+    Assert.Equal(2, oGrid.Rows.Count)
+    Assert.Equal(_kuerzel & "A", CStr(oGrid(1, "AngNr")))
+    Assert.Equal("Auftrag erhalten", CStr(oGrid(1, "Status")))
+  End Sub
+
+  ' J3: the orders tab sums a project's priced positions; its popup starts a new project for the
+  ' address in the project module.
+  <Fact>
+  Public Sub J3_AuftraegeSummeUndNeuesProjekt()
+    Dim sAdr As String = Anlegen("Auftrag KG")
+    Sql("INSERT INTO Projekt (ProjNr, ProjBezeichnung, ProjAnlage, FestPreis, ProjAdr, RechAdr, AuftragStatus, AAuftragStatus, BAuftragStatus) VALUES (?, 'Heizung', ?, 0, ?, ?, 1, 1, 1)",
+        _kuerzel & "P", Today, sAdr, sAdr)
+    Sql("INSERT INTO `Position` (PosProj, PosGP, PosSAKZ, PosSASZ) VALUES (?, 400, 'P', 'N'), (?, 99, 'P', 'J')", _kuerzel & "P", _kuerzel & "P")
+    Try
+      Oeffnen(sAdr)
+      Dim oGrid As C1FlexGrid = Register("tabDetailsPgAuftragsJournal", "C1fgAuftraege")
+      Assert.Equal(2, oGrid.Rows.Count)
+      Assert.Equal(400D, CDec(oGrid(1, "AuftrSumme")))
+      Dim nLog As Integer = ModulLogZeilen()
+      Ereignis("mnuPopUpAufträgeProjektNeu_Click")
+      Assert.Contains("Neuanlage(" & sAdr & ")", Modulaufrufe(nLog))
+    Finally
+      Sql("DELETE FROM `Position` WHERE PosProj = ?", _kuerzel & "P")
+    End Try
+  End Sub
+
+  ' J4, J5: in the demo version the maintenance installations are listed but open no module,
+  ' and the activities tab is gone.
+  <Fact>
+  Public Sub J4_J5_WartungUndAktivitaetenOhneLizenz()
+    Dim sAdr As String = Anlegen("Wartung KG")
+    Sql("INSERT INTO WartAnlagen (AnlagenNr, Bezeichnung, AnlagenAdr, EigentuemerAdr) VALUES (?, 'Therme', ?, ?)", _kuerzel & "W", sAdr, sAdr)
+    Oeffnen(sAdr)
+    Assert.Empty(_form.Controls.Find("tabDetailsPgAktivitaeten", True))
+    Dim oGrid As C1FlexGrid = Register("tabDetailsPgWartung", "C1fgWartungen")
+    Assert.Equal(2, oGrid.Rows.Count)
+    Assert.Equal("A|E", CStr(oGrid(1, "AdressArt")))
+    Dim nLog As Integer = ModulLogZeilen()
+    oGrid.Row = 1
+    Ereignis("C1fgWartungen_DoubleClick")
+    Assert.Equal("", Modulaufrufe(nLog))
+  End Sub
+
+  ' J6 (mended: the board's switch was read under another name): with the info board switched on
+  ' in the base data, the shown address's open invoices appear on it.
+  <Fact>
+  Public Sub J6_InfoboardZeigtOffeneRechnungen()
+    Dim sAdr As String = Anlegen("Infoboard KG")
+    Sql("INSERT INTO Rechnung (RechNr, AdrKuerz, ZahlungStatus, BruttoWert, ZahlBetr, RestBetrag, ErstDat) VALUES (?, ?, 0, 50, 0, 50, ?)", _kuerzel & "I", sAdr, Today)
+    Using oGrd As New clsBnNETGrdSrv
+      oGrd.init(_appPath, "FIRMA" & vbTab & "ADMIN", False, "")
+      Dim sAlt As String = oGrd.Lesen("AdrInfoBoard")
+      oGrd.Schreiben("AdrInfoBoard", bnNETXMLSrv.enumFeldtyp.EigeneFelder, "1")
+      Try
+        Oeffnen(sAdr)
+        Assert.Contains("Offene Rechnungen: 1 (50,00)", Ctl(Of Control)("AdressInfoBoard1").Controls(0).Text)
+      Finally
+        oGrd.Schreiben("AdrInfoBoard", bnNETXMLSrv.enumFeldtyp.EigeneFelder, sAlt)
+      End Try
+    End Using
+  End Sub
+
+  ' J7-J13: the toolbar opens article statistics, history, reports, archive and appointments for
+  ' the shown address; the incoming-invoice book stays off without its licence, the open-items
+  ' list without a FiBu.
+  <Fact>
+  Public Sub J7_J13_ModulKnoepfe()
+    Dim sAdr As String = Anlegen("Module KG")
+    Oeffnen(sAdr)
+    Dim nStart As Integer = ModulLogZeilen(), nLog As Integer = nStart
+    For Each sKnopf In {"btnArtikelStatistik", "btnGeschichte", "btnReport", "btnArchiv", "btnTermine"}
+      Ctl(Of Button)(sKnopf).PerformClick()
+      Warten(Function() If(ModulLogZeilen() > nLog, sKnopf, Nothing))
+      nLog = ModulLogZeilen()
+    Next
+    Dim sLog As String = Modulaufrufe(nStart)
+    For Each sAufruf In {"ShowArtikelStatistik(" & sAdr, "ShowHistory(anzAdresse, " & sAdr, "ShowReport(catAdresse, " & sAdr,
+                         "ShowArchiv(Adressen, " & sAdr, "kalenderShowListe(Adresse, " & sAdr}
+      Assert.Contains(sAufruf, sLog)
+    Next
+    Assert.False(Ctl(Of Button)("btnErBuch").Enabled)
+    Assert.False(Ctl(Of Button)("btnOpListe").Visible)
+  End Sub
+
+  ' J14: the preferred days are stored for the address and shown again with their validity range.
+  <Fact>
+  Public Sub J14_WunschterminSpeichernUndLaden()
+    Dim sAdr As String = _kuerzel & "1"
+    _dialogName = "frmWunschtermin"
+    _dialog = Sub(f)
+                Ctl(Of CheckBox)("chkTuesday", f).Checked = True
+                Ctl(Of RadioButton)("rdbNachmittagsD", f).Checked = True
+                Ctl(Of CheckBox)("chkGueltigkeit", f).Checked = True
+                Ctl(Of Button)("bnnetspeichern", f).PerformClick()
+                f.Close()
+              End Sub
+    Assert.True(_privoLia.ShowWunschtermin(True, sAdr))
+    Dim aGelesen() As Boolean = Nothing
+    Dim sKW As String = ""
+    _dialog = Sub(f)
+                aGelesen = {Ctl(Of CheckBox)("chkTuesday", f).Checked, Ctl(Of RadioButton)("rdbNachmittagsD", f).Checked, Ctl(Of CheckBox)("chkMonday", f).Checked}
+                sKW = Ctl(Of Label)("lblKWVon", f).Text
+                f.Close()
+              End Sub
+    _privoLia.ShowWunschtermin(True, sAdr)
+    Assert.Equal({True, True, False}, aGelesen)
+    Assert.Contains(Globalization.CultureInfo.CurrentCulture.Calendar.GetWeekOfYear(Today, Globalization.CalendarWeekRule.FirstFourDayWeek, DayOfWeek.Monday).ToString, sKW)
+  End Sub
+
+  ' K1: a KlickTel line from the clipboard becomes an address with code, place and phone.
+  <Fact>
+  Public Sub K1_ImportAusZwischenablage()
+    Oeffnen(Anlegen("Import KG"))
+    Clipboard.SetText("Herr" & vbTab & "Klaus" & vbTab & _kuerzel & "Klick" & vbTab & "Klickweg 4" & vbTab & "79106" & vbTab & "Freiburg" & vbTab & "0761 441" & vbCrLf)
+    Ereignis("mnuToolsImportKlickTelFromClipboard_Click")
+    Assert.Contains("1 von 1 Adressen erfolgreich", String.Join("|", _meldungen))
+    Dim oAdr As New Adressen(_srv)
+    Assert.True(oAdr.Find(_kuerzel & "KLICK1", Adressen.enuAddressRange.AdrNrGes))
+    Assert.Equal("Freiburg", oAdr(0).Ort(0).Ort)
+    Assert.Equal("0761 441", oAdr(0).Kontakte(0).Kontakt)
+  End Sub
+
+  ' L1 (mended: the criteria selection with no criteria set built SQL without WHERE): the print
+  ' list goes to the List & Label stand-in with the chosen addresses; "by criteria" with every
+  ' criterion empty runs without an error.
+  <Fact>
+  Public Sub L1_DruckListeUndLeereKriterien()
+    Dim sAusgabe As String = Path.GetTempFileName()
+    Environment.SetEnvironmentVariable("LISTLABEL_OUTPUT", sAusgabe)
+    Dim oOrte As New Orte(_srv), oSelekts As New Selekts(_srv)
+    oOrte.NewOrt()
+    oOrte(0).PLZ = "79999"
+    oOrte(0).Ort = _kuerzel
+    oSelekts.NewSelekt(Selekts.enuSelektIndex.Selekt1)
+    oSelekts(0).Selekt = _kuerzel
+    Dim oNeu As New Adressen(_srv)
+    oNeu.NewAdresse()
+    oNeu(0).AdrNrA = _kuerzel
+    oNeu(0).Ort(0).OrtId = oOrte.Add(oOrte(0))
+    oNeu(0).Selekt1(0).SelektId = oSelekts.Add(oSelekts(0))
+    oNeu(0).Selekt2(0).SelektId = oSelekts(0).SelektId
+    Assert.True(oNeu.Add(oNeu(0), Adressen.enuAddressSave.CreateNewAddress, False))
+    Dim sAdr As String = oNeu(0).AdrNrGes
+    Oeffnen(sAdr)
+    _dialogName = "frmExport"
+    For Each sAuswahl In {"optActiveAddress", "optCriteria"}
+      Dim sOpt As String = sAuswahl
+      _dialog = Sub(f)
+                  Ctl(Of RadioButton)(sOpt, f).Checked = True
+                  Ctl(Of Button)("btnStart", f).PerformClick()
+                End Sub
+      Ctl(Of Button)("btnPrint").PerformClick()
+    Next
+    Assert.Empty(_meldungen)
+    Assert.Equal(2, File.ReadAllLines(sAusgabe).Count(Function(z) z.Contains("Adress_Kuerzel=" & sAdr & ";")))
+    File.Delete(sAusgabe)
+    Sql("DELETE FROM adrOrte WHERE OrtID = ?", oOrte(0).OrtId)
+    Sql("DELETE FROM adrSelekts WHERE SelektID = ?", oSelekts(0).SelektId)
+  End Sub
+
+  ' L8: the main mail addresses of the list go to the clipboard.
+  <Fact>
+  Public Sub L8_MailAdressenInZwischenablage()
+    Dim oNeu As New Adressen(_srv)
+    oNeu.NewAdresse()
+    oNeu(0).AdrNrA = _kuerzel
+    oNeu(0).Name = "Mail KG"
+    oNeu(0).Kontakte.NewKontakt(0)
+    oNeu(0).Kontakte(0).Name = "Mail"
+    oNeu(0).Kontakte(0).Kontakt = "post@" & _kuerzel & ".example"
+    oNeu(0).Kontakte(0).KontaktArt = Kontakt.enuKontaktArt.eMail
+    oNeu(0).Kontakte(0).KontaktID = -4713
+    oNeu(0).Kontakt3(0).KontaktID = -4713
+    Assert.True(oNeu.Save(oNeu(0), Adressen.enuAddressSave.Medium, True))
+    Oeffnen(oNeu(0).AdrNrGes)
+    Clipboard.SetText("-")
+    _dialogName = "frmExport"
+    _dialog = Sub(f)
+                Ctl(Of ComboBox)("cboExportTo", f).SelectedIndex = CInt(frmExportTo.ClipBoardEMail) - 1
+                Ctl(Of RadioButton)("optList", f).Checked = True
+                Ctl(Of Button)("btnStart", f).PerformClick()
+              End Sub
+    Ctl(Of Button)("btnExport").PerformClick()
+    Assert.Contains("post@" & _kuerzel.ToLower & ".example", Clipboard.GetText.ToLower)
+  End Sub
+
+  Private Enum frmExportTo
+    Printer
+    Word
+    CSV
+    Outlook
+    VCard
+    SMS
+    ClipBoardEMail
+  End Enum
+
+  ' O: the options dialog writes the info-board switch into the base data.
+  <Fact>
+  Public Sub O_OptionenSchreibenGrunddaten()
+    Oeffnen(Anlegen("Optionen KG"))
+    Using oGrd As New clsBnNETGrdSrv
+      oGrd.init(_appPath, "FIRMA" & vbTab & "ADMIN", False, "")
+      Dim sAlt As String = oGrd.Lesen("AdrInfoBoard")
+      Try
+        _dialogName = "frmOptions"
+        _dialog = Sub(f)
+                    Ctl(Of CheckBox)("chkInfoboard", f).Checked = sAlt <> "1"
+                    Ctl(Of Button)("btnSave", f).PerformClick()
+                    f.Close()
+                  End Sub
+        _form.GetType.GetMethod("frmPrivoLia_bnButtonClicked", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(_form, New Object() {ALVEDOR.Basics.Controls.bnNETForm.clsBnNETForm.enuButton.Options})
+        Assert.Equal(If(sAlt = "1", "0", "1"), oGrd.Lesen("AdrInfoBoard"))
+      Finally
+        oGrd.Schreiben("AdrInfoBoard", bnNETXMLSrv.enumFeldtyp.EigeneFelder, sAlt)
+      End Try
+    End Using
+  End Sub
+
+End Class

@@ -1,6 +1,6 @@
 Imports ALVEDOR.Basics
 Imports ALVEDOR.Basics.bnNETDBConnect
-Imports ALVEDOR.Basics.bnNETBasis
+Imports ALVEDOR.Common.bnNETBasis
 Imports BnTelPrevent
 Imports BnArtOrg
 Imports sevSoft
@@ -131,6 +131,23 @@ Partial Class clsAdress
     ' Ansprechpartner
     Friend oAnsprechpartner As bnNETAdrSrv.Ansprechpartnern
     Private _AnsprechPartnerChanged As Boolean
+
+#End Region
+
+#Region "Constructor"
+
+    Friend Sub New(ByVal oFrm As frmPrivoLia)
+        oFrmPrivoLia = oFrm
+        oAdrSrv = New bnNETAdrSrv.clsNETAdrSrv
+        oAdrSrv.Init(clsBnNETInit.AppPath, clsBnNETInit.LoginInfo, clsBnNETInit.EigeneGrundDaten, DemoVersion)
+        oFilePath = New bnNETDBConnect.DBConnect
+        oFilePath.Init(clsBnNETInit.AppPath, clsBnNETInit.LoginInfo, clsBnNETInit.EigeneGrundDaten)
+        oRessources = New bnNETBasis.clsBnNETRessources
+        oBnArtOrg = New BnArtOrg.clsDATAC
+        ReDim tAdrArtFarben(3)
+        ReDim tAnschrift(1)
+        GrunddatenLesen()
+    End Sub
 
 #End Region
 

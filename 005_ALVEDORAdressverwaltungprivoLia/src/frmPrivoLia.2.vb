@@ -23,7 +23,6 @@ Partial Friend Class frmPrivoLia
 #Region "Deklaration objektvariablen"
 #End Region
 
-    Public Property bNoEvents As Boolean
 
 #Region "Auftrag"
 #End Region
@@ -85,7 +84,7 @@ Partial Friend Class frmPrivoLia
     ''' swallowed so the rest of the cleanup still runs.
     ''' </summary>
     Private Sub frmPrivoLia_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        ALVEDOR.Basics.bnNETBasis.clsBnNETRegistry.FormToRegistry(Me, "AdressVerwaltung")
+        ALVEDOR.Common.bnNETBasis.clsBnNETRegistry.FormToRegistry(Me, "AdressVerwaltung")
 
         Dim oGrdSrv As New bnNETGrdSrv.clsBnNETGrdSrv
         oGrdSrv.init(ALVEDOR.Common.bnNETBasis.clsBnNETInit.AppPath, ALVEDOR.Common.bnNETBasis.clsBnNETInit.LoginInfo, ALVEDOR.Common.bnNETBasis.clsBnNETInit.EigeneGrundDaten, "")
@@ -239,7 +238,7 @@ Partial Friend Class frmPrivoLia
 
             Init_KontextMenüCursorSetzen()
             Init_GridsInitialisieren()
-            Init_VaillantTexteSetzen()
+            Init_SolteriaTexteSetzen()
 
             ' The combo must already contain at least one item, otherwise setting index 0 throws.
             cboStrassePostfach.SelectedIndex = 0

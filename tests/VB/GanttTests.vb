@@ -1,0 +1,162 @@
+Imports ALVEDOR.Monteursteuerung.bnNetGanttSrv
+Imports Xunit
+
+''' <summary>
+''' Fitter planner (007) on the database, the way the Gantt front end drives it. Rows: appointments
+''' titled "GanttTest ..." in 2093, participants "GT..", employee 97101, order "GT-P1".
+''' </summary>
+<Collection("Gantt")>
+Public Class GanttTests
+    Implements IDisposable
+
+    Private Const PERS As Integer = 97101
+    Private ReadOnly TAG As Date = #3/2/2093#
+    Private ReadOnly oTermine As New clsTermine With {.bNOMSGFORMobMonteur = True}
+    Private ReadOnly oUsers As New clsUsers With {.bohneMSGBoxenService = True}
+
+    Public Sub New()
+        Anmelden()
+        Aufraeumen()
+        oTermine.Init(AppPath, LOGIN, False, False)
+        oUsers.Init(AppPath, LOGIN, False, False)
+    End Sub
+
+    Private Sub Aufraeumen()
+        Sql("DELETE FROM MontStrgPers WHERE PersNr LIKE 'GT%' OR PersNr = @p0 OR fkTerminID IN (SELECT TerminID FROM MontStrgTermine WHERE Kurzbezeichnung LIKE 'GanttTest%')", CStr(PERS))
+        Sql("DELETE FROM MontStrgTerminVerschiebungMM WHERE fkTerminID IN (SELECT TerminID FROM MontStrgTermine WHERE Kurzbezeichnung LIKE 'GanttTest%')")
+        Sql("DELETE FROM Montjourn WHERE TerminID IN (SELECT TerminID FROM MontStrgTermine WHERE Kurzbezeichnung LIKE 'GanttTest%')")
+        Sql("DELETE FROM MontStrgTerminSerie WHERE SerienID IN (SELECT IDSERIE FROM MontStrgTermine WHERE Kurzbezeichnung LIKE 'GanttTest%')")
+        Sql("DELETE FROM MontStrgTermine WHERE Kurzbezeichnung LIKE 'GanttTest%'")
+        Sql("DELETE FROM `Position` WHERE PosProj = 'GT-P1'")
+        Sql("DELETE FROM Personal WHERE PersonalNr = @p0", PERS)
+        Sql("DELETE FROM RegelArbeitsZeit WHERE ID = @p0", PERS)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Aufraeumen()
+    End Sub
+
+    ''' <summary>Creates an appointment through addNew with one participant.</summary>
+    Private Function Anlegen(ByVal sTitel As String, ByVal dVon As Date, ByVal dBis As Date, Optional ByVal sPersNr As String = "GT1") As clsTermin
+        Dim x As New clsTermin With {.Kurzbezeichnung = "GanttTest " & sTitel, .TerminVon = dVon, .TerminBis = dBis, .Typ = "O", .Status = "1", .TypNr = "", .Adresse = ""}
+        Assert.True(oTermine.addNew(x))
+        Assert.True(oUsers.addNew(New clsUser With {.fkTerminID = x.TerminID, .PersNr = sPersNr, .PersArt = 0}))
+        Return x
+    End Function
+
+    Private Function Titel(ByVal t As clsTermine) As List(Of String)
+        Dim l As New List(Of String)
+        For i = 0 To t.Count - 1
+            If t(i).Kurzbezeichnung.StartsWith("GanttTest") Then l.Add(t(i).Kurzbezeichnung.Substring(10))
+        Next
+        Return l
+    End Function
+
+    <Fact>
+    Public Sub Anlegen_MitTeilnehmer_BenutzerAusLogin()
+        Dim x = Anlegen("A", TAG.AddHours(8), TAG.AddHours(10))
+        Assert.True(x.TerminID > 0)
+        Assert.Equal("ADMIN", Wert("SELECT Createuser FROM MontStrgTermine WHERE TerminID = @p0", x.TerminID))
+        Assert.Equal(1L, Wert("SELECT COUNT(*) FROM MontStrgPers WHERE fkTerminID = @p0 AND PersNr = 'GT1'", x.TerminID))
+    End Sub
+
+    <Fact>
+    Public Sub Zeitraum_StatusFilterHaeltDatumsfenster()
+        Anlegen("Maerz", TAG.AddHours(8), TAG.AddHours(10))
+        Dim y = Anlegen("Juni", TAG.AddMonths(3), TAG.AddMonths(3).AddHours(2))
+        Sql("UPDATE MontStrgTermine SET BStatus = 7 WHERE Kurzbezeichnung LIKE 'GanttTest%'")
+        Assert.True(oTermine.Find("", "", "1", "7", TAG.AddDays(-1), TAG.AddDays(1)))
+        Assert.Equal({"Maerz"}, Titel(oTermine))
+        Assert.True(oTermine.Find(TAG.AddDays(-1), TAG.AddDays(1)))
+        Assert.Equal({"Maerz"}, Titel(oTermine))
+    End Sub
+
+    <Fact>
+    Public Sub Person_NurTermineImZeitraum()
+        Anlegen("Drin", TAG.AddHours(8), TAG.AddHours(10))
+        Anlegen("Spaeter", TAG.AddDays(10), TAG.AddDays(10).AddHours(2))
+        Dim sVon = "#" & Format(TAG, "MM\/dd\/yyyy") & "#", sBis = "#" & Format(TAG.AddDays(1), "MM\/dd\/yyyy") & "#"
+        Assert.True(oTermine.Find(New clsUser With {.PersNr = "GT1"}, sVon, sBis))
+        Assert.Equal({"Drin"}, Titel(oTermine))
+    End Sub
+
+    <Fact>
+    Public Sub Verschieben_MitUeberschneidung()
+        Dim a = Anlegen("Erster", TAG.AddHours(8), TAG.AddHours(10))
+        Dim b = Anlegen("Zweiter", TAG.AddHours(13), TAG.AddHours(15))
+        b.TerminVon = TAG.AddHours(9) : b.TerminBis = TAG.AddHours(11)
+        Assert.True(oTermine.SaveAnzeige(b))
+        Assert.Equal(TAG.AddHours(9), Wert("SELECT TerminVon FROM MontStrgTermine WHERE TerminID = @p0", b.TerminID))
+        Dim sText As String = "", iEinzige As Integer
+        Assert.True(oUsers.TerminUeberschneidungenArray({"GT1"}, Nothing, Nothing, b.TerminVon, b.TerminBis, b.TerminID, sText, iEinzige))
+        Assert.Contains("GanttTest Erster", sText)
+    End Sub
+
+    <Fact>
+    Public Sub Loeschen_EntferntTeilnehmer()
+        Dim x = Anlegen("Weg", TAG.AddHours(8), TAG.AddHours(10))
+        Assert.True(oTermine.Delete(x))
+        Assert.Equal(0L, Wert("SELECT COUNT(*) FROM MontStrgTermine WHERE TerminID = @p0", x.TerminID))
+        Assert.Equal(0L, Wert("SELECT COUNT(*) FROM MontStrgPers WHERE fkTerminID = @p0", x.TerminID))
+    End Sub
+
+    <Fact>
+    Public Sub Teilnehmer_SaveAnzeigeAufZeile()
+        Dim x = Anlegen("Zeile", TAG.AddHours(8), TAG.AddHours(10))
+        Dim iID = CInt(Wert("SELECT ID FROM MontStrgPers WHERE fkTerminID = @p0", x.TerminID))
+        oUsers.ohneMSGBoxen = True
+        Assert.True(oUsers.SaveAnzeige(CStr(iID), "GT2", "0"))
+        Assert.Equal("GT2", Wert("SELECT PersNr FROM MontStrgPers WHERE ID = @p0", iID))
+    End Sub
+
+    <Fact>
+    Public Sub Adresse_NurAbHeuteNachParameter()
+        Dim x = Anlegen("Alt", #3/2/2020 8:00 AM#, #3/2/2020 10:00 AM#)
+        Sql("UPDATE MontStrgTermine SET Adresse = 'GTADR' WHERE TerminID = @p0", x.TerminID)
+        Assert.True(oTermine.FindAdresse("GTADR", True, False))
+        Assert.Equal({"Alt"}, Titel(oTermine))
+        oTermine.FindAdresse("GTADR", True, True)
+        Assert.Empty(Titel(oTermine))
+    End Sub
+
+    <Fact>
+    Public Sub SyncStempel()
+        Dim x = Anlegen("Sync", TAG.AddHours(8), TAG.AddHours(10))
+        x.SyncDate = #3/1/2093 7:30:00 AM#
+        x.SyncItemID = "GT-SYNC-" & x.TerminID
+        Assert.True(oTermine.SaveSyncDate(x))
+        Assert.True(oTermine.SaveSyncDateTobit(x))
+        Dim y As New clsTermin With {.SyncItemID = x.SyncItemID}
+        Assert.True(oTermine.FindSyncItemID(y))
+        Assert.Equal({"Sync"}, Titel(oTermine))
+        Assert.Equal(x.SyncDate, oTermine(0).SyncDate)
+    End Sub
+
+    <Fact>
+    Public Sub Geburtstagsserie()
+        Dim sFehler As String = "", sParam As String = ""
+        Assert.True(oTermine.GeburtstagsSerienterminAusPersonalstamm(#5/17/1980#, "GT3", "GanttTest Geburtstag", sFehler, sParam))
+        Assert.Equal(52L, Wert("SELECT COUNT(*) FROM MontStrgTermine WHERE Kurzbezeichnung = 'GanttTest Geburtstag'"))
+        Assert.Equal(52L, Wert("SELECT COUNT(*) FROM MontStrgPers WHERE PersNr = 'GT3'"))
+    End Sub
+
+    <Fact>
+    Public Sub SollZeit_NachTyp()
+        Sql("INSERT INTO `Position` (PosProj, PosSAKZ, PosSASZ, PosUNr, PosAztW, PosAztB, PosMenge, PosAztEH) VALUES ('GT-P1', 'P', 'N', NULL, 30, 60, 2, 'Minuten'), ('GT-P1', 'P', 'N', NULL, 1.5, 0, 2, 'Stunden')")
+        Dim x As New clsTermin With {.Typ = "P", .Art = "M", .TypNr = "GT-P1"}
+        Assert.Equal(6.0!, x.SollZeit, 2)
+    End Sub
+
+    <Fact>
+    Public Sub IstZeit_AusRegelarbeitszeit()
+        Sql("INSERT INTO RegelArbeitsZeit (ID, MonVon1, MonBis1, MonVon2, MonBis2, MonVon3, MonBis3) VALUES (@p0, '07:00', '12:00', '12:30', '16:00', '00:00', '00:00')", PERS)
+        Sql("INSERT INTO Personal (PersonalNr, Name, fkRegelarbeitszeit) VALUES (@p0, 'GanttTest Monteur', @p0)", PERS)
+        Dim x = Anlegen("Ist", TAG.AddHours(9), TAG.AddHours(15), CStr(PERS))
+        Sql("UPDATE MontStrgTermine SET TypNr = 'GT-P1' WHERE TerminID = @p0", x.TerminID)
+        Sql("UPDATE MontStrgPers SET PersArt = 1 WHERE fkTerminID = @p0", x.TerminID)
+        x.TypNr = "GT-P1"
+        ' Whole scheduled day from the appointment's start: 09:00-12:00 and 12:30-16:00.
+        Assert.Equal(6.5!, x.IstZeit, 2)
+    End Sub
+
+End Class

@@ -30,6 +30,9 @@ Public Class GanttTests
         Sql("DELETE FROM `Position` WHERE PosProj = 'GT-P1'")
         Sql("DELETE FROM Personal WHERE PersonalNr = @p0", PERS)
         Sql("DELETE FROM RegelArbeitsZeit WHERE ID = @p0", PERS)
+        Sql("DELETE FROM GrdFelde WHERE GrdNummer IN ('MONTFARBKENNUSE', 'MONTFARBKENN')")
+        Sql("DELETE FROM MontStrgEinstellungen WHERE TextbausteinInhalt = 'GanttTest'")
+        Sql("DELETE FROM adrAdressen WHERE AdrNrGes = 'GTADR1'")
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -157,6 +160,43 @@ Public Class GanttTests
         x.TypNr = "GT-P1"
         ' Whole scheduled day from the appointment's start: 09:00-12:00 and 12:30-16:00.
         Assert.Equal(6.5!, x.IstZeit, 2)
+    End Sub
+
+    <Fact>
+    Public Sub Farbkennzeichnung_NachLieferadresse()
+        Sql("INSERT INTO GrdFelde (GrdNummer, GrdInhalt) VALUES ('MONTFARBKENNUSE', '1'), ('MONTFARBKENN', 'LIEFERADRESSE.BENUTZERFELD1')")
+        Sql("INSERT INTO adrAdressen (AdrNrGes, Name, BenutzerFeld1) VALUES ('GTADR1', 'GanttTest Kunde', 'Wartungskunde')")
+        Sql("INSERT INTO MontStrgEinstellungen (Bezeichnung, Art, HintergrundFarbe, ImageIndex, TextbausteinInhalt) VALUES ('wart*', 3, 3, 5, 'GanttTest')")
+        Dim x As New clsTermin With {.Kurzbezeichnung = "GanttTest Farbe", .TerminVon = TAG.AddHours(8), .TerminBis = TAG.AddHours(9), .Typ = "O", .Status = "1", .Adresse = "GTADR1"}
+        Assert.True(oTermine.addNew(x))
+        Assert.Equal(5, x.FarbkennzeichnungIconIndex)
+        Assert.Equal(5, CInt(Wert("SELECT FarbkennzeichnungIconIndex FROM MontStrgTermine WHERE TerminID = @p0", x.TerminID)))
+    End Sub
+
+    <Fact>
+    Public Sub SMS_ueberGateway()
+        Dim sLog As String = AppPath & "bnNETSMS.log"
+        Dim nVorher As Long = If(IO.File.Exists(sLog), New IO.FileInfo(sLog).Length, 0)
+        Dim oSMS As New clsSMS
+        Assert.True(oSMS.Init(AppPath, LOGIN, False))
+        Assert.True(oSMS.SendSMS("GanttTest Termin verschoben", "+49 170 0000001", False, ""))
+        oSMS.Dispose()
+        Assert.Contains("+49 170 0000001" & vbTab & "GanttTest Termin verschoben", IO.File.ReadAllText(sLog).Substring(CInt(nVorher)))
+    End Sub
+
+    <Fact>
+    Public Sub Verschiebedialog_SpeichertVerschiebung()
+        Dim x = Anlegen("Mobil", TAG.AddHours(8), TAG.AddHours(10))
+        Dim neu As New clsTermin With {.TerminID = x.TerminID, .TerminVon = TAG.AddHours(11), .TerminBis = TAG.AddHours(13), .TypNr = "", .Adresse = "", .Beschreibung = ""}
+        Using f As New frmTerminverschieben With {.TerminALT = New clsTermin With {.TerminID = x.TerminID}, .TerminNEU = neu}
+            f.Show()
+            Windows.Forms.Application.DoEvents()
+            Assert.StartsWith("Achtung Terminverschiebung", f.Controls.Find("txtInterneBemerkung", True)(0).Text)
+            DirectCast(f.Controls.Find("bnnetspeichern", True)(0), Windows.Forms.Button).PerformClick()
+            Assert.Equal(TAG.AddHours(11), f.TerminALT.TerminVon)
+        End Using
+        Assert.Equal(TAG.AddHours(8), Wert("SELECT TerminVonAlt FROM MontStrgTerminVerschiebungMM WHERE fkTerminID = @p0", x.TerminID))
+        Assert.Equal(TAG.AddHours(11), Wert("SELECT TerminVonNeu FROM MontStrgTerminVerschiebungMM WHERE fkTerminID = @p0", x.TerminID))
     End Sub
 
 End Class

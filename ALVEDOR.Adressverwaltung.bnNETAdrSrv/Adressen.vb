@@ -23,6 +23,11 @@ Public Class Adressen
         Medium = 2
     End Enum
 
+    ''' <summary>
+    ''' Raised for each address while TextRecherche builds its text.
+    ''' </summary>
+    Public Event TextRechCreating(ByVal sAdrNrGes As String, ByVal nIndex As Integer, ByVal nCount As Integer)
+
     Private Const SQL_ADRESSEN As String = "SELECT * FROM adrAdressen WHERE "
     Private Const SQL_ORDER As String = " ORDER BY AdrNrA, AdrNrN"
 
@@ -66,21 +71,14 @@ Public Class Adressen
     ''' The addresses with one of these codes; True when there is one.
     ''' </summary>
     Public Function Find(ByVal aAdrNrGes() As String, ByVal eRange As enuAddressRange) As Boolean
-        Dim aWerte(aAdrNrGes.Length) As Object
-        Dim sIn As String = "{0}"
-        aWerte(0) = ""
-        For i As Integer = 0 To aAdrNrGes.Length - 1
-            sIn &= ", {" & (i + 1).ToString & "}"
-            aWerte(i + 1) = aAdrNrGes(i)
-        Next
-        Return Laden(SQL_ADRESSEN & "AdrNrGes IN (" & sIn & ")" & SQL_ORDER, aWerte)
+        Return Laden(SQL_ADRESSEN & "AdrNrGes IN (''" & String.Concat(Linq.Enumerable.Repeat(", ?", aAdrNrGes.Length)) & ")" & SQL_ORDER, aAdrNrGes)
     End Function
 
     ''' <summary>
     ''' The addresses whose codes lie from sVon to sBis (an empty end leaves that side open).
     ''' </summary>
     Public Function Find(ByVal sVon As String, ByVal sBis As String, ByVal eRange As enuAddressRange) As Boolean
-        Return Laden(SQL_ADRESSEN & "({0} = '' OR AdrNrGes >= {0}) AND ({1} = '' OR AdrNrGes <= {1})" & SQL_ORDER, sVon, sBis)
+        Return Laden(SQL_ADRESSEN & "(? = '' OR AdrNrGes >= ?) AND (? = '' OR AdrNrGes <= ?)" & SQL_ORDER, sVon, sVon, sBis, sBis)
     End Function
 
     ''' <summary>
@@ -90,7 +88,7 @@ Public Class Adressen
         Dim aTerme() As String = sAdrNrA.Split(","c)
         Dim sWhere As String = "1 = 0"
         For i As Integer = 0 To aTerme.Length - 1
-            sWhere &= " OR AdrNrGes LIKE {" & i.ToString & "}"
+            sWhere &= " OR AdrNrGes LIKE ?"
             aTerme(i) &= "%"
         Next
         Laden(SQL_ADRESSEN & sWhere & SQL_ORDER, aTerme)
@@ -106,7 +104,7 @@ Public Class Adressen
         Dim aWerte(aTerme.Length * 2 - 1) As Object
         Dim sWhere As String = "1 = 0"
         For i As Integer = 0 To aTerme.Length - 1
-            sWhere &= " OR AdrNrGes LIKE {" & (2 * i).ToString & "} OR TextRech LIKE {" & (2 * i + 1).ToString & "}"
+            sWhere &= " OR AdrNrGes LIKE ? OR TextRech LIKE ?"
             aWerte(2 * i) = aTerme(i) & "%"
             aWerte(2 * i + 1) = "%" & aTerme(i) & "%"
         Next
@@ -118,7 +116,7 @@ Public Class Adressen
     ''' The addresses whose text search column holds the expression.
     ''' </summary>
     Public Function SearchTextRech(ByVal sSuchBegriff As String, ByVal eRange As enuAddressRange) As Boolean
-        Laden(SQL_ADRESSEN & "TextRech LIKE {0}" & SQL_ORDER, "%" & sSuchBegriff & "%")
+        Laden(SQL_ADRESSEN & "TextRech LIKE ?" & SQL_ORDER, "%" & sSuchBegriff & "%")
         Return True
     End Function
 
@@ -138,12 +136,12 @@ Public Class Adressen
             "(SELECT Ort FROM adrOrte WHERE OrtID = adrAdressen.Ort)", oBeispiel.Ort(0).Ort}
         For i As Integer = 0 To aFelder.Length - 2 Step 2
             If CStr(aFelder(i + 1)) <> "" Then
-                sWhere &= " AND " & CStr(aFelder(i)) & " LIKE {" & lWerte.Count.ToString & "}"
+                sWhere &= " AND " & CStr(aFelder(i)) & " LIKE ?"
                 lWerte.Add(CStr(aFelder(i + 1)) & "%")
             End If
         Next
         If oBeispiel.DebitKreditNr <> -1 Then
-            sWhere &= " AND DebitKreditNr = {" & lWerte.Count.ToString & "}"
+            sWhere &= " AND DebitKreditNr = ?"
             lWerte.Add(oBeispiel.DebitKreditNr)
         End If
         Dim lAlt As New List(Of Adresse)(lItems)
@@ -160,7 +158,7 @@ Public Class Adressen
     ''' </summary>
     Public Sub AdresseEinschraenken(ByVal sEinschraenkung As String)
         Dim lErlaubt As New List(Of String)
-        Using oRS = oAdrSrv.Oeffnen("SELECT AdrNrGes FROM adrAdressen WHERE " & sEinschraenkung.Replace("{", "{{").Replace("}", "}}"))
+        Using oRS = oAdrSrv.Oeffnen("SELECT AdrNrGes FROM adrAdressen WHERE " & sEinschraenkung)
             Do Until oRS.EOF
                 lErlaubt.Add(CStr(oRS.Field("AdrNrGes")))
                 oRS.MoveNext()
@@ -175,6 +173,9 @@ Public Class Adressen
             Case enuSortBy.PLZ : fSchluessel = Function(a) a.Ort(0).PLZ
             Case enuSortBy.Ort : fSchluessel = Function(a) a.Ort(0).Ort
             Case enuSortBy.PLZOrt : fSchluessel = Function(a) a.Ort(0).PLZ & " " & a.Ort(0).Ort
+            Case enuSortBy.Anrede : fSchluessel = Function(a) a.Anrede(0).Anrede
+            Case enuSortBy.Selekt1 : fSchluessel = Function(a) a.Selekt1(0).Selekt
+            Case enuSortBy.Selekt2 : fSchluessel = Function(a) a.Selekt2(0).Selekt
             Case enuSortBy.Debitornummer : fSchluessel = Function(a) a.DebitKreditNr.ToString("D10")
             Case Else : fSchluessel = Function(a) a.AdrNrGes
         End Select
@@ -211,36 +212,40 @@ Public Class Adressen
     End Enum
 
     ''' <summary>
-    ''' Writes a new address (its running number is the next free one for its letters).
+    ''' Writes a new address (its running number is the next free one for its letters); the
+    ''' caller stores its contacts afterwards.
     ''' </summary>
     Public Function Add(ByVal oAdresse As Adresse, ByVal eSave As enuAddressSave, ByVal bInListe As Boolean) As Boolean
-        Return Speichern(oAdresse, bInListe)
+        Return Speichern(oAdresse, bInListe, False)
     End Function
 
     Public Function Update(ByVal oAdresse As Adresse, ByVal eSave As enuAddressSave, ByVal bInListe As Boolean) As Boolean
-        Return Speichern(oAdresse, bInListe)
-    End Function
-
-    Public Function Save(ByVal oAdresse As Adresse, ByVal eSave As enuAddressSave, ByVal bInListe As Boolean) As Boolean
-        Return Speichern(oAdresse, bInListe)
+        Return Speichern(oAdresse, bInListe, False)
     End Function
 
     ''' <summary>
-    ''' Writes the address row and its contacts. Contacts with a negative ID are new; a main
-    ''' contact that names such an ID gets the new contact's ID. The address then replaces its
-    ''' entry in the list, or is appended.
+    ''' Writes an address with its contacts (the import's path).
     ''' </summary>
-    Private Function Speichern(ByVal oAdresse As Adresse, ByVal bInListe As Boolean) As Boolean
+    Public Function Save(ByVal oAdresse As Adresse, ByVal eSave As enuAddressSave, ByVal bInListe As Boolean) As Boolean
+        Return Speichern(oAdresse, bInListe, True)
+    End Function
+
+    ''' <summary>
+    ''' Writes the address row, with bKontakte its contacts too. Contacts with a negative ID are
+    ''' new; a main contact that names such an ID gets the new contact's ID. The address then
+    ''' replaces its entry in the list, or is appended.
+    ''' </summary>
+    Private Function Speichern(ByVal oAdresse As Adresse, ByVal bInListe As Boolean, ByVal bKontakte As Boolean) As Boolean
         oAdresse.oAdrSrv = oAdrSrv
         Dim oKontakte As Kontakte = oAdresse.Kontakte
         If oAdresse.AdrNrN < 0 Then
-            Using oRS = oAdrSrv.Oeffnen("SELECT MAX(AdrNrN) AS Nr FROM adrAdressen WHERE AdrNrA = {0}", oAdresse.AdrNrA)
+            Using oRS = oAdrSrv.Oeffnen("SELECT MAX(AdrNrN) AS Nr FROM adrAdressen WHERE AdrNrA = ?", oAdresse.AdrNrA)
                 oAdresse.AdrNrN = If(IsNumeric(oRS.Field("Nr")), CInt(oRS.Field("Nr")) + 1, 1)
             End Using
         End If
         Dim dNeu As New Dictionary(Of Integer, Integer)
         oKontakte.oAdrSrv = oAdrSrv
-        For Each oKontakt In oKontakte.lItems
+        For Each oKontakt In If(bKontakte, oKontakte.lItems, New List(Of Kontakt))
             Dim nAlt As Integer = oKontakt.KontaktID
             oKontakt.AdrNrGes = oAdresse.AdrNrGes
             If nAlt < 0 Then oKontakt.KontaktID = -1
@@ -266,7 +271,7 @@ Public Class Adressen
     Public Sub Delete(ByVal nIndex As Integer, Optional ByVal bListOnly As Boolean = False)
         If Not bListOnly Then
             For Each sTabelle In {"adrKontakte", "adrAnsprechpartner", "adrAdressVerteiler", "adrAdressen"}
-                oAdrSrv.Ausfuehren("DELETE FROM " & sTabelle & " WHERE AdrNrGes = {0}", lItems(nIndex).AdrNrGes)
+                oAdrSrv.Ausfuehren("DELETE FROM " & sTabelle & " WHERE AdrNrGes = ?", lItems(nIndex).AdrNrGes)
             Next
         End If
         lItems.RemoveAt(nIndex)
@@ -277,7 +282,7 @@ Public Class Adressen
     ''' </summary>
     Public Function Refresh(Optional ByVal nIndex As Integer = -1) As Boolean
         For i As Integer = If(nIndex = -1, 0, nIndex) To If(nIndex = -1, lItems.Count - 1, nIndex)
-            Using oRS = oAdrSrv.Oeffnen(SQL_ADRESSEN & "AdrNrGes = {0}", lItems(i).AdrNrGes)
+            Using oRS = oAdrSrv.Oeffnen(SQL_ADRESSEN & "AdrNrGes = ?", lItems(i).AdrNrGes)
                 If oRS.EOF Then Return False
                 lItems(i).oAdrSrv = oAdrSrv
                 lItems(i).Uebernehmen(oRS)
@@ -287,7 +292,7 @@ Public Class Adressen
     End Function
 
     Public Sub UpdateLetzterZugriff(ByVal nIndex As Integer, ByVal sUser As String, ByVal dDatum As Date)
-        oAdrSrv.Ausfuehren("UPDATE adrAdressen SET DatumLetzterZugriff = {0}, UserLetzterZugriff = {1} WHERE AdrNrGes = {2}", dDatum, sUser, lItems(nIndex).AdrNrGes)
+        oAdrSrv.Ausfuehren("UPDATE adrAdressen SET DatumLetzterZugriff = ?, UserLetzterZugriff = ? WHERE AdrNrGes = ?", dDatum, sUser, lItems(nIndex).AdrNrGes)
         lItems(nIndex).DatumLetzterZugriff = dDatum.ToString
         lItems(nIndex).UserLetzterZugriff = sUser
     End Sub
@@ -297,9 +302,112 @@ Public Class Adressen
             .HauptKontaktSetzen(0, oKontakt1(0).KontaktID)
             .HauptKontaktSetzen(1, oKontakt2(0).KontaktID)
             .HauptKontaktSetzen(2, oKontakt3(0).KontaktID)
-            oAdrSrv.Ausfuehren("UPDATE adrAdressen SET Kontakt1 = {0}, Kontakt2 = {1}, Kontakt3 = {2} WHERE AdrNrGes = {3}",
+            oAdrSrv.Ausfuehren("UPDATE adrAdressen SET Kontakt1 = ?, Kontakt2 = ?, Kontakt3 = ? WHERE AdrNrGes = ?",
                 .HauptKontaktId(0), .HauptKontaktId(1), .HauptKontaktId(2), .AdrNrGes)
         End With
+        Return True
+    End Function
+
+    Public ReadOnly Property MoveFirst As Integer
+        Get
+            Return Bewegen("1 = 1", "AdrNrA, AdrNrN")
+        End Get
+    End Property
+
+    Public ReadOnly Property MoveLast As Integer
+        Get
+            Return Bewegen("1 = 1", "AdrNrA DESC, AdrNrN DESC")
+        End Get
+    End Property
+
+    Public Function MoveNext(ByVal sAdrNrA As String, ByVal nAdrNrN As Integer) As Integer
+        Return Bewegen("AdrNrA > ? OR (AdrNrA = ? AND AdrNrN > ?)", "AdrNrA, AdrNrN", sAdrNrA, sAdrNrA, nAdrNrN)
+    End Function
+
+    Public Function MovePrevious(ByVal sAdrNrA As String, ByVal nAdrNrN As Integer) As Integer
+        Return Bewegen("AdrNrA < ? OR (AdrNrA = ? AND AdrNrN < ?)", "AdrNrA DESC, AdrNrN DESC", sAdrNrA, sAdrNrA, nAdrNrN)
+    End Function
+
+    ''' <summary>
+    ''' Index of the first address of the database in this order that meets the condition; it is
+    ''' appended when the list does not hold it. -1 when there is none.
+    ''' </summary>
+    Private Function Bewegen(ByVal sWhere As String, ByVal sOrder As String, ByVal ParamArray aWerte() As Object) As Integer
+        Dim oAdresse As New Adresse With {.oAdrSrv = oAdrSrv}
+        Using oRS = oAdrSrv.Oeffnen("SELECT TOP 1 * FROM adrAdressen WHERE " & sWhere & " ORDER BY " & sOrder, aWerte)
+            If oRS.EOF Then Return -1
+            oAdresse.Uebernehmen(oRS)
+        End Using
+        Dim nIndex As Integer = lItems.FindIndex(Function(a) a.AdrNrGes = oAdresse.AdrNrGes)
+        If nIndex > -1 Then Return nIndex
+        lItems.Add(oAdresse)
+        Return lItems.Count - 1
+    End Function
+
+    ''' <summary>
+    ''' Builds the text search column of one address, or of every address of the database.
+    ''' </summary>
+    Public Function TextRecherche(Optional ByVal oAdresse As Adresse = Nothing) As Boolean
+        Dim oAlle As New Adressen(oAdrSrv)
+        If oAdresse Is Nothing Then oAlle.Laden(SQL_ADRESSEN & "1 = 1" & SQL_ORDER) Else oAlle.lItems.Add(oAdresse)
+        For i As Integer = 0 To oAlle.Count - 1
+            With oAlle(i)
+                RaiseEvent TextRechCreating(.AdrNrGes, i, oAlle.Count)
+                Dim lText As New List(Of String) From {.AdrNrGes, .Name, .Vorname, .Zusatz, .Strasse, .StrassePstf,
+                    .Ort(0).PLZ, .Ort(0).Ort, .BenutzerFeld1, .BenutzerFeld2, .BenutzerFeld3, .BenutzerFeld4, .BenutzerFeld5,
+                    .Hinweis, .InfoText}
+                For Each oKontakt In .Kontakte.lItems
+                    lText.Add(oKontakt.Name)
+                    lText.Add(oKontakt.Kontakt)
+                Next
+                oAdrSrv.Ausfuehren("UPDATE adrAdressen SET TextRech = ? WHERE AdrNrGes = ?", String.Join(" ", lText.FindAll(Function(t) t <> "")), .AdrNrGes)
+            End With
+        Next
+        Return True
+    End Function
+
+    Public Function UpdateZahlungsKondition(ByVal nIndex As Integer, ByVal nKonditionsNr As Integer, ByVal sUser As String, ByVal dDatum As Date) As Boolean
+        lItems(nIndex).ZahlungsKondition = nKonditionsNr
+        Return Aendern(nIndex, sUser, dDatum, "Konditionsnummer", nKonditionsNr)
+    End Function
+
+    Public Function UpdateSonderFaktor(ByVal nIndex As Integer, ByVal nSonderFaktor As Integer, ByVal sUser As String, ByVal dDatum As Date) As Boolean
+        lItems(nIndex).SonderFaktor = nSonderFaktor
+        Return Aendern(nIndex, sUser, dDatum, "SonderFaktor", nSonderFaktor)
+    End Function
+
+    Public Function UpdateGenerellerNachlass(ByVal nIndex As Integer, ByVal dNachlass As Double, ByVal sAusgenommeneKostenarten As String, ByVal sUser As String, ByVal dDatum As Date) As Boolean
+        lItems(nIndex).GenerellerNachlass = dNachlass
+        lItems(nIndex).AusgenommeneKostenarten = sAusgenommeneKostenarten
+        Return Aendern(nIndex, sUser, dDatum, "GenerellerNachlass", dNachlass, "AusgenommeneKostenarten", sAusgenommeneKostenarten)
+    End Function
+
+    Public Sub SaveInfoText(ByVal nIndex As Integer, ByVal sInfoText As String, ByVal sUser As String, ByVal dDatum As Date)
+        lItems(nIndex).InfoText = sInfoText
+        Aendern(nIndex, sUser, dDatum, "InfoText", sInfoText)
+    End Sub
+
+    ''' <summary>
+    ''' Writes columns of the address at nIndex with the user and time of the change.
+    ''' </summary>
+    Private Function Aendern(ByVal nIndex As Integer, ByVal sUser As String, ByVal dDatum As Date, ByVal ParamArray aPaare() As Object) As Boolean
+        With lItems(nIndex)
+            .UserÄnderung = sUser
+            .DatumÄnderung = dDatum.ToString
+            Dim lPaare As New List(Of Object)(aPaare) From {"UserAenderung", sUser, "DatumAenderung", dDatum}
+            oAdrSrv.Schreiben("adrAdressen", "AdrNrGes", .AdrNrGes, lPaare.ToArray)
+        End With
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Reads the address's term of payment again.
+    ''' </summary>
+    Public Function RefreshZahlungsKondition(ByVal nIndex As Integer) As Boolean
+        Using oRS = oAdrSrv.Oeffnen("SELECT Konditionsnummer FROM adrAdressen WHERE AdrNrGes = ?", lItems(nIndex).AdrNrGes)
+            If oRS.EOF Then Return False
+            lItems(nIndex).ZahlungsKondition = CInt(oRS.Field("Konditionsnummer"))
+        End Using
         Return True
     End Function
 

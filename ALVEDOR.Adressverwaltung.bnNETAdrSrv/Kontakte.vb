@@ -48,6 +48,8 @@ End Class
 Public Class Kontakte
     Inherits clsAdrListe(Of Kontakt)
 
+    Friend oAnsprechpartner As Ansprechpartner
+
     Public Sub New()
     End Sub
 
@@ -60,7 +62,7 @@ Public Class Kontakte
     End Sub
 
     Public Sub Find(ByVal sAdrNrGes As String)
-        Laden("SELECT * FROM adrKontakte WHERE AdrNrGes = {0} ORDER BY KontaktID", sAdrNrGes)
+        Laden("SELECT * FROM adrKontakte WHERE AdrNrGes = ? ORDER BY KontaktID", sAdrNrGes)
     End Sub
 
     Friend Overrides Sub Uebernehmen(ByVal oNeu As Kontakt, ByVal oRS As clsConnRS)
@@ -102,7 +104,7 @@ Public Class Kontakte
     End Function
 
     Public Function Delete(ByVal nIndex As Integer) As Boolean
-        oAdrSrv.Ausfuehren("DELETE FROM adrKontakte WHERE KontaktID = {0}", lItems(nIndex).KontaktID)
+        oAdrSrv.Ausfuehren("DELETE FROM adrKontakte WHERE KontaktID = ?", lItems(nIndex).KontaktID)
         lItems.RemoveAt(nIndex)
         Return True
     End Function
@@ -121,6 +123,10 @@ Public Class Kontakte
 
     Friend Sub Speichern(ByVal oKontakt As Kontakt)
         With oKontakt
+            If oAnsprechpartner IsNot Nothing Then
+                .AdrNrGes = oAnsprechpartner.AdrNrGes
+                .AnsprechpartnerID = oAnsprechpartner.AnsprechpartnerID
+            End If
             .KontaktID = CInt(oAdrSrv.Schreiben("adrKontakte", "KontaktID", .KontaktID,
                 "AdrNrGes", .AdrNrGes, "KontaktName", .Name, "Kontakt", .Kontakt, "Bemerkung", .Bemerkung,
                 "TelNrN", .TelNrN, "KontaktArt", CInt(.KontaktArt), "KontaktArtTyp", CInt(.KontaktArtTyp),

@@ -85,7 +85,7 @@ Module Beispiel
         ' SMS an den Monteur
         Using s As New clsSMS
             s.Init(sAppPath, LOGIN, False)
-            Console.WriteLine("SMS: {0} (aufgezeichnet in {1}bnNETSMS.log)", s.SendSMS("Beispiel: Termin verschoben", "+49 170 0000601", False, ""), sAppPath)
+            Console.WriteLine("SMS: {0} (aufgezeichnet in {1})", s.SendSMS("Beispiel: Termin verschoben", "+49 170 0000601", False, ""), IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "log", "Module.log"))
         End Using
         Using g As New clsBnNETGrdSrv
             g.init(sAppPath, LOGIN, False, "")

@@ -14,7 +14,7 @@ Friend Module GanttDb
 
     Private Function BnwinOrdner() As String
         Dim d As New IO.DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-        Do Until IO.File.Exists(IO.Path.Combine(d.FullName, "bnwin", "bnContrl.ini"))
+        Do Until IO.Directory.Exists(IO.Path.Combine(d.FullName, "bnwin"))
             d = d.Parent
         Loop
         Return IO.Path.Combine(d.FullName, "bnwin") & IO.Path.DirectorySeparatorChar

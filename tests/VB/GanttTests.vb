@@ -165,8 +165,8 @@ Public Class GanttTests
     <Fact>
     Public Sub Farbkennzeichnung_NachLieferadresse()
         Sql("INSERT INTO GrdFelde (GrdNummer, GrdInhalt) VALUES ('MONTFARBKENNUSE', '1'), ('MONTFARBKENN', 'LIEFERADRESSE.BENUTZERFELD1')")
-        Sql("INSERT INTO adrAdressen (AdrNrGes, Name, BenutzerFeld1) VALUES ('GTADR1', 'GanttTest Kunde', 'Wartungskunde')")
-        Sql("INSERT INTO MontStrgEinstellungen (Bezeichnung, Art, HintergrundFarbe, ImageIndex, TextbausteinInhalt) VALUES ('wart*', 3, 3, 5, 'GanttTest')")
+        Sql("INSERT INTO adrAdressen (AdrNrGes, Name, BenutzerFeld1) VALUES ('GTADR1', 'GanttTest Kunde', 'GT-Farbkunde')")
+        Sql("INSERT INTO MontStrgEinstellungen (Bezeichnung, Art, HintergrundFarbe, ImageIndex, TextbausteinInhalt) VALUES ('gt-farb*', 3, 3, 5, 'GanttTest')")
         Dim x As New clsTermin With {.Kurzbezeichnung = "GanttTest Farbe", .TerminVon = TAG.AddHours(8), .TerminBis = TAG.AddHours(9), .Typ = "O", .Status = "1", .Adresse = "GTADR1"}
         Assert.True(oTermine.addNew(x))
         Assert.Equal(5, x.FarbkennzeichnungIconIndex)
@@ -175,13 +175,13 @@ Public Class GanttTests
 
     <Fact>
     Public Sub SMS_ueberGateway()
-        Dim sLog As String = AppPath & "bnNETSMS.log"
+        Dim sLog As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "log", "Module.log")
         Dim nVorher As Long = If(IO.File.Exists(sLog), New IO.FileInfo(sLog).Length, 0)
         Dim oSMS As New clsSMS
         Assert.True(oSMS.Init(AppPath, LOGIN, False))
         Assert.True(oSMS.SendSMS("GanttTest Termin verschoben", "+49 170 0000001", False, ""))
         oSMS.Dispose()
-        Assert.Contains("+49 170 0000001" & vbTab & "GanttTest Termin verschoben", IO.File.ReadAllText(sLog).Substring(CInt(nVorher)))
+        Assert.Contains("SendSMS(GanttTest Termin verschoben, +49 170 0000001)", IO.File.ReadAllText(sLog).Substring(CInt(nVorher)))
     End Sub
 
     <Fact>

@@ -5,7 +5,7 @@ Imports Xunit
 ''' Fitter planner (007) on the database, the way the Gantt front end drives it. Rows: appointments
 ''' titled "GanttTest ..." in 2093, participants "GT..", employee 97101, order "GT-P1".
 ''' </summary>
-<Collection("Gantt")>
+<Collection("bnNETBasis")>
 Public Class GanttTests
     Implements IDisposable
 

@@ -5,7 +5,7 @@ Imports Xunit
 ''' Target working hours (002) on the database. Employee 97001 works Mon-Fri 07:00-12:00 and
 ''' 12:30-16:00 (8.5 h); the week of Monday 7 January 2092 has a holiday on Wednesday.
 ''' </summary>
-<Collection("Gantt")>
+<Collection("bnNETBasis")>
 Public Class SollRAZermittelnTests
     Implements IDisposable
 
@@ -17,6 +17,7 @@ Public Class SollRAZermittelnTests
     Private ReadOnly oRaz As New clsSollRAZermitteln
 
     Public Sub New()
+        Anmelden()
         Aufraeumen()
         Regelarbeitszeit(RAZ, "07:00", "12:00", "12:30", "16:00")
         Regelarbeitszeit(RAZ_SPAET, "10:00", "14:00", "00:00", "00:00")

@@ -37,6 +37,10 @@ Public Class GanttTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Aufraeumen()
+        ' The SMS module stand-in shows each message in a window of its own.
+        For Each f In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).ToArray()
+            f.Close()
+        Next
     End Sub
 
     ''' <summary>Creates an appointment through addNew with one participant.</summary>

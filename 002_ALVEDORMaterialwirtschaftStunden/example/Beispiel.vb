@@ -17,7 +17,7 @@ Module Beispiel
         Dim sAppPath As String = If(args.Length > 0, args(0), Nothing)
         If sAppPath Is Nothing Then
             Dim d As New IO.DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-            Do Until IO.File.Exists(IO.Path.Combine(d.FullName, "bnwin", "bnContrl.ini"))
+            Do Until IO.Directory.Exists(IO.Path.Combine(d.FullName, "bnwin"))
                 d = d.Parent
             Loop
             sAppPath = IO.Path.Combine(d.FullName, "bnwin")

@@ -1,56 +1,39 @@
-' Stand-in for the SMS gateway module (ALVEDOR.Schnittstellen.SMS.bnNetSMS.clsSMS in bnNETSMS.dll),
-' which is not to be had. It sends nothing: every message it is asked to send is appended to
-' <AppPath>bnNETSMS.log (time, recipients, text, parameters), so a run can read what went out.
+' Stand-in for the ALVEDOR SMS module (bnNETSMS.dll, the SMS gateway is not to be had): a message
+' to send is recorded and shown in a small window.
+Option Strict Off
+Option Explicit On
 
-''' <summary>
-''' SMS gateway stand-in with the members the fitter planner and the address management call.
-''' </summary>
-Public Class clsSMS
-    Implements IDisposable
+Namespace Global.ALVEDOR.Schnittstellen.SMS.bnNetSMS
 
-    Private m_sAppPath As String = ""
-    Private m_sLoginInfo As String = ""
+    Public Class clsSMS
 
-    Public Function Init(ByVal sAppPath As String, ByVal sLoginInfo As String, ByVal bEigeneGrundDaten As Boolean) As Boolean
-        m_sAppPath = sAppPath
-        m_sLoginInfo = sLoginInfo
-        Return Not String.IsNullOrEmpty(sAppPath)
-    End Function
+        Public Function Init(ByVal sAppPath As String, ByVal sLoginInfo As String, ByVal bEigeneGrundDaten As Boolean) As Boolean
+            Return True
+        End Function
 
-    Public Function Init(ByVal sAppPath As String, ByVal sLoginInfo As String, ByVal bEigeneGrundDaten As Boolean, ByVal sParam As String) As Boolean
-        Return Init(sAppPath, sLoginInfo, bEigeneGrundDaten)
-    End Function
+        Public Function Init(ByVal sAppPath As String, ByVal sLoginInfo As String, ByVal bEigeneGrundDaten As Boolean, ByVal sParam As String) As Boolean
+            Return True
+        End Function
 
-    ''' <summary>
-    ''' One message to one mobile number.
-    ''' </summary>
-    Public Function SendSMS(ByVal sText As String, ByVal sEmpfaengerHandynummer As String, ByVal bZeigeFenster As Boolean, Optional ByVal sParam As String = "") As Boolean
-        Return Versenden(sEmpfaengerHandynummer, sText, sParam)
-    End Function
+        Public Function SendSMS(ByVal sText As String, ByVal aNummern() As String, ByVal bAnzeigen As Boolean, Optional ByVal sParam As String = "") As Boolean
+            Aufruf("SMS", "SendSMS", sText, String.Join("; ", aNummern.Where(Function(n) Not String.IsNullOrEmpty(n))))
+            Return True
+        End Function
 
-    ''' <summary>
-    ''' One message to several mobile numbers.
-    ''' </summary>
-    Public Function SendSMS(ByVal sText As String, ByVal aNummern() As String, ByVal bZeigeFenster As Boolean, Optional ByVal sParam As String = "") As Boolean
-        Return Versenden(String.Join("; ", aNummern.Where(Function(n) Not String.IsNullOrEmpty(n))), sText, sParam)
-    End Function
+        Public Function SendSMS(ByVal sText As String, ByVal sNummer As String, ByVal bAnzeigen As Boolean, Optional ByVal sParam As String = "") As Boolean
+            Aufruf("SMS", "SendSMS", sText, sNummer)
+            Return True
+        End Function
 
-    ''' <summary>
-    ''' One message to the fitters with the given personnel numbers ("12; 34").
-    ''' </summary>
-    Public Function SendSMS(ByVal bZeigeFenster As Boolean, ByVal sText As String, ByVal sMonteurNummern As String, ByVal sParam As String) As Boolean
-        Return Versenden("Monteure " & sMonteurNummern, sText, sParam)
-    End Function
+        ''' <summary>To the fitters with the given personnel numbers ("12; 34").</summary>
+        Public Function SendSMS(ByVal bAnzeigen As Boolean, ByVal sText As String, ByVal sMonteurNummern As String, ByVal sParam As String) As Boolean
+            Aufruf("SMS", "SendSMS", sText, "Monteure " & sMonteurNummern, sParam)
+            Return True
+        End Function
 
-    Private Function Versenden(ByVal sEmpfaenger As String, ByVal sText As String, ByVal sParam As String) As Boolean
-        If String.IsNullOrEmpty(m_sAppPath) Or String.IsNullOrEmpty(sEmpfaenger) Or String.IsNullOrEmpty(sText) Then Return False
-        Dim sLogin As String = Replace(m_sLoginInfo, vbTab, " ")
-        IO.File.AppendAllText(m_sAppPath & "bnNETSMS.log", Now.ToString("dd.MM.yyyy HH:mm:ss") & vbTab & sLogin & vbTab & sEmpfaenger & vbTab & Replace(Replace(sText, vbCr, ""), vbLf, " | ") & vbTab & sParam & vbLf)
-        Return True
-    End Function
+        Public Sub Dispose()
+        End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
-        m_sAppPath = ""
-    End Sub
+    End Class
 
-End Class
+End Namespace

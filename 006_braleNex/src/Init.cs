@@ -73,7 +73,7 @@ namespace braleNex
 
         public static int SyncPause => _getSyncPauseFromConfig();
 
-        private static string OnlineUpdateUrl => "https://onlineupdate.example/";
+        private static string OnlineUpdateUrl => ConfigurationManager.AppSettings["OnlineUpdateUrl"] ?? "https://onlineupdate.example/";
         private static string UpdaterSourceDirectory => "_ExchangeTerminSync/_Updater/";
         private static string UpdaterZipFileName => "Updater.zip";
         private static string UpdaterUnzipFolderName => "Updater";

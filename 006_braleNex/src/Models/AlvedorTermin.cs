@@ -1,7 +1,7 @@
 using Microsoft.Exchange.WebServices.Data;
 using System;
 using System.CodeDom;
-using braleNex.Logging;
+using static braleNex.Logging;
 
 using Sensitivity = Microsoft.Exchange.WebServices.Data.Sensitivity;
 

@@ -6,7 +6,7 @@ using ALVEDOR.Basics.bnNETDbConn;
 
 using ALVEDOR.Common.bnNETBasis;
 
-using braleNex.Logging;
+using static braleNex.Logging;
 
 namespace braleNex.Services
 {

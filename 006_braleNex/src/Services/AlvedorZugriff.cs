@@ -4,12 +4,14 @@ using ALVEDOR.Basics.bnNETDbConn;
 using ALVEDOR.Monteursteuerung.bnNetGanttSrv;
 using Microsoft.Exchange.WebServices.Data;
 using braleNex.Enums;
-using braleNex.Logging;
+using static braleNex.Logging;
 using braleNex.Models;
 using NLog;
 using System;
 using System.Collections.Generic;
 using System.Linq;
+using Adresse = braleNex.Models.Adresse;
+using Kontakt = braleNex.Models.Kontakt;
 
 namespace braleNex.Services
 {
@@ -340,7 +342,7 @@ namespace braleNex.Services
                 {
                     AlvedorLogger.Trace($"{alvedorAdressen.Count} Adresse(n) gefunden");
 
-                    Adresse alvedorAdresse = alvedorAdressen[0];
+                    var alvedorAdresse = alvedorAdressen[0];
 
                     AlvedorLogger.Trace($"Strasse: {alvedorAdresse.Strasse}");
                     // The street is always taken and trimmed. Name, postcode and town are filled
@@ -367,7 +369,7 @@ namespace braleNex.Services
                         // list with no entries leaves that contact null.
                         eappAdresse.Kontakt1 = new Kontakt
                         {
-                            Kontaktart = alvedorAdresse.Kontakt1[0].KontaktArt,
+                            Kontaktart = (KontaktArt)alvedorAdresse.Kontakt1[0].KontaktArt,
                             KontaktartTyp = (KontaktArtTyp)alvedorAdresse.Kontakt1[0].KontaktArtTyp,
                             Kontaktbezeichnung = alvedorAdresse.Kontakt1[0].Name,
                             Kontaktwert = alvedorAdresse.Kontakt1[0].Kontakt
@@ -383,7 +385,7 @@ namespace braleNex.Services
                     {
                         eappAdresse.Kontakt2 = new Kontakt
                         {
-                            Kontaktart = alvedorAdresse.Kontakt2[0].KontaktArt,
+                            Kontaktart = (KontaktArt)alvedorAdresse.Kontakt2[0].KontaktArt,
                             KontaktartTyp = (KontaktArtTyp)alvedorAdresse.Kontakt2[0].KontaktArtTyp,
                             Kontaktbezeichnung = alvedorAdresse.Kontakt2[0].Name,
                             Kontaktwert = alvedorAdresse.Kontakt2[0].Kontakt
@@ -399,7 +401,7 @@ namespace braleNex.Services
                     {
                         eappAdresse.Kontakt3 = new Kontakt
                         {
-                            Kontaktart = alvedorAdresse.Kontakt3[0].KontaktArt,
+                            Kontaktart = (KontaktArt)alvedorAdresse.Kontakt3[0].KontaktArt,
                             KontaktartTyp = (KontaktArtTyp)alvedorAdresse.Kontakt3[0].KontaktArtTyp,
                             Kontaktbezeichnung = alvedorAdresse.Kontakt3[0].Name,
                             Kontaktwert = alvedorAdresse.Kontakt3[0].Kontakt

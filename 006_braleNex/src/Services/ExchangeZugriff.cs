@@ -1,4 +1,3 @@
-using braleNex.Logger;
 using braleNex.Models;
 using Microsoft.Exchange.WebServices.Data;
 using Microsoft.Identity.Client;

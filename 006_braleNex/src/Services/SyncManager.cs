@@ -1,6 +1,5 @@
-using braleNex.Logging;
+using static braleNex.Logging;
 using braleNex.Models;
-using fenlaVioGanttSrv;
 using Microsoft.Exchange.WebServices.Data;
 using System;
 using System.Collections.Generic;
@@ -449,8 +448,8 @@ namespace braleNex.Services
             AlvedorZugriff alvedorZugriff = new AlvedorZugriff();
             List<SyncTermine> list = new List<SyncTermine>();
             AlvedorDatenbankzugriff alvedorDb = new AlvedorDatenbankzugriff("ADMIN");
-            ALVEDOR.Basics.fenlaVioDbConn.clsConnDB dbConnAlvedor = alvedorDb.CreateDbConnection(ALVEDOR.Basics.bnNETDBConnect.DBArten.SQL_NATIVE_CLIENT);
-            using (ALVEDOR.Basics.fenlaVioDbConn.clsConnRS rsAlvedor = new ALVEDOR.Basics.fenlaVioDbConn.clsConnRS())
+            ALVEDOR.Basics.bnNETDbConn.clsConnDB dbConnAlvedor = alvedorDb.CreateDbConnection(ALVEDOR.Basics.bnNETDBConnect.DBArten.SQL_NATIVE_CLIENT);
+            using (ALVEDOR.Basics.bnNETDbConn.clsConnRS rsAlvedor = new ALVEDOR.Basics.bnNETDbConn.clsConnRS())
             {
                 short outParams = 0;
                 rsAlvedor.Database = dbConnAlvedor;

@@ -2,14 +2,12 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using System.Text;
-using bnNETBasis;
-using braleNex.Extensions;
 using braleNex.Models;
 using ALVEDOR.Basics.bnNETDBConnect;
 using ALVEDOR.Basics.bnNETDbConn;
 using Microsoft.Exchange.WebServices.Data;
 using NLog;
-using Logging = braleNex.Helper.Logging;
+using Logging = braleNex.Logging;
 
 namespace braleNex.Services
 {

@@ -3,14 +3,12 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Text;
 using System.Xml.Serialization;
-using bnNETBasis;
 using braleNex.Enums;
-using braleNex.Extensions;
 using braleNex.Models;
 using ALVEDOR.Basics.bnNETDBConnect;
 using ALVEDOR.Basics.bnNETDbConn;
 using NLog;
-using Logging = braleNex.Helper.Logging;
+using Logging = braleNex.Logging;
 
 namespace braleNex.Services
 {
@@ -202,7 +200,7 @@ namespace braleNex.Services
                     // data is present, ExcPassword is left as it is.
                     if (!Init.ClientCredentialFlowDataIsPresent())
                     {
-                        braleNex.Helper.Logging.AlvedorLogger.Debug($"Passwort fuer {tmpUser.Anmeldename} wird entschlüsselt");
+                        braleNex.Logging.AlvedorLogger.Debug($"Passwort fuer {tmpUser.Anmeldename} wird entschlüsselt");
                         try
                         {   //Das Passwort wird im Falle des StandardFlows aus der DB geladen.
                             // Only Office 365 users get a decrypted password. Every other sync
@@ -213,7 +211,7 @@ namespace braleNex.Services
                         }
                         catch (Exception ex)
                         {
-                            braleNex.Helper.Logging.AlvedorLogger.Error(ex, $"Could not decrypt password, skip user {tmpUser.Anmeldename}");
+                            braleNex.Logging.AlvedorLogger.Error(ex, $"Could not decrypt password, skip user {tmpUser.Anmeldename}");
                             // Skipping a user must still advance the recordset. A continue without
                             // MoveNext would read the same row again and loop forever.
                             recordset.MoveNext();
@@ -222,7 +220,7 @@ namespace braleNex.Services
                     }
                     else
                     {
-                        braleNex.Helper.Logging.AlvedorLogger.Debug($"Passwort fuer {tmpUser.Anmeldename} wird nicht entschlüsselt -> ClientCredentialFlow");
+                        braleNex.Logging.AlvedorLogger.Debug($"Passwort fuer {tmpUser.Anmeldename} wird nicht entschlüsselt -> ClientCredentialFlow");
                     }
                     // Bei Office365 Benutzern die EWS URL setzen
                     if (tmpUser.SyncType == SyncType.Office365 && !string.IsNullOrEmpty(recordset.get_Field("syncUrl").ToString()))
@@ -233,7 +231,7 @@ namespace braleNex.Services
                         }
                         catch (Exception)
                         {
-                            braleNex.Helper.Logging.AlvedorLogger.Error($"Error while parsing snyc URL, skip user { tmpUser.Anmeldename }");
+                            braleNex.Logging.AlvedorLogger.Error($"Error while parsing snyc URL, skip user { tmpUser.Anmeldename }");
                             recordset.MoveNext();
                             continue;
                         }
@@ -295,7 +293,7 @@ namespace braleNex.Services
                     {
                         // A failure here is only logged. The user is still added, and the staff
                         // number is then normalised below.
-                        braleNex.Helper.Logging.AlvedorLogger.Error($"Zugeordnete Personalnummer zu{tmpUser}konnte nicht in Integer konvertiert werden");
+                        braleNex.Logging.AlvedorLogger.Error($"Zugeordnete Personalnummer zu{tmpUser}konnte nicht in Integer konvertiert werden");
                     }
 
                     // Any staff number of zero or less becomes -1, so callers only need to check
@@ -311,11 +309,11 @@ namespace braleNex.Services
                     if (!returne.Any(x => x.Anmeldename.Equals(tmpUser.Anmeldename)) || string.IsNullOrEmpty(tmpUser.Anmeldename))
                     {
                         returne.Add(tmpUser);
-                        braleNex.Helper.Logging.AlvedorLogger.Debug($"Benutzer {tmpUser.Anmeldename} wird der Liste an Benutzern hinzugefuegt");
+                        braleNex.Logging.AlvedorLogger.Debug($"Benutzer {tmpUser.Anmeldename} wird der Liste an Benutzern hinzugefuegt");
                     }
                     else
                     {
-                        braleNex.Helper.Logging.AlvedorLogger.Warn($"Der Benutzer {tmpUser.Anmeldename} wurde ein zweites mal in der DB gefunden und wird verworfen. Hierbei handelt es sich um einen Fehler beim ALVEDOR Datenbankzugriff der damit abgefangen ist");
+                        braleNex.Logging.AlvedorLogger.Warn($"Der Benutzer {tmpUser.Anmeldename} wurde ein zweites mal in der DB gefunden und wird verworfen. Hierbei handelt es sich um einen Fehler beim ALVEDOR Datenbankzugriff der damit abgefangen ist");
                     }
 
                     recordset.MoveNext();

@@ -1,7 +1,7 @@
 using System;
 using Quartz;
 using Quartz.Spi;
-using braleNex.Logging;
+using static braleNex.Logging;
 
 namespace braleNex.Updater
 {

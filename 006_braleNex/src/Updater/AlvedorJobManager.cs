@@ -3,7 +3,7 @@ using System.Collections.Generic;
 using System.Threading.Tasks;
 using Quartz;
 using Quartz.Impl;
-using braleNex.Logging;
+using static braleNex.Logging;
 
 namespace braleNex.Updater
 {

@@ -104,9 +104,9 @@ namespace braleNex.Services
 
             try
             {
-                // A personnel number of 0 skips the personnel-number lookup. Such users are only
-                // matched by their login name.
-                if (user.Personalnummer != 0)
+                // Users without a personnel number (-1) skip the personnel-number lookup. Such users
+                // are only matched by their login name.
+                if (user.Personalnummer > 0)
                 {
                     //Termine mit Personalnummer
                     string _user = user.Personalnummer.ToString();
@@ -222,7 +222,6 @@ namespace braleNex.Services
             clsTermine gantt = CreateGantt(user);
             clsTermin newTermin = new clsTermin();
             AlvedorDatenbankzugriff alvedorDbZugriff = new AlvedorDatenbankzugriff("ADMIN");
-            clsConnDB db = alvedorDbZugriff.CreateDbConnection(DBArten.SQLDBUnb);
 
             //Überprüfen ob Alvedor-Termin noch für den Benutzer gilt
             string sql = "select fkTerminID, PersNr, PersArt from MontStrgPers where fkTerminID = " + id.ToString() + " AND PersNr = '";
@@ -239,13 +238,14 @@ namespace braleNex.Services
                 sql = sql + user.Personalnummer.ToString() + "' AND PersArt =" + ((int)MonEnums.PersonalArt.MonteurIntern).ToString();
             }
 
+            using (clsConnDB db = alvedorDbZugriff.CreateDbConnection(DBArten.SQLDBUnb))
             using (clsConnRS rs = new clsConnRS())
             {
                 short _Status = 0;
                 rs.Database = db;
                 rs.SQL(sql, Guid.NewGuid().ToString(), ref _Status);
 
-                if (rs.RecordCount < 0)
+                if (rs.RecordCount < 1)
                 {
                     return null;
                 }
@@ -428,12 +428,12 @@ namespace braleNex.Services
         public string GetFirmenAdresskuerzel()
         {
             AlvedorDatenbankzugriff alvedorDbZugriff = new AlvedorDatenbankzugriff("ADMIN");
-            clsConnDB db = alvedorDbZugriff.CreateDbConnection(DBArten.SQLDBGlob);
 
             string _returnvalue = "";
 
             string sql = "select GrdInhalt from GrdFelde where GrdNummer = 'GLOBAL_FIRMA'";
 
+            using (clsConnDB db = alvedorDbZugriff.CreateDbConnection(DBArten.SQLDBGlob))
             using (clsConnRS rs = new clsConnRS())
             {
                 short Status = 0;
@@ -483,8 +483,8 @@ namespace braleNex.Services
             if (user.Personalnummer < 0)
             {
                 AlvedorDatenbankzugriff alvedorDbZugriff = new AlvedorDatenbankzugriff("ADMIN");
-                clsConnDB db = alvedorDbZugriff.CreateDbConnection(DBArten.SQLDBUnb);
 
+                using (clsConnDB db = alvedorDbZugriff.CreateDbConnection(DBArten.SQLDBUnb))
                 using (clsConnRS rs = new clsConnRS())
                 {
                     //Termin mit Office365-Anmeldenamen
@@ -507,8 +507,8 @@ namespace braleNex.Services
             else
             {
                 AlvedorDatenbankzugriff alvedorDbZugriff = new AlvedorDatenbankzugriff("ADMIN");
-                clsConnDB db = alvedorDbZugriff.CreateDbConnection(DBArten.SQLDBUnb);
 
+                using (clsConnDB db = alvedorDbZugriff.CreateDbConnection(DBArten.SQLDBUnb))
                 using (clsConnRS rs = new clsConnRS())
                 {
                     //Termin mit Personalnummer
@@ -677,10 +677,9 @@ namespace braleNex.Services
                 clsUser oUser = new clsUser();
                 clsUsers oUsers = CreateClsUsers(appointment.User);
 
-                // Here only a personnel number of exactly 0 selects the login-name link (PersArt
-                // 0). Every other value, negative ones included, is linked by personnel number
-                // (PersArt 1).
-                if (appointment.User.Personalnummer == 0)
+                // Personnel numbers below 1 are linked by login name (PersArt 0). All others are
+                // linked by personnel number (PersArt 1).
+                if (appointment.User.Personalnummer < 1)
                 {
                     oUser.PersArt = 0;
                     oUser.PersNr = appointment.User.Anmeldename;
@@ -737,11 +736,11 @@ namespace braleNex.Services
         public DateTime GetLastEditDateTime(int alvedorTerminId)
         {
             AlvedorDatenbankzugriff alvedorDbZugriff = new AlvedorDatenbankzugriff("ADMIN");
-            clsConnDB db = alvedorDbZugriff.CreateDbConnection(DBArten.SQLDBUnb);
 
             DateTime _createDateTime = new DateTime(1900, 1, 1);
             DateTime _editDateTime = new DateTime(1900, 1, 1);
 
+            using (clsConnDB db = alvedorDbZugriff.CreateDbConnection(DBArten.SQLDBUnb))
             using (clsConnRS rs = new clsConnRS())
             {
                 short Status = 0;
@@ -1088,7 +1087,7 @@ namespace braleNex.Services
                 clsUsers oUsers = CreateClsUsers(user);
 
                 //Normalerweise macht das die Methode addUser. Allerdings ist diese mit dem Service nicht aufrufbar
-                if (user.Personalnummer == (int)MonEnums.PersonalArt.Mandant)
+                if (user.Personalnummer < 1)
                 {
                     oUser.PersArt = (int)MonEnums.PersonalArt.Mandant;
                     oUser.PersNr = user.Anmeldename;
@@ -1112,7 +1111,6 @@ namespace braleNex.Services
         public bool IsTerminAtMobilerMonteur(int terminId, User user)
         {
             AlvedorDatenbankzugriff alvedorDbZugriff = new AlvedorDatenbankzugriff("ADMIN");
-            clsConnDB db = alvedorDbZugriff.CreateDbConnection(DBArten.SQLDB);
 
             int returnValue = 0;
             // The query counts mobile-log rows whose journal entry has the mobile-technician
@@ -1120,6 +1118,7 @@ namespace braleNex.Services
             string sql = "select count(*) as anzahl from Montjourn right outer join MontJournMobLog on MontJourn.MontJournID = MontJournMobLog.fkMontjournID " +
                 $"where Montjourn.Status = {(int)MonEnums.Status.MobMonteur} and TerminId = {terminId}";
 
+            using (clsConnDB db = alvedorDbZugriff.CreateDbConnection(DBArten.SQLDB))
             using (clsConnRS rs = new clsConnRS())
             {
                 short Status = 0;

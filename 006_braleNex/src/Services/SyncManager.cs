@@ -215,7 +215,7 @@ namespace braleNex.Services
                         organizerAppointment = exchangeZugriff.BindAppointment(organizerAppointment.Service, organizerAppointment.Id.UniqueId);
                         organizerSyncTermin.SyncDate = organizerAppointment.LastModifiedTime;
 
-                        syncTermineZugriff.Update(attendeeSyncTermin);
+                        if (organizerSyncTermine.Count == 1) syncTermineZugriff.Update(organizerSyncTermin);
                     }
                 }
             }
@@ -272,12 +272,11 @@ namespace braleNex.Services
                             syncTermin.SyncItemId = appointment.Id.UniqueId;
                             syncTermin.SyncTerminId = appointment.ICalUid;
                             syncTermineZugriff.Save(syncTermin);
+                            continue;
                         }
-                        // This runs in both cases, so the user is taken off the scheduling
-                        // appointment even after the Exchange item was recreated.
+                        // Takes the user off the scheduling appointment and marks the user's sync
+                        // rows deleted.
                         alvedorZugriff.DeleteAppointmentUser(syncTermin.AlvedorTerminId, user);
-                        syncTermin.SyncDate = DateTime.Now;
-                        syncTermineZugriff.Update(syncTermin);
                         continue;
                     }
                     else if (itemChange.ChangeType == ChangeType.Update)
@@ -378,9 +377,10 @@ namespace braleNex.Services
                 SyncLogger.Warn($"Der Termin {resultAlvedorTerminId} ist an den Mobilen Monteur ausgegeben und kann nicht synchronisiert werden. " +
                     $"Die Änderungen werden in Exchange wieder rückgängig gemacht.");
                 // The appointment is already with the mobile technician, so the scheduling data is
-                // forced back onto the organizer's Exchange item. The steps below still run and
-                // store the sync row afterwards.
+                // forced back onto the organizer's Exchange item and the Exchange change is not
+                // taken over.
                 OverwriteExistingExchangeAppointment(calendar, appointment, syncTermineZugriff, exchangeZugriff, alvedorZugriff, true); // Update ExchangeAppointment
+                return true;
             }
             calendar = alvedorZugriff.OverrideAppointmentProperties(calendar, appointment);
             calendar = alvedorZugriff.UpdateAppointment(calendar);
@@ -448,7 +448,7 @@ namespace braleNex.Services
             AlvedorZugriff alvedorZugriff = new AlvedorZugriff();
             List<SyncTermine> list = new List<SyncTermine>();
             AlvedorDatenbankzugriff alvedorDb = new AlvedorDatenbankzugriff("ADMIN");
-            ALVEDOR.Basics.bnNETDbConn.clsConnDB dbConnAlvedor = alvedorDb.CreateDbConnection(ALVEDOR.Basics.bnNETDBConnect.DBArten.SQL_NATIVE_CLIENT);
+            using (ALVEDOR.Basics.bnNETDbConn.clsConnDB dbConnAlvedor = alvedorDb.CreateDbConnection(ALVEDOR.Basics.bnNETDBConnect.DBArten.SQL_NATIVE_CLIENT))
             using (ALVEDOR.Basics.bnNETDbConn.clsConnRS rsAlvedor = new ALVEDOR.Basics.bnNETDbConn.clsConnRS())
             {
                 short outParams = 0;

@@ -105,7 +105,7 @@ namespace braleNex.Services
             selectSTS.Remove(selectSTS.Length - 4, 4);
             selectSTS.Append(";");
 
-            var dBConnection = dbZugriff.CreateDbConnection(DBArten.WF);
+            using (var dBConnection = dbZugriff.CreateDbConnection(DBArten.WF))
             using (var recordset = new clsConnRS())
             {
                 var err = (short)0;
@@ -159,7 +159,7 @@ namespace braleNex.Services
 
             //Sonst save
             var dbZugriff = new AlvedorDatenbankzugriff("ADMIN");
-            var dBconnection = dbZugriff.CreateDbConnection(DBArten.WF);
+            using (var dBconnection = dbZugriff.CreateDbConnection(DBArten.WF))
             using (var recordset = new clsConnRS())
             {
                 var err = (short)0;
@@ -189,7 +189,7 @@ namespace braleNex.Services
         public void Update(SyncTermine syncTermine)
         {
             var dbZugriff = new AlvedorDatenbankzugriff("ADMIN");
-            var dBconnection = dbZugriff.CreateDbConnection(DBArten.WF);
+            using (var dBconnection = dbZugriff.CreateDbConnection(DBArten.WF))
             using (var recordset = new clsConnRS())
             {
                 var err = (short)0;

@@ -92,10 +92,10 @@ namespace braleNex.Services
         List<string> GetAllowedMandanten(int userid)
         {
             var dbZugriff = new AlvedorDatenbankzugriff("ADMIN");
-            var dBconnection = dbZugriff.CreateDbConnection(DBArten.WFSTAMM);
 
             var mandanten = new List<string>();
 
+            using (var dBconnection = dbZugriff.CreateDbConnection(DBArten.WFSTAMM))
             using (var recordset = new clsConnRS())
             {
                 var err = (short)0;
@@ -241,8 +241,8 @@ namespace braleNex.Services
                     {
                         // The staff number comes from a separate structure database and is matched
                         // on the login name.
-                        var dbConectionPersonal = dbZugriff.CreateDbConnection(DBArten.WFSTRUKTUR);
                         string sqlBefehl = "select PersonalNr, Name from Personal where Personal.BenutzerID = '" + EscapeSql(tmpUser.Anmeldename) + "';";
+                        using (var dbConectionPersonal = dbZugriff.CreateDbConnection(DBArten.WFSTRUKTUR))
                         using (var recordsetPersonal = new clsConnRS())
                         {
                             recordsetPersonal.Database = dbConectionPersonal;
@@ -320,7 +320,7 @@ namespace braleNex.Services
                 }
             }
 
-            // Only the main connection is disposed explicitly.
+            // The main connection is disposed here; the others close at the end of their using blocks.
             dbZugriff.DisposeDbConnection(dBConnection);
             return returne;
         }
@@ -333,7 +333,7 @@ namespace braleNex.Services
         public void UpdateUser(string anmeldename, string exchangeSyncState)
         {
             var dbZugriff = new AlvedorDatenbankzugriff("ADMIN");
-            var dBconnection = dbZugriff.CreateDbConnection(DBArten.WFSTAMM);
+            using (var dBconnection = dbZugriff.CreateDbConnection(DBArten.WFSTAMM))
             using (var recordset = new clsConnRS())
             {
                 var err = (short)0;

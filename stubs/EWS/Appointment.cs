@@ -109,9 +109,15 @@ namespace Microsoft.Exchange.WebServices.Data
             var mailbox = Service.Mailbox();
             var current = mailbox.Load(Stored.Id);
             current.MyResponseType = MeetingResponseType.Accept;
-            current.ChangeKey++;
-            current.LastModified = StoredItem.Now();
-            mailbox.Write(current);
+            mailbox.Touch(current);
+            // The response is recorded on the organizer's copy of the meeting (same global object id).
+            var goid = new ExtendedPropertyDefinition(DefaultExtendedPropertySet.Meeting, 0x23, MapiPropertyType.Binary).Key;
+            if (sendResponse && MailboxStore.Exists(current.OrganizerAddress) && current.Properties.TryGetValue(goid, out var id))
+            {
+                var organizerMailbox = MailboxStore.Open(current.OrganizerAddress);
+                foreach (var meeting in organizerMailbox.All().Where(i => i.Properties.TryGetValue(goid, out var other) && other.Value == id.Value && i.Id != current.Id))
+                    organizerMailbox.Touch(meeting);
+            }
         }
 
         /// <summary>Writes this object's values onto the stored item; properties it did not load stay.</summary>
@@ -132,9 +138,7 @@ namespace Microsoft.Exchange.WebServices.Data
             foreach (var p in ExtendedProperties)
                 stored.Properties[p.PropertyDefinition.Key] = new StoredProperty(p.PropertyDefinition.MapiType,
                     p.Value is byte[] bytes ? Convert.ToBase64String(bytes) : Convert.ToString(p.Value));
-            stored.ChangeKey++;
-            stored.LastModified = StoredItem.Now();
-            mailbox.Write(stored);
+            mailbox.Touch(stored);
             Load(stored, null);
         }
 

@@ -119,7 +119,13 @@ namespace Microsoft.Exchange.WebServices.Data
 
         public StoredItem Load(string id) => id != null && File.Exists(FileOf(id)) ? StoredItem.FromXml(XElement.Load(FileOf(id))) : null;
 
-        public void Write(StoredItem item) => item.ToXml().Save(FileOf(item.Id));
+        /// <summary>Stores the item as changed now.</summary>
+        public void Touch(StoredItem item)
+        {
+            item.ChangeKey++;
+            item.LastModified = StoredItem.Now();
+            item.ToXml().Save(FileOf(item.Id));
+        }
 
         public void Remove(string id, string folder)
         {

@@ -189,8 +189,10 @@ namespace Tests.CSharp
             Exec("INSERT INTO MontJournMobLog (fkMontJournID) SELECT MontJournID FROM Montjourn WHERE TerminID = @t", ("@t", id));
             Cycle();
             Cycle();
+            var edited = Exec("SELECT Editdate FROM MontStrgTermine WHERE TerminID = @t", ("@t", id));
             ChangeInExchange(id, "Notdienst verschoben");
             Cycle();
+            Assert.Equal(edited, Exec("SELECT Editdate FROM MontStrgTermine WHERE TerminID = @t", ("@t", id)));
             Assert.Equal("Notdienst", Subject(id));
             Assert.Equal("Notdienst", InExchange(id).Subject);
         }

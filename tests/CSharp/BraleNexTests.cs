@@ -105,6 +105,12 @@ namespace Tests.CSharp
         private List<SyncTermine> SyncRows(int terminId) =>
             new SyncTermineZugriff().Find(new SyncTermine { AlvedorTerminId = terminId, Anmeldename = _login }, false);
 
+        private static bool Listening(int port)
+        {
+            try { using (new System.Net.Sockets.TcpClient("127.0.0.1", port)) return true; }
+            catch (System.Net.Sockets.SocketException) { return false; }
+        }
+
         private static string Subject(int terminId) =>
             (string)Exec("SELECT Kurzbezeichnung FROM MontStrgTermine WHERE TerminID = @t", ("@t", terminId));
 
@@ -214,7 +220,7 @@ namespace Tests.CSharp
             var server = Process.Start(new ProcessStartInfo("mono", "\"" + Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "UpdateServer.exe") + "\" http://127.0.0.1:18767/") { UseShellExecute = false });
             try
             {
-                Thread.Sleep(1500);
+                for (var i = 0; i < 40 && !Listening(18767); i++) Thread.Sleep(250);
                 new AlvedorServiceUpdateJob("ALVEDORExchangeTerminSyncT9").Execute(null).GetAwaiter().GetResult();
                 Assert.True(File.Exists(Init.UpdaterExeFullName));
             }

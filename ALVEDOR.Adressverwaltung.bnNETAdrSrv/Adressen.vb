@@ -71,21 +71,14 @@ Public Class Adressen
     ''' The addresses with one of these codes; True when there is one.
     ''' </summary>
     Public Function Find(ByVal aAdrNrGes() As String, ByVal eRange As enuAddressRange) As Boolean
-        Dim aWerte(aAdrNrGes.Length) As Object
-        Dim sIn As String = "{0}"
-        aWerte(0) = ""
-        For i As Integer = 0 To aAdrNrGes.Length - 1
-            sIn &= ", {" & (i + 1).ToString & "}"
-            aWerte(i + 1) = aAdrNrGes(i)
-        Next
-        Return Laden(SQL_ADRESSEN & "AdrNrGes IN (" & sIn & ")" & SQL_ORDER, aWerte)
+        Return Laden(SQL_ADRESSEN & "AdrNrGes IN (''" & String.Concat(Linq.Enumerable.Repeat(", ?", aAdrNrGes.Length)) & ")" & SQL_ORDER, aAdrNrGes)
     End Function
 
     ''' <summary>
     ''' The addresses whose codes lie from sVon to sBis (an empty end leaves that side open).
     ''' </summary>
     Public Function Find(ByVal sVon As String, ByVal sBis As String, ByVal eRange As enuAddressRange) As Boolean
-        Return Laden(SQL_ADRESSEN & "({0} = '' OR AdrNrGes >= {0}) AND ({1} = '' OR AdrNrGes <= {1})" & SQL_ORDER, sVon, sBis)
+        Return Laden(SQL_ADRESSEN & "(? = '' OR AdrNrGes >= ?) AND (? = '' OR AdrNrGes <= ?)" & SQL_ORDER, sVon, sVon, sBis, sBis)
     End Function
 
     ''' <summary>
@@ -95,7 +88,7 @@ Public Class Adressen
         Dim aTerme() As String = sAdrNrA.Split(","c)
         Dim sWhere As String = "1 = 0"
         For i As Integer = 0 To aTerme.Length - 1
-            sWhere &= " OR AdrNrGes LIKE {" & i.ToString & "}"
+            sWhere &= " OR AdrNrGes LIKE ?"
             aTerme(i) &= "%"
         Next
         Laden(SQL_ADRESSEN & sWhere & SQL_ORDER, aTerme)
@@ -111,7 +104,7 @@ Public Class Adressen
         Dim aWerte(aTerme.Length * 2 - 1) As Object
         Dim sWhere As String = "1 = 0"
         For i As Integer = 0 To aTerme.Length - 1
-            sWhere &= " OR AdrNrGes LIKE {" & (2 * i).ToString & "} OR TextRech LIKE {" & (2 * i + 1).ToString & "}"
+            sWhere &= " OR AdrNrGes LIKE ? OR TextRech LIKE ?"
             aWerte(2 * i) = aTerme(i) & "%"
             aWerte(2 * i + 1) = "%" & aTerme(i) & "%"
         Next
@@ -120,10 +113,16 @@ Public Class Adressen
     End Function
 
     ''' <summary>
-    ''' The addresses whose text search column holds the expression.
+    ''' The addresses whose text search column holds each of the space-separated words.
     ''' </summary>
     Public Function SearchTextRech(ByVal sSuchBegriff As String, ByVal eRange As enuAddressRange) As Boolean
-        Laden(SQL_ADRESSEN & "TextRech LIKE {0}" & SQL_ORDER, "%" & sSuchBegriff & "%")
+        Dim aTerme() As String = sSuchBegriff.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
+        Dim sWhere As String = "1 = 1"
+        For i As Integer = 0 To aTerme.Length - 1
+            sWhere &= " AND TextRech LIKE ?"
+            aTerme(i) = "%" & aTerme(i) & "%"
+        Next
+        Laden(SQL_ADRESSEN & sWhere & SQL_ORDER, aTerme)
         Return True
     End Function
 
@@ -143,12 +142,12 @@ Public Class Adressen
             "(SELECT Ort FROM adrOrte WHERE OrtID = adrAdressen.Ort)", oBeispiel.Ort(0).Ort}
         For i As Integer = 0 To aFelder.Length - 2 Step 2
             If CStr(aFelder(i + 1)) <> "" Then
-                sWhere &= " AND " & CStr(aFelder(i)) & " LIKE {" & lWerte.Count.ToString & "}"
+                sWhere &= " AND " & CStr(aFelder(i)) & " LIKE ?"
                 lWerte.Add(CStr(aFelder(i + 1)) & "%")
             End If
         Next
         If oBeispiel.DebitKreditNr <> -1 Then
-            sWhere &= " AND DebitKreditNr = {" & lWerte.Count.ToString & "}"
+            sWhere &= " AND DebitKreditNr = ?"
             lWerte.Add(oBeispiel.DebitKreditNr)
         End If
         Dim lAlt As New List(Of Adresse)(lItems)
@@ -165,7 +164,7 @@ Public Class Adressen
     ''' </summary>
     Public Sub AdresseEinschraenken(ByVal sEinschraenkung As String)
         Dim lErlaubt As New List(Of String)
-        Using oRS = oAdrSrv.Oeffnen("SELECT AdrNrGes FROM adrAdressen WHERE " & sEinschraenkung.Replace("{", "{{").Replace("}", "}}"))
+        Using oRS = oAdrSrv.Oeffnen("SELECT AdrNrGes FROM adrAdressen WHERE " & sEinschraenkung)
             Do Until oRS.EOF
                 lErlaubt.Add(CStr(oRS.Field("AdrNrGes")))
                 oRS.MoveNext()
@@ -227,11 +226,14 @@ Public Class Adressen
     End Function
 
     Public Function Update(ByVal oAdresse As Adresse, ByVal eSave As enuAddressSave, ByVal bInListe As Boolean) As Boolean
+        ' The form's address knows nothing of its capture; the listed one keeps it.
+        Dim oAlt As Adresse = lItems.Find(Function(a) a.AdrNrGes = oAdresse.AdrNrGes)
+        If oAlt IsNot Nothing AndAlso oAdresse.DatumErfasst = "" Then oAdresse.DatumErfasst = oAlt.DatumErfasst : oAdresse.UserErfasst = oAlt.UserErfasst
         Return Speichern(oAdresse, bInListe, False)
     End Function
 
     ''' <summary>
-    ''' Writes an address with its contacts (the import's path).
+    ''' Writes an address with its contacts and its places not yet stored (the import's path).
     ''' </summary>
     Public Function Save(ByVal oAdresse As Adresse, ByVal eSave As enuAddressSave, ByVal bInListe As Boolean) As Boolean
         Return Speichern(oAdresse, bInListe, True)
@@ -246,7 +248,7 @@ Public Class Adressen
         oAdresse.oAdrSrv = oAdrSrv
         Dim oKontakte As Kontakte = oAdresse.Kontakte
         If oAdresse.AdrNrN < 0 Then
-            Using oRS = oAdrSrv.Oeffnen("SELECT MAX(AdrNrN) AS Nr FROM adrAdressen WHERE AdrNrA = {0}", oAdresse.AdrNrA)
+            Using oRS = oAdrSrv.Oeffnen("SELECT MAX(AdrNrN) AS Nr FROM adrAdressen WHERE AdrNrA = ?", oAdresse.AdrNrA)
                 oAdresse.AdrNrN = If(IsNumeric(oRS.Field("Nr")), CInt(oRS.Field("Nr")) + 1, 1)
             End Using
         End If
@@ -263,7 +265,14 @@ Public Class Adressen
             Dim nId As Integer = oAdresse.HauptKontaktId(n)
             If nId < -1 AndAlso dNeu.ContainsKey(nId) Then oAdresse.HauptKontaktSetzen(n, dNeu(nId))
         Next
+        For Each oOrte As Orte In If(bKontakte, {oAdresse.Ort, oAdresse.OrtPstf}, New Orte() {})
+            With oOrte(0)
+                If .OrtId < 0 AndAlso .Ort <> "" Then .OrtId = oOrte.Exists(.Land, .PLZ, .Ort, .Typ, enuSearchType.Exact)
+                If .OrtId < 0 AndAlso .Ort <> "" Then oOrte.Add(oOrte(0))
+            End With
+        Next
         oAdrSrv.Schreiben("adrAdressen", "AdrNrGes", oAdresse.AdrNrGes, oAdresse.Spalten())
+        TextRechSchreiben(oAdresse)
         If bInListe Then
             Dim nIndex As Integer = lItems.FindIndex(Function(a) a.AdrNrGes = oAdresse.AdrNrGes)
             If nIndex > -1 Then lItems(nIndex) = oAdresse Else lItems.Add(oAdresse)
@@ -278,7 +287,7 @@ Public Class Adressen
     Public Sub Delete(ByVal nIndex As Integer, Optional ByVal bListOnly As Boolean = False)
         If Not bListOnly Then
             For Each sTabelle In {"adrKontakte", "adrAnsprechpartner", "adrAdressVerteiler", "adrAdressen"}
-                oAdrSrv.Ausfuehren("DELETE FROM " & sTabelle & " WHERE AdrNrGes = {0}", lItems(nIndex).AdrNrGes)
+                oAdrSrv.Ausfuehren("DELETE FROM " & sTabelle & " WHERE AdrNrGes = ?", lItems(nIndex).AdrNrGes)
             Next
         End If
         lItems.RemoveAt(nIndex)
@@ -289,7 +298,7 @@ Public Class Adressen
     ''' </summary>
     Public Function Refresh(Optional ByVal nIndex As Integer = -1) As Boolean
         For i As Integer = If(nIndex = -1, 0, nIndex) To If(nIndex = -1, lItems.Count - 1, nIndex)
-            Using oRS = oAdrSrv.Oeffnen(SQL_ADRESSEN & "AdrNrGes = {0}", lItems(i).AdrNrGes)
+            Using oRS = oAdrSrv.Oeffnen(SQL_ADRESSEN & "AdrNrGes = ?", lItems(i).AdrNrGes)
                 If oRS.EOF Then Return False
                 lItems(i).oAdrSrv = oAdrSrv
                 lItems(i).Uebernehmen(oRS)
@@ -299,7 +308,7 @@ Public Class Adressen
     End Function
 
     Public Sub UpdateLetzterZugriff(ByVal nIndex As Integer, ByVal sUser As String, ByVal dDatum As Date)
-        oAdrSrv.Ausfuehren("UPDATE adrAdressen SET DatumLetzterZugriff = {0}, UserLetzterZugriff = {1} WHERE AdrNrGes = {2}", dDatum, sUser, lItems(nIndex).AdrNrGes)
+        oAdrSrv.Ausfuehren("UPDATE adrAdressen SET DatumLetzterZugriff = ?, UserLetzterZugriff = ? WHERE AdrNrGes = ?", dDatum, sUser, lItems(nIndex).AdrNrGes)
         lItems(nIndex).DatumLetzterZugriff = dDatum.ToString
         lItems(nIndex).UserLetzterZugriff = sUser
     End Sub
@@ -309,7 +318,7 @@ Public Class Adressen
             .HauptKontaktSetzen(0, oKontakt1(0).KontaktID)
             .HauptKontaktSetzen(1, oKontakt2(0).KontaktID)
             .HauptKontaktSetzen(2, oKontakt3(0).KontaktID)
-            oAdrSrv.Ausfuehren("UPDATE adrAdressen SET Kontakt1 = {0}, Kontakt2 = {1}, Kontakt3 = {2} WHERE AdrNrGes = {3}",
+            oAdrSrv.Ausfuehren("UPDATE adrAdressen SET Kontakt1 = ?, Kontakt2 = ?, Kontakt3 = ? WHERE AdrNrGes = ?",
                 .HauptKontaktId(0), .HauptKontaktId(1), .HauptKontaktId(2), .AdrNrGes)
         End With
         Return True
@@ -328,11 +337,11 @@ Public Class Adressen
     End Property
 
     Public Function MoveNext(ByVal sAdrNrA As String, ByVal nAdrNrN As Integer) As Integer
-        Return Bewegen("AdrNrA > {0} OR (AdrNrA = {0} AND AdrNrN > {1})", "AdrNrA, AdrNrN", sAdrNrA, nAdrNrN)
+        Return Bewegen("AdrNrA > ? OR (AdrNrA = ? AND AdrNrN > ?)", "AdrNrA, AdrNrN", sAdrNrA, sAdrNrA, nAdrNrN)
     End Function
 
     Public Function MovePrevious(ByVal sAdrNrA As String, ByVal nAdrNrN As Integer) As Integer
-        Return Bewegen("AdrNrA < {0} OR (AdrNrA = {0} AND AdrNrN < {1})", "AdrNrA DESC, AdrNrN DESC", sAdrNrA, nAdrNrN)
+        Return Bewegen("AdrNrA < ? OR (AdrNrA = ? AND AdrNrN < ?)", "AdrNrA DESC, AdrNrN DESC", sAdrNrA, sAdrNrA, nAdrNrN)
     End Function
 
     ''' <summary>
@@ -358,20 +367,24 @@ Public Class Adressen
         Dim oAlle As New Adressen(oAdrSrv)
         If oAdresse Is Nothing Then oAlle.Laden(SQL_ADRESSEN & "1 = 1" & SQL_ORDER) Else oAlle.lItems.Add(oAdresse)
         For i As Integer = 0 To oAlle.Count - 1
-            With oAlle(i)
-                RaiseEvent TextRechCreating(.AdrNrGes, i, oAlle.Count)
-                Dim lText As New List(Of String) From {.AdrNrGes, .Name, .Vorname, .Zusatz, .Strasse, .StrassePstf,
-                    .Ort(0).PLZ, .Ort(0).Ort, .BenutzerFeld1, .BenutzerFeld2, .BenutzerFeld3, .BenutzerFeld4, .BenutzerFeld5,
-                    .Hinweis, .InfoText}
-                For Each oKontakt In .Kontakte.lItems
-                    lText.Add(oKontakt.Name)
-                    lText.Add(oKontakt.Kontakt)
-                Next
-                oAdrSrv.Ausfuehren("UPDATE adrAdressen SET TextRech = {0} WHERE AdrNrGes = {1}", String.Join(" ", lText.FindAll(Function(t) t <> "")), .AdrNrGes)
-            End With
+            RaiseEvent TextRechCreating(oAlle(i).AdrNrGes, i, oAlle.Count)
+            TextRechSchreiben(oAlle(i))
         Next
         Return True
     End Function
+
+    Private Sub TextRechSchreiben(ByVal oAdresse As Adresse)
+        With oAdresse
+            Dim lText As New List(Of String) From {.AdrNrGes, .Name, .Vorname, .Zusatz, .Strasse, .StrassePstf,
+                .Ort(0).PLZ, .Ort(0).Ort, .BenutzerFeld1, .BenutzerFeld2, .BenutzerFeld3, .BenutzerFeld4, .BenutzerFeld5,
+                .Hinweis, .InfoText}
+            For Each oKontakt In .Kontakte.lItems
+                lText.Add(oKontakt.Name)
+                lText.Add(oKontakt.Kontakt)
+            Next
+            oAdrSrv.Ausfuehren("UPDATE adrAdressen SET TextRech = ? WHERE AdrNrGes = ?", String.Join(" ", lText.FindAll(Function(t) t <> "")), .AdrNrGes)
+        End With
+    End Sub
 
     Public Function UpdateZahlungsKondition(ByVal nIndex As Integer, ByVal nKonditionsNr As Integer, ByVal sUser As String, ByVal dDatum As Date) As Boolean
         lItems(nIndex).ZahlungsKondition = nKonditionsNr
@@ -411,7 +424,7 @@ Public Class Adressen
     ''' Reads the address's term of payment again.
     ''' </summary>
     Public Function RefreshZahlungsKondition(ByVal nIndex As Integer) As Boolean
-        Using oRS = oAdrSrv.Oeffnen("SELECT Konditionsnummer FROM adrAdressen WHERE AdrNrGes = {0}", lItems(nIndex).AdrNrGes)
+        Using oRS = oAdrSrv.Oeffnen("SELECT Konditionsnummer FROM adrAdressen WHERE AdrNrGes = ?", lItems(nIndex).AdrNrGes)
             If oRS.EOF Then Return False
             lItems(nIndex).ZahlungsKondition = CInt(oRS.Field("Konditionsnummer"))
         End Using

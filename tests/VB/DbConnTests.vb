@@ -3,7 +3,7 @@ Imports ALVEDOR.Basics.bnNETDbConn
 Imports ALVEDOR.Basics.bnNETDBConnect
 Imports Xunit
 
-' Runs clsConnDB/clsConnRS against the shared MariaDB server (scripts/db-start.sh) with the paths of bnwin/bnContrl.ini.
+' Runs clsConnDB/clsConnRS against the shared MariaDB server (scripts/db-start.sh) with the paths of bnwin/bncontrl.ini.
 Public Class DbConnTests
   Implements IDisposable
 
@@ -95,13 +95,33 @@ Public Class DbConnTests
   Public Sub JoinedSelectWithBareStarAndTrueFalseLiterals()
     Using rs As New clsConnRS With {.Database = _db}
       Dim id = Termin(#3/1/2024#, rs)
-      _db.ExecuteSQL("INSERT INTO MontStrgPers (fkTerminID, PersNr, PersArt) VALUES (" & id & ", '" & _key & "', 1)")
+      _db.ExecuteSQL("INSERT INTO MontStrgPers (fkTerminID, PersNr, PersArt) VALUES (?, ?, 1)", id, _key)
       _db.ExecuteSQL("UPDATE MontStrgTermine SET Private = 'True' WHERE TerminID = " & id)
       rs.SQL("SELECT MontStrgTermine.*, MontStrgPers.PersNr, *FROM MontStrgTermine INNER JOIN MontStrgPers ON MontstrgTermine.TerminID = MontStrgPers.fkTerminID " &
              "WHERE MontStrgPers.PersNr = '" & _key & "' AND CAST(MontStrgTermine.TerminID AS nvarchar) = '" & id & "' AND Private <> 'False';", "join", 0)
       Assert.Equal(1, rs.RecordCount)
       Assert.Equal(id, rs.Field("TerminID"))
       Assert.Equal(_key, rs.Field("PersNr"))
+    End Using
+  End Sub
+
+  <Fact>
+  Public Sub ValuesAsParametersKeepQuotesAndDatesAndNullRules()
+    Dim err As Short = 1
+    Dim von = #12/24/2023 10:05:00 AM#
+    _db.ExecuteSQL("INSERT INTO MontStrgTermine (Kurzbezeichnung, Beschreibung, TerminVon) VALUES (?, ?, ?)", _key, "O'Neill ?", von)
+    Using rs As New clsConnRS With {.Database = _db}
+      rs.SQL("SELECT * FROM MontStrgTermine WHERE Kurzbezeichnung = ? AND Beschreibung = ? AND TerminVon = ?", "param", err, 0, _key, "O'Neill ?", von)
+      Assert.Equal(0, err)
+      Assert.Equal(1, rs.RecordCount)
+      Assert.Equal(von, rs("TerminVon"))
+      Assert.Equal("", rs.Field("TerminBis"))
+      Assert.Equal(0, rs.Field("PictureIndex"))
+      rs.Edit()
+      rs.Field("Beschreibung") = ""
+      rs.Update()
+      rs.SQL("SELECT TerminID FROM MontStrgTermine WHERE Kurzbezeichnung = ? AND Beschreibung IS NULL", "null", err, 0, _key)
+      Assert.Equal(1, rs.RecordCount)
     End Using
   End Sub
 
@@ -132,8 +152,8 @@ Public Class DbConnTests
   End Sub
 
   Public Sub Dispose() Implements IDisposable.Dispose
-    _db.ExecuteSQL("DELETE FROM MontStrgPers WHERE PersNr = '" & _key & "'")
-    _db.ExecuteSQL("DELETE FROM MontStrgTermine WHERE Kurzbezeichnung = '" & _key & "'")
+    _db.ExecuteSQL("DELETE FROM MontStrgPers WHERE PersNr = ?", _key)
+    _db.ExecuteSQL("DELETE FROM MontStrgTermine WHERE Kurzbezeichnung = ?", _key)
     _db.Dispose()
   End Sub
 End Class

@@ -29,6 +29,10 @@ Public Class Jobs13Tests
     _adr(0).AdrNrA = "J" & Guid.NewGuid().ToString("N").Substring(0, 7).ToUpper
     _adr(0).Name = "Dreizehn GmbH"
     _adr(0).DebitKreditNr = 0
+    _adr(0).Kontakte.NewKontakt(0)
+    With _adr(0).Kontakte(0)
+      .Name = "Telefon" : .Kontakt = "0711 123" : .KontaktArt = Kontakt.enuKontaktArt.Telefon : .KontaktID = -4711
+    End With
     Assert.True(New Adressen(_srv).Save(_adr(0), Adressen.enuAddressSave.Medium, True))
   End Sub
 
@@ -73,21 +77,41 @@ Public Class Jobs13Tests
     oTimer.Start()
   End Sub
 
+  ' Presses the cell button of a grid cell as a click on it does.
+  Private Shared Sub Knopf(ByVal g As C1FlexGrid, ByVal nRow As Integer, ByVal sCol As String)
+    g.Select(nRow, g.Cols(sCol).Index)
+    Dim d = CType(GetType(C1FlexGrid).GetField("CellButtonClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(g), [Delegate])
+    d.DynamicInvoke(g, New RowColEventArgs(nRow, g.Cols(sCol).Index))
+  End Sub
+
+  ' Clicks a control as the mouse does (its Click event).
+  Private Shared Sub Klicken(ByVal c As Control)
+    GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+  End Sub
+
+  Private Shared Function Feld(Of T As Control)(ByVal f As Form, ByVal sName As String) As T
+    Return CType(f.Controls.Find(sName, True)(0), T)
+  End Function
+
   <Fact>
-  Public Sub D1_KontaktImGridAnlegenSpeichernLoeschen()
+  Public Sub D1_KontaktImGridAnlegenUndLoeschen()
     Dim frm = Oeffnen()
     With frm.C1fgKontakte
-      .SetData(1, .Cols("KontaktArt").Index, CInt(Kontakt.enuKontaktArt.Telefon))
-      .SetData(1, .Cols("Name").Index, "Telefon")
-      .SetData(1, .Cols("Kontakt").Index, "+49 711 4711")
-      .SetData(1, .Cols("Bemerkung").Index, "Zentrale")
+      .SetData(2, .Cols("KontaktArt").Index, CInt(Kontakt.enuKontaktArt.Telefon))
+      .SetData(2, .Cols("Name").Index, "Zentrale")
+      .SetData(2, .Cols("Kontakt").Index, "+49 711 4711")
     End With
     frm.oClsAdress.AddressChanged = True
     Assert.True(frm.oClsAdress.AddressSave())
     Dim oK As New Kontakte(_srv)
     oK.Find(_adr(0).AdrNrGes)
+    Assert.Equal("0049 711 4711", oK(1).Kontakt)
+    Antworten(Sub(dlg) dlg.DialogResult = DialogResult.Yes)
+    frm.C1fgKontakte.Row = 1
+    frm.oClsAdress.KontaktDel()
+    oK.Find(_adr(0).AdrNrGes)
+    Assert.Equal("Zentrale", oK(0).Name)
     Assert.Equal(1, oK.Count)
-    Assert.Equal("0049 711 4711", oK(0).Kontakt)
   End Sub
 
 
@@ -113,6 +137,79 @@ Public Class Jobs13Tests
     Dim oRab As New Rabatte(_srv)
     oRab.Find(_adr(0).AdrNrGes)
     Assert.Equal(3.5, oRab(0).Rabatt)
+  End Sub
+
+  <Fact>
+  Public Sub D2_D3_KontaktartWaehlenUndBemerkungBearbeiten()
+    Dim frm = Oeffnen()
+    Knopf(frm.C1fgKontakte, 2, "KontaktArt")
+    Dim oArt = CType(Application.OpenForms("frmKontaktArt"), frmKontaktArt)
+    oArt.C1fgKontaktArt.Row = Kontakt.enuKontaktArt.E_Mail
+    Klicken(oArt.C1fgKontaktArt)
+    Antworten(Sub(dlg)
+                dlg.Controls.OfType(Of TextBox).First.Text = "Buchhaltung"
+                dlg.AcceptButton.PerformClick()
+              End Sub)
+    Knopf(frm.C1fgKontakte, 2, "Bemerkung")
+    With frm.C1fgKontakte
+      Assert.Equal(CInt(Kontakt.enuKontaktArt.E_Mail), CInt(.GetData(2, .Cols("KontaktArt").Index)))
+      Assert.Equal("E-Mail", .GetData(2, .Cols("Name").Index))
+      Assert.Equal("Buchhaltung", .GetData(2, .Cols("Bemerkung").Index))
+    End With
+    Assert.Null(Application.OpenForms("frmKontaktArt"))
+  End Sub
+
+  <Fact>
+  Public Sub D4_HauptkontaktWirdGespeichert()
+    Dim frm = Oeffnen()
+    frm.C1cboKontakt1.SelectedIndex = 0
+    Assert.Equal("0711 123", frm.txtKontakt1.Text)
+    frm.oClsAdress.AddressChanged = True
+    Assert.True(frm.oClsAdress.AddressSave())
+    Dim oGelesen As New Adressen(_srv)
+    oGelesen.Find(_adr(0).AdrNrGes, Adressen.enuAddressRange.AdrNrGes)
+    Assert.Equal("0711 123", oGelesen(0).Kontakt1(0).Kontakt)
+  End Sub
+
+  <Fact>
+  Public Sub D5_AnrufGehtAnDieTelefonie()
+    Dim frm = Oeffnen()
+    Dim sLog As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "log", "Module.log")
+    Dim nVorher As Long = If(File.Exists(sLog), New FileInfo(sLog).Length, 0)
+    frm.oClsAdress.CallAddress("0711 123", clsAdress.enuKontakte.Telefon)
+    Assert.Contains("Phone(0711 123)", File.ReadAllText(sLog).Substring(CInt(nVorher)))
+  End Sub
+
+  <Fact>
+  Public Sub D6_E_AnsprechpartnerAnlegenUndKontaktZuweisen()
+    Dim frm = Oeffnen()
+    frm.tabDetails.SelectedTab = frm.tabDetailsPgAnsprechpartner
+    Dim oKachel = Warten(Function() frm.flpAnsprechpartner.Controls.Cast(Of Control).FirstOrDefault)
+    Antworten(Sub(dlg)
+                Feld(Of TextBox)(dlg, "txtName").Text = "Berger"
+                Feld(Of TextBox)(dlg, "txtMobilGeschäftlich").Text = "0171 999"
+                Feld(Of Button)(dlg, "btnSave").PerformClick()
+                Feld(Of Button)(dlg, "btnClose").PerformClick()
+              End Sub)
+    Klicken(oKachel)
+    Dim oAp As New Ansprechpartnern(_srv)
+    Assert.True(oAp.Find(_adr(0).AdrNrGes))
+    Assert.Equal("Berger", oAp(0).Nachname)
+    Assert.Equal(2, frm.flpAnsprechpartner.Controls.Count)
+    With frm.C1fgKontakte
+      Assert.Equal("0171 999", .GetData(2, .Cols("Kontakt").Index))
+      Antworten(Sub(dlg)
+                  Feld(Of C1FlexGrid)(dlg, "C1fgAnsprechpartner").Row = 1
+                  Feld(Of Button)(dlg, "btnOk").PerformClick()
+                End Sub)
+      .Row = 1
+      frm.mnuPopUpKontakteEinemAnsprechpartnerZuweisen.PerformClick()
+      Assert.Equal(oAp(0).AnsprechpartnerID, CInt(.GetData(1, .Cols("AnsprechpartnerId").Index)))
+    End With
+    Dim oK As New Kontakte(_srv)
+    oK.Find(_adr(0).AdrNrGes)
+    Assert.Equal(oAp(0).AnsprechpartnerID, Enumerable.Range(0, oK.Count).Select(Function(i) oK(i)).First(Function(k) k.Kontakt = "0711 123").AnsprechpartnerID)
+    oAp.Delete(oAp(0).AnsprechpartnerID)
   End Sub
 
 End Class

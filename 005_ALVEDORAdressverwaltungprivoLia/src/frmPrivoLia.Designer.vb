@@ -1533,6 +1533,9 @@ Partial Class frmPrivoLia
         Me.txtIBAN.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.txtIBAN.Location = New System.Drawing.Point(50, 18)
+        ' Mono hands TextChanged the text with its prompt characters; a blank prompt keeps the
+        ' country-code mask logic (txtIBAN_TextChanged) counting only what was typed.
+        Me.txtIBAN.PromptChar = " "c
         Me.txtIBAN.Mask = ">LL"
         Me.txtIBAN.Name = "txtIBAN"
         Me.txtIBAN.Size = New System.Drawing.Size(185, 20)

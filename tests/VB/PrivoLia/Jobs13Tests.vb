@@ -212,4 +212,130 @@ Public Class Jobs13Tests
     oAp.Delete(oAp(0).AnsprechpartnerID)
   End Sub
 
+  ' Cost types of the calculation data (the special-factor server's table), numbered from 1.
+  Private Sub KostenartenAnlegen()
+    Using con As New ALVEDOR.Basics.bnNETDBConnect.DBConnect, db As New ALVEDOR.Basics.bnNETDbConn.clsConnDB
+      con.Init(_appPath, "", False)
+      db.OpenDatabase(con.GetDBPfad(ALVEDOR.Basics.bnNETDBConnect.DBArten.GrundDaten), 0)
+      For n As Integer = 1 To 2
+        db.ExecuteSQL("INSERT IGNORE INTO SonderFaktorKostenarten (KostenArt, Bezeichnung, Material, MaterialFaktor, Lohn) VALUES (?, ?, ?, ?, ?)", n, "Kostenart " & n, "0", 1, 0)
+      Next
+    End Using
+  End Sub
+
+  <Fact>
+  Public Sub F2_KonditionenDesHostsMitNichtSkontofaehigenKostenarten()
+    KostenartenAnlegen()
+    Assert.True(_host.Init(_appPath, "FIRMA" & vbTab & "ADMIN", False, False, "", False))
+    Dim nGeaendert As Integer = -1
+    AddHandler _host.KonditionsNrChanged, Sub(n) nGeaendert = n
+    Antworten(Sub(dlg)
+                Dim g = Feld(Of C1FlexGrid)(dlg, "C1fgZahlungsKonditionen")
+                g.Select(4, 1)
+                Feld(Of TextBox)(dlg, "txtSkontoPercent").Text = "abc"
+                Antworten(Sub(m) m.DialogResult = DialogResult.OK)
+                Feld(Of Button)(dlg, "btnSave").PerformClick()
+                Assert.Equal(0.0, CDbl(g.GetData(4, g.Cols("Skonto").Index)))
+                Feld(Of TextBox)(dlg, "txtSkontoPercent").Text = "3"
+                Feld(Of ComboBox)(dlg, "cboSkontoArt").SelectedIndex = 1
+                Feld(Of TextBox)(dlg, "txtSkontoTage").Text = "14"
+                Feld(Of TextBox)(dlg, "txtNettoTage").Text = "30"
+                Antworten(Sub(k)
+                            Dim gk = Feld(Of C1FlexGrid)(k, "C1fgNichtSkontoKA")
+                            gk.SetData(2, gk.Cols("Selected").Index, True)
+                            Feld(Of Button)(k, "btnOK").PerformClick()
+                          End Sub)
+                Feld(Of Button)(dlg, "btnNichtSkontoKaEdit").PerformClick()
+                Feld(Of Button)(dlg, "btnSave").PerformClick()
+                Feld(Of Button)(dlg, "btnOK").PerformClick()
+              End Sub)
+    _host.ShowKonditionen(1)
+    Assert.Equal(3, nGeaendert)
+    Dim oKond As New Konditionen(_srv)
+    Assert.True(oKond.Find(3))
+    Assert.Equal(3.0, oKond(0).Skonto)
+    Assert.Equal(CInt(Konditionen.enuSkontoArt.zahlbarAmNTagDesMonats), oKond(0).SkontoArt)
+    Assert.Equal("2", oKond(0).NichtSkontoFaehigeKostenArten)
+  End Sub
+
+  <Fact>
+  Public Sub F4_SonderpreisMitArtikelUndGueltigkeit()
+    Dim frm = Oeffnen()
+    frm.tabDetails.SelectedTab = frm.tabDetailsPgZahlungsVereinbarungen
+    frm.tabZahlungsKonditionen.SelectedTab = frm.tabZahlungsKonditionenPgSonderPreise
+    Antworten(Sub(a)
+                Antworten(Sub(b)
+                            b.Controls.OfType(Of TextBox).First.Text = "Schraube M8"
+                            b.AcceptButton.PerformClick()
+                          End Sub)
+                a.Controls.OfType(Of TextBox).First.Text = "J13-4711"
+                a.AcceptButton.PerformClick()
+              End Sub)
+    Knopf(frm.C1fgSonderPreise, 1, "ArtikelNummer")
+    With frm.C1fgSonderPreise
+      .SetData(1, .Cols("Preis").Index, "12,50")
+      .SetData(1, .Cols("GueltigBis").Index, New Date(2030, 6, 30))
+    End With
+    Assert.True(frm.oClsAdress.AddressSave())
+    Dim oSp As New SonderPreise(_srv)
+    oSp.Find(_adr(0).AdrNrGes)
+    Assert.Equal("J13-4711", oSp(0).ArtikelNr)
+    Assert.Equal(12.5, oSp(0).SonderPreis)
+    Assert.Equal(New Date(2030, 6, 30), CDate(oSp(0).GueltigBis))
+  End Sub
+
+  <Fact>
+  Public Sub F5_SonderfaktorenDerAdresseMitAlleSetzen()
+    KostenartenAnlegen()
+    Dim frm = Oeffnen()
+    frm.tabDetails.SelectedTab = frm.tabDetailsPgZahlungsVereinbarungen
+    frm.tabZahlungsKonditionen.SelectedTab = frm.tabZahlungsKonditionenPgSonderFaktoren
+    frm.cboSonderFaktoren.SelectedIndex = 2
+    Antworten(Sub(dlg)
+                Antworten(Sub(a)
+                            Dim ga = Feld(Of C1FlexGrid)(a, "C1fgSonderFaktorenSetAll")
+                            ga.SetData(1, ga.Cols("SonderFaktorMaterial").Index, "Vk. Preis 1")
+                            ga.SetData(1, ga.Cols("SonderFaktorMaterialFaktor").Index, "1,5")
+                            ga.SetData(1, ga.Cols("SonderFaktorLohn").Index, "Vk.Montage")
+                            Feld(Of Button)(a, "btnOK").PerformClick()
+                          End Sub)
+                Feld(Of Button)(dlg, "btnSetAll").PerformClick()
+                Feld(Of Button)(dlg, "btnSave").PerformClick()
+                Feld(Of Button)(dlg, "btnCancel").PerformClick()
+              End Sub)
+    frm.btnEditSonderFaktoren.PerformClick()
+    Assert.True(frm.oClsAdress.AddressSave())
+    Dim oSf As New SonderFaktoren(_srv)
+    Assert.True(oSf.Find(_adr(0).AdrNrGes))
+    Assert.Equal(1.5, oSf(0).SonderFaktor)
+    Assert.Equal(1, oSf(0).Material)
+    Assert.Equal(1, oSf(0).Lohn)
+    Dim oGelesen As New Adressen(_srv)
+    oGelesen.Find(_adr(0).AdrNrGes, Adressen.enuAddressRange.AdrNrGes)
+    Assert.Equal(2, oGelesen(0).SonderFaktor)
+    oSf.Delete(_adr(0).AdrNrGes)
+  End Sub
+
+  <Fact>
+  Public Sub G_IbanPruefenUndBankAusBankleitzahl()
+    Dim frm = Oeffnen()
+    Antworten(Sub(m) m.DialogResult = DialogResult.OK)
+    Assert.False(frm.oClsAdress.CheckIBAN("DE00370400440532013000"))
+    For Each sEingabe In {"D", "DE"}
+      frm.txtIBAN.Text = sEingabe
+    Next
+    Assert.Equal(">LLAA AAAA AAAA AAAA AAAA AA", frm.txtIBAN.Mask)
+    frm.txtIBAN.Text = "DE89370400440532013000"
+    frm.oClsAdress.BankdatenErgänzen(frm.txtIBAN.Text)
+    Assert.Equal("COBADEFFXXX", frm.txtBIC.Text)
+    Assert.Equal("Commerzbank", frm.cboBank.Text)
+    frm.oClsAdress.AddressChanged = True
+    Assert.True(frm.oClsAdress.AddressSave())
+    Dim oGelesen As New Adressen(_srv)
+    oGelesen.Find(_adr(0).AdrNrGes, Adressen.enuAddressRange.AdrNrGes)
+    Assert.Equal("COBADEFFXXX", oGelesen(0).Bank(0).BIC)
+    Dim oBanken As New Banken(_srv)
+    If oBanken.Find("COBADEFFXXX") Then oBanken.Delete(0)
+  End Sub
+
 End Class

@@ -227,7 +227,9 @@ Public Class Jobs13Tests
   Public Sub F2_KonditionenDesHostsMitNichtSkontofaehigenKostenarten()
     KostenartenAnlegen()
     Assert.True(_host.Init(_appPath, "FIRMA" & vbTab & "ADMIN", False, False, "", False))
+    Call New Konditionen(_srv).Update(New Kondition With {.KonditionsNr = 3, .SkontoArt = -1})
     Dim nGeaendert As Integer = -1
+    Dim oNachAbc As Object = Nothing
     AddHandler _host.KonditionsNrChanged, Sub(n) nGeaendert = n
     Antworten(Sub(dlg)
                 Dim g = Feld(Of C1FlexGrid)(dlg, "C1fgZahlungsKonditionen")
@@ -235,7 +237,7 @@ Public Class Jobs13Tests
                 Feld(Of TextBox)(dlg, "txtSkontoPercent").Text = "abc"
                 Antworten(Sub(m) m.DialogResult = DialogResult.OK)
                 Feld(Of Button)(dlg, "btnSave").PerformClick()
-                Assert.Equal(0.0, CDbl(g.GetData(4, g.Cols("Skonto").Index)))
+                oNachAbc = g.GetData(4, g.Cols("Skonto").Index)
                 Feld(Of TextBox)(dlg, "txtSkontoPercent").Text = "3"
                 Feld(Of ComboBox)(dlg, "cboSkontoArt").SelectedIndex = 1
                 Feld(Of TextBox)(dlg, "txtSkontoTage").Text = "14"
@@ -250,6 +252,7 @@ Public Class Jobs13Tests
                 Feld(Of Button)(dlg, "btnOK").PerformClick()
               End Sub)
     _host.ShowKonditionen(1)
+    Assert.Equal(0.0, CDbl(oNachAbc))
     Assert.Equal(3, nGeaendert)
     Dim oKond As New Konditionen(_srv)
     Assert.True(oKond.Find(3))

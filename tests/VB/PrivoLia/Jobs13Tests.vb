@@ -341,4 +341,59 @@ Public Class Jobs13Tests
     If oBanken.Find("COBADEFFXXX") Then oBanken.Delete(0)
   End Sub
 
+  <Fact>
+  Public Sub I1_I3_VerknuepfungAnlegenAnzeigenLoeschen()
+    Dim oZweite As New Adressen(_srv)
+    oZweite.NewAdresse()
+    oZweite(0).AdrNrA = _adr(0).AdrNrA & "R"
+    oZweite(0).Name = "Rechnungsempfänger"
+    oZweite(0).DebitKreditNr = 0
+    Assert.True(New Adressen(_srv).Save(oZweite(0), Adressen.enuAddressSave.Medium, True))
+    Try
+      Dim frm = Oeffnen()
+      frm.tabDetails.SelectedTab = frm.tabDetailsPgVerknüpfungen
+      frm.tvVerknuepfungen.SelectedNode = frm.tvVerknuepfungen.Nodes(0)
+      Antworten(Sub(dlg)
+                  Feld(Of TextBox)(dlg, "txtAdrNrA").Text = oZweite(0).AdrNrGes
+                  Feld(Of ComboBox)(dlg, "cboBemerkung").Text = "Rechnungsadresse"
+                  Feld(Of Button)(dlg, "btnOk").PerformClick()
+                End Sub)
+      frm.oClsAdress.VerknüpfungAdd()
+      Dim oKind = frm.tvVerknuepfungen.Nodes(0).Nodes(0)
+      Assert.Equal(oZweite(0).AdrNrGes, oKind.Tag.ToString.Trim)
+      frm.tvVerknuepfungen.SelectedNode = oKind
+      Antworten(Sub(m) m.DialogResult = DialogResult.Yes)
+      frm.oClsAdress.VerknüpfungDel()
+      Assert.Equal(0, frm.tvVerknuepfungen.Nodes(0).Nodes.Count)
+    Finally
+      Dim oAlt As New Adressen(_srv)
+      If oAlt.Find(oZweite(0).AdrNrGes, Adressen.enuAddressRange.AdrNrGes) Then oAlt.Delete(0)
+    End Try
+  End Sub
+
+  <Fact>
+  Public Sub I5_VerteilerAnlegenUndZuordnen()
+    Dim frm = Oeffnen()
+    Dim sName As String = "Verteiler " & _adr(0).AdrNrA
+    frm.tabDetails.SelectedTab = frm.tabDetailsPgVerknüpfungen
+    Antworten(Sub(dlg)
+                Antworten(Sub(a)
+                            a.Controls.OfType(Of TextBox).First.Text = sName
+                            a.AcceptButton.PerformClick()
+                          End Sub)
+                Feld(Of Button)(dlg, "btnNew").PerformClick()
+                Dim lst = Feld(Of CheckedListBox)(dlg, "chklstVerteiler")
+                lst.SetItemChecked(lst.FindStringExact(sName), True)
+                Feld(Of Button)(dlg, "btnOk").PerformClick()
+              End Sub)
+    frm.btnEditVerteiler.PerformClick()
+    Assert.Equal(sName, frm.txtVerteiler.Text)
+    Dim oAv As New AdressVerteilern(_srv)
+    Assert.True(oAv.Find(_adr(0).AdrNrGes))
+    Assert.Equal(sName, oAv(0).Verteiler(0).Verteiler)
+    oAv.Delete(_adr(0).AdrNrGes, oAv(0).Verteiler(0).VerteilerID)
+    Dim oV As New Verteilern(_srv)
+    oV.Delete(oV.IndexFromId(oV.Exists(sName, enuSearchType.Exact)))
+  End Sub
+
 End Class

@@ -84,9 +84,9 @@ Public Class Jobs13Tests
     d.DynamicInvoke(g, New RowColEventArgs(nRow, g.Cols(sCol).Index))
   End Sub
 
-  ' Clicks a control as the mouse does (its Click event).
-  Private Shared Sub Klicken(ByVal c As Control)
-    GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+  ' Raises a control's event as mouse or focus do (Click, Enter).
+  Private Shared Sub Klicken(ByVal c As Control, Optional ByVal sEreignis As String = "Click")
+    GetType(Control).GetMethod("On" & sEreignis, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
   End Sub
 
   Private Shared Function Feld(Of T As Control)(ByVal f As Form, ByVal sName As String) As T
@@ -394,6 +394,30 @@ Public Class Jobs13Tests
     oAv.Delete(_adr(0).AdrNrGes, oAv(0).Verteiler(0).VerteilerID)
     Dim oV As New Verteilern(_srv)
     oV.Delete(oV.IndexFromId(oV.Exists(sName, enuSearchType.Exact)))
+  End Sub
+
+  <Fact>
+  Public Sub H_NeueAnredeZurAuswahlUndAnredenEditor()
+    Dim frm = Oeffnen()
+    Dim sAnrede As String = "Anrede " & _adr(0).AdrNrA
+    Antworten(Sub(dlg)
+                Feld(Of RadioButton)(dlg, "rbForSelection").Checked = True
+                Feld(Of Button)(dlg, "btnOk").PerformClick()
+              End Sub)
+    Klicken(frm.cboAnrede, "Enter")
+    Dim nId As Integer = frm.oClsAdress.AnredeAdd(sAnrede, frm.oClsAdress.oAnreden, frm)
+    Dim oAnreden As New Anreden(_srv)
+    Assert.True(oAnreden.Find())
+    Dim nIndex As Integer = oAnreden.IndexFromId(nId)
+    Assert.Equal(sAnrede, oAnreden(nIndex).Anrede)
+    Dim sEditor As String = ""
+    Antworten(Sub(dlg)
+                sEditor = CType(dlg, frmEdit).tabEdit.SelectedTab.Name
+                Feld(Of Button)(dlg, "btnCancel").PerformClick()
+              End Sub)
+    frm.btnEditAnrede.PerformClick()
+    Assert.Equal("tabEditAnreden", sEditor)
+    oAnreden.Delete(nIndex)
   End Sub
 
 End Class

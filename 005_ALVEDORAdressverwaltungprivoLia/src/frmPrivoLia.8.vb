@@ -144,8 +144,9 @@ Partial Friend Class frmPrivoLia
 			oTextBausteine.ShowEditor(True, sRtf, True, Connector.Common.bnNetTextBausteine.clsbnnetTextBausteine.Vorgangsart.Adresse, oClsAdress.oAdressen(oClsAdress.nActiveAddressIndex).AdrNrGes, Connector.Common.bnNetTextBausteine.clsbnnetTextBausteine.Wartungsarten.Standard, "", "Textbausteine bearbeiten", bSerienInfoAufrufen, "")
 		End If
 
-		' An empty result leaves the existing note untouched.
-		If sRtf <> "" Then rtfHinweis.Rtf = sRtf
+		' An empty result leaves the existing note untouched. Mono's RichTextBox raises no
+		' TextChanged when Rtf is set, so the change is passed on as .NET's does.
+		If sRtf <> "" Then rtfHinweis.Rtf = sRtf : Control_TextChanged(rtfHinweis, EventArgs.Empty)
 	End Sub
 
 

@@ -1,7 +1,7 @@
 ' Stand-in for the ELO archive client's COM object "Elo.Professional" (ELO, not to be had): keeps the
 ' search mask and its field values, and records the search and the jump to its result like the
-' other module calls. Reached through CreateObject where the class is registered for COM
-' (regasm); Mono has no COM activation by ProgId.
+' other module calls. CreateObject("Elo.Professional") finds it by its ProgId: under Mono in the
+' loaded bnNETModule.dll, under Windows once the class is registered for COM (regasm).
 Imports System.Runtime.InteropServices
 
 <ComVisible(True), ProgId("Elo.Professional")>

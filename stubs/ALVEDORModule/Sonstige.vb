@@ -1,8 +1,8 @@
 ' Stand-in for further ALVEDOR modules the address management calls: calendar connector, article
 ' statistics, text modules, cost-type choice, users server, telephony, navigation, Word integration,
 ' FiBu (VIS/SysKa), special-factor server and article organisation. Calls that show a module are
-' recorded and shown in a small window; data questions are read from the tables benWildcards and
-' SonderFaktorKostenarten.
+' recorded and shown in a small window (the text-module editor edits its text in a plain window);
+' data questions are read from the tables benWildcards and SonderFaktorKostenarten.
 Option Strict Off
 Option Explicit On
 
@@ -58,17 +58,30 @@ Namespace Global.ALVEDOR.Connector.Common.bnNetTextBausteine
         Public Sub Init(ByVal sAppPath As String, ByVal sLoginInfo As String, ByVal bEigeneGrundDaten As Boolean)
         End Sub
 
-        ''' <summary>The text comes back unchanged: the editor is not part of this program.</summary>
+        ''' <summary>Edits the text (RTF or plain) in a window; OK gives the edited text back.</summary>
         Public Sub ShowEditor(ByVal bModal As Boolean, ByRef sText As String, ByVal bRtf As Boolean, ByVal eVorgangsart As Vorgangsart,
                               ByVal sNummer As String, ByVal sTitel As String, ByVal bReadOnly As Boolean, ByVal sParam As String)
             Aufruf("Textbausteine", "ShowEditor", eVorgangsart, sNummer, sParam)
+            sText = Bearbeiten(sText, bRtf, sTitel, bReadOnly)
         End Sub
 
         Public Sub ShowEditor(ByVal bModal As Boolean, ByRef sText As String, ByVal bRtf As Boolean, ByVal eVorgangsart As Vorgangsart,
                               ByVal sNummer As String, ByVal eWartungsart As Wartungsarten, ByVal sWartungsNr As String, ByVal sTitel As String,
                               ByVal bReadOnly As Boolean, ByVal sParam As String)
             Aufruf("Textbausteine", "ShowEditor", eVorgangsart, sNummer, eWartungsart, sParam)
+            sText = Bearbeiten(sText, bRtf, sTitel, bReadOnly)
         End Sub
+
+        Private Shared Function Bearbeiten(ByVal sText As String, ByVal bRtf As Boolean, ByVal sTitel As String, ByVal bReadOnly As Boolean) As String
+            Using frm As New Form With {.Name = "frmTextBausteine", .Text = sTitel, .Size = New Drawing.Size(520, 360), .StartPosition = FormStartPosition.CenterScreen}
+                Dim rtf As New RichTextBox With {.Name = "rtfText", .Dock = DockStyle.Fill, .ReadOnly = bReadOnly}
+                If bRtf AndAlso sText.StartsWith("{\rtf") Then rtf.Rtf = sText Else rtf.Text = sText
+                frm.Controls.Add(rtf)
+                frm.Controls.Add(New Button With {.Name = "btnOk", .Text = "OK", .Dock = DockStyle.Bottom, .DialogResult = DialogResult.OK})
+                If frm.ShowDialog() = DialogResult.OK Then Return If(bRtf, rtf.Rtf, rtf.Text)
+            End Using
+            Return sText
+        End Function
 
     End Class
 

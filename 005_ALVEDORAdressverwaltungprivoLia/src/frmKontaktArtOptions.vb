@@ -104,22 +104,23 @@ Friend Class frmKontaktArtOptions
     End Sub
 
     ''' <summary>
-    ''' Closing on any loss of focus makes the pop-up act like a drop-down list.
+    ''' Closing on any loss of focus makes the pop-up act like a drop-down list. Mono takes the
+    ''' focus away while it disposes the closed pop-up and, unlike .NET, would dispose it again.
     ''' </summary>
     Private Sub frmKontaktArt_Leave(sender As Object, e As System.EventArgs) Handles Me.Leave
-        Me.Close()
+        If Not Disposing Then Me.Close()
     End Sub
 
     Private Sub frmKontaktArt_LostFocus(sender As Object, e As System.EventArgs) Handles Me.LostFocus
-        Me.Close()
+        If Not Disposing Then Me.Close()
     End Sub
 
     Private Sub C1fgKontaktArt_Leave(sender As Object, e As System.EventArgs) Handles C1fgKontaktArt.Leave
-        Me.Close()
+        If Not Disposing Then Me.Close()
     End Sub
 
     Private Sub C1fgKontaktArt_LostFocus(sender As Object, e As System.EventArgs) Handles C1fgKontaktArt.LostFocus
-        Me.Close()
+        If Not Disposing Then Me.Close()
     End Sub
 
     Private Sub frmKontaktArt_Resize(sender As Object, e As System.EventArgs) Handles Me.Resize

@@ -99,6 +99,10 @@ Partial Friend Class frmPrivoLia
 
         End With
 
+        ' Mono gives each TextBox an edit menu of its own, which would hide the address-code menu.
+        Me.txtAdrNrA.ContextMenu = Nothing
+        Me.txtAdrNrN.ContextMenu = Nothing
+
 
     End Sub
 

@@ -1,7 +1,8 @@
 ' The host's part for the address management: creates clsPrivoLia, initialises it with the program
 ' folder (AppPath, holding bnContrl.ini) and the login "FIRMA<Tab>ADMIN", opens the main window
 ' modally and reports when it was closed.
-' Start: mono AdressverwaltungBeispiel.exe <AppPath> [Adressen], e.g. bnwin/ and "K100,K200".
+' Start: mono AdressverwaltungBeispiel.exe <AppPath> [Adressen], e.g. bnwin/ and "K100,K200";
+' with <AppPath> <AdrNrGes> Wunschtermin it opens the preferred days of that address instead.
 Module Beispiel
 
     Private WithEvents oAdressverwaltung As clsPrivoLia
@@ -17,7 +18,9 @@ Module Beispiel
             Console.WriteLine("Init fehlgeschlagen")
             Environment.Exit(1)
         End If
-        If args.Length > 1 Then
+        If args.Length > 2 AndAlso args(2) = "Wunschtermin" Then
+            oAdressverwaltung.ShowWunschtermin(True, args(1))
+        ElseIf args.Length > 1 Then
             oAdressverwaltung.AdressVerwaltung(True, args(1))
         Else
             oAdressverwaltung.AdressVerwaltung(True)

@@ -49,6 +49,9 @@ Public Class Jobs14Tests
                       "DELETE FROM adrAdressen WHERE AdrNrGes LIKE ?"}
       Sql(sSQL, _kuerzel & "%")
     Next
+    For Each nOrt In _orte
+      Sql("DELETE FROM adrOrte WHERE OrtID = ?", nOrt)
+    Next
   End Sub
 
   Private Sub Sql(ByVal sSQL As String, ByVal ParamArray aWerte() As Object)
@@ -90,6 +93,30 @@ Public Class Jobs14Tests
     Application.DoEvents()
   End Sub
 
+  ' Clicks a menu item of the main window.
+  Private Sub Menue(ByVal sName As String)
+    CType(_form.GetType.GetProperty(sName, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(_form), ToolStripItem).PerformClick()
+    Application.DoEvents()
+  End Sub
+
+  ' Works the text-module editor: writes sText into it and confirms.
+  Private Sub Editor(ByVal sText As String)
+    _dialogName = "frmTextBausteine"
+    _dialog = Sub(f)
+                If sText IsNot Nothing Then Ctl(Of RichTextBox)("rtfText", f).Text = sText
+                Ctl(Of Button)("btnOk", f).PerformClick()
+              End Sub
+  End Sub
+
+  ' Works the file dialog: enters sDatei as the file name and opens it.
+  Private Sub Dateiauswahl(ByVal sDatei As String)
+    _dialogName = "DialogForm"
+    _dialog = Sub(f)
+                f.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = sDatei
+                f.Controls.OfType(Of Button).First(Function(b) b.Text = "Open").PerformClick()
+              End Sub
+  End Sub
+
   ' Module calls since the test began, as the stand-ins log them.
   Private Function Modulaufrufe(ByVal nVorher As Integer) As String
     Return String.Join(vbLf, If(File.Exists(_modulLog), File.ReadAllLines(_modulLog), {}).Skip(nVorher))
@@ -109,7 +136,7 @@ Public Class Jobs14Tests
         Return
       End If
     Next
-    Dim oDialog As Form = If(_dialog Is Nothing, Nothing, Application.OpenForms(_dialogName))
+    Dim oDialog As Form = If(_dialog Is Nothing, Nothing, Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Name = _dialogName OrElse f.GetType.Name = _dialogName))
     If oDialog IsNot Nothing AndAlso oDialog.Visible Then
       Dim aDialog = _dialog
       _dialog = Nothing
@@ -370,6 +397,253 @@ Public Class Jobs14Tests
         oGrd.Schreiben("AdrInfoBoard", bnNETXMLSrv.enumFeldtyp.EigeneFelder, sAlt)
       End Try
     End Using
+  End Sub
+
+  ' Address with street and place, as another workstation stores it; gives its AdrNrGes.
+  Private Function AnlegenMitOrt(ByVal sName As String, ByVal sStrasse As String) As String
+    Dim oOrte As New Orte(_srv)
+    oOrte.NewOrt()
+    oOrte(0).Land = "D"
+    oOrte(0).PLZ = "79998"
+    oOrte(0).Ort = "Ort" & _kuerzel
+    Dim oNeu As New Adressen(_srv)
+    oNeu.NewAdresse()
+    oNeu(0).AdrNrA = _kuerzel
+    oNeu(0).Name = sName
+    oNeu(0).Strasse = sStrasse
+    oNeu(0).Ort(0).OrtId = oOrte.Add(oOrte(0))
+    Assert.True(oNeu.Add(oNeu(0), Adressen.enuAddressSave.CreateNewAddress, False))
+    _orte.Add(oNeu(0).Ort(0).OrtId)
+    Return oNeu(0).AdrNrGes
+  End Function
+  Private ReadOnly _orte As New List(Of Integer)
+
+  ' N3: with the ELO switch on, Ctrl+F12 searches the ELO archive (CreateObject finds the client by
+  ' its ProgId) for place and street of the shown address and jumps to the hit.
+  <Fact>
+  Public Sub N3_EloSuche()
+    Oeffnen(AnlegenMitOrt("Elo KG", "Elogasse 1"))
+    Dim oAdr As Object = _form.GetType.GetProperty("oClsAdress", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(_form)
+    oAdr.GetType.GetField("bELO", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(oAdr, True)
+    Dim nLog As Integer = ModulLogZeilen()
+    _form.GetType.GetMethod("frmPrivoLia_KeyUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(_form, New Object() {_form, New KeyEventArgs(Keys.F12 Or Keys.Control)})
+    Assert.Empty(_meldungen)
+    Assert.Contains("DoInvisibleSearch(Anlagenadresse, Ort" & _kuerzel & " D-79998, Elogasse 1)", Modulaufrufe(nLog))
+  End Sub
+
+  ' M1 (mended: under Mono a note from the editor did not count as a change): the note written in
+  ' the text-module editor is shown, and saving stores it.
+  <Fact>
+  Public Sub M1_HinweisAusEditor()
+    Dim sAdr As String = Anlegen("Hinweis KG")
+    Oeffnen(sAdr)
+    Editor("Hund im Hof")
+    Ctl(Of Button)("btnEditHinweis").PerformClick()
+    Assert.True(Ctl(Of Button)("btnSave").Enabled)
+    Ctl(Of Button)("btnSave").PerformClick()
+    Dim oAdr As New Adressen(_srv)
+    Assert.True(oAdr.Find(sAdr, Adressen.enuAddressRange.AdrNrGes))
+    Assert.Contains("Hund im Hof", oAdr(0).HinweisRtf)
+  End Sub
+
+  ' M2, M3: the info text from the editor is stored at once; the short letter opens the editor on
+  ' the text module "Kurzbrief" of the address.
+  <Fact>
+  Public Sub M2_M3_InfotextUndKurzbrief()
+    Dim sAdr As String = Anlegen("Infotext KG")
+    Oeffnen(sAdr)
+    Editor("Schluessel beim Nachbarn")
+    Ctl(Of Button)("btnInfoText").PerformClick()
+    Dim oAdr As New Adressen(_srv)
+    Assert.True(oAdr.Find(sAdr, Adressen.enuAddressRange.AdrNrGes))
+    Assert.Equal("Schluessel beim Nachbarn", oAdr(0).InfoText)
+    Dim nLog As Integer = ModulLogZeilen()
+    Editor(Nothing)
+    Ctl(Of Button)("btnTextBausteineEdit").PerformClick()
+    Assert.Contains("ShowEditor(Adresse, " & sAdr & ", ADR:=" & sAdr & ";Kurzbrief)", Modulaufrufe(nLog))
+  End Sub
+
+  ' M4: the full-text index is rebuilt for the shown address, which the text search then finds.
+  <Fact>
+  Public Sub M4_TextrechercheAufbauen()
+    Dim sAdr As String = Anlegen("Volltext" & _kuerzel)
+    Sql("UPDATE adrAdressen SET TextRech = NULL WHERE AdrNrGes = ?", sAdr)
+    Oeffnen(sAdr)
+    _dialogName = "frmTextRech"
+    _dialog = Sub(f)
+                Ctl(Of RadioButton)("optSingle", f).Checked = True
+                Ctl(Of Button)("btnOK", f).PerformClick()
+              End Sub
+    Menue("mnuEditTextrecherche")
+    Assert.Contains("erfolgreich aufgebaut", String.Join("|", _meldungen))
+    Dim oAdr As New Adressen(_srv)
+    oAdr.SearchTextRech("Volltext" & _kuerzel, Adressen.enuAddressRange.All)
+    Assert.Equal(sAdr, oAdr(0).AdrNrGes)
+  End Sub
+
+  ' N1, N2: TomTom gets the address to keep in the portal; the map gets it with the own company
+  ' from the base data.
+  <Fact>
+  Public Sub N1_N2_TomTomUndKarte()
+    Dim sFirma As String = Anlegen("Eigene Firma")
+    Dim sAdr As String = Anlegen("Karte KG")
+    Oeffnen(sAdr)
+    Dim nLog As Integer = ModulLogZeilen()
+    Menue("mnuToolsTomTom")
+    Using oGrd As New clsBnNETGrdSrv
+      oGrd.init(_appPath, "FIRMA" & vbTab & "ADMIN", False, "")
+      Dim sAlt As String = oGrd.Lesen("GLOBAL_FIRMA")
+      oGrd.Schreiben("GLOBAL_FIRMA", bnNETXMLSrv.enumFeldtyp.adrNrGes, sFirma & ";X")
+      Try
+        Menue("mnuToolsMap")
+      Finally
+        oGrd.Schreiben("GLOBAL_FIRMA", bnNETXMLSrv.enumFeldtyp.adrNrGes, sAlt)
+      End Try
+    End Using
+    Assert.Contains("showAdresse(" & sAdr & ", False)", Modulaufrufe(nLog))
+    Assert.Contains("openMap(" & sAdr & "; " & sFirma & ")", Modulaufrufe(nLog))
+  End Sub
+
+  ' N5: Help > Info shows 001's program-info dialog with the part's author.
+  <Fact>
+  Public Sub N5_ProgrammInfo()
+    Oeffnen(Anlegen("Info KG"))
+    Dim sAutor As String = ""
+    _dialogName = "frmAssembyInfo"
+    _dialog = Sub(f)
+                sAutor = Ctl(Of TextBox)("txtAutor", f).Text
+                f.Close()
+              End Sub
+    Menue("mnuHelpInfo")
+    Assert.Equal("Erika Beispiel", sAutor)
+  End Sub
+
+  ' O (mended: the contact-type cell had no button): in the options the button of a standard
+  ' contact opens the type choice, which writes the type and its name into the row.
+  <Fact>
+  Public Sub O_StandardkontaktArtWaehlen()
+    Oeffnen(Anlegen("Kontaktart KG"))
+    Dim aGewaehlt() As Object = Nothing
+    _dialogName = "frmOptions"
+    _dialog = Sub(f)
+                Dim oGrid As C1FlexGrid = Ctl(Of C1FlexGrid)("C1fgKontakte", f)
+                Assert.Equal("...", oGrid.Cols("KontaktArt").ComboList)
+                f.GetType.GetMethod("C1fgKontakte_CellButtonClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, New Object() {oGrid, New RowColEventArgs(1, oGrid.Cols("KontaktArt").Index)})
+                Dim oWahl As Form = Application.OpenForms("frmKontaktArtOptions")
+                Dim oArten As C1FlexGrid = Ctl(Of C1FlexGrid)("C1fgKontaktArt", oWahl)
+                oArten.Row = 1
+                oWahl.GetType.GetMethod("C1fgKontaktArt_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oWahl, New Object() {oArten, EventArgs.Empty})
+                aGewaehlt = {CStr(oGrid(1, "KontaktArt")), oGrid(1, "Name")}
+                f.Close()
+              End Sub
+    _form.GetType.GetMethod("frmPrivoLia_bnButtonClicked", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(_form, New Object() {ALVEDOR.Basics.Controls.bnNETForm.clsBnNETForm.enuButton.Options})
+    Assert.Equal({CObj("1"), CObj("Fax")}, aGewaehlt)
+  End Sub
+
+  ' L7: the export dialog sends the address card of the shown address as SMS.
+  <Fact>
+  Public Sub L7_SMS()
+    Dim sAdr As String = AnlegenMitOrt("SMS KG", "Funkweg 2")
+    Oeffnen(sAdr)
+    Dim nLog As Integer = ModulLogZeilen()
+    _dialogName = "frmExport"
+    _dialog = Sub(f)
+                Ctl(Of ComboBox)("cboExportTo", f).SelectedIndex = CInt(frmExportTo.SMS) - 1
+                Ctl(Of RadioButton)("optActiveAddress", f).Checked = True
+                Ctl(Of Button)("btnStart", f).PerformClick()
+              End Sub
+    Ctl(Of Button)("btnExport").PerformClick()
+    Assert.Contains("SendSMS(SMS KG" & vbLf & "Funkweg 2" & vbLf & "79998 Ort" & _kuerzel, Modulaufrufe(nLog))
+  End Sub
+
+  ' L9 (mended: under Mono the text box's own edit menu hid the address-code menu): the letter
+  ' address and the address code go to the clipboard.
+  <Fact>
+  Public Sub L9_BriefadresseUndKuerzelInZwischenablage()
+    Dim sAdr As String = AnlegenMitOrt("Brief KG", "Postweg 3")
+    Oeffnen(sAdr)
+    Menue("mnuEditClipboard")
+    Assert.Equal("Brief KG" & vbNewLine & "Postweg 3" & vbNewLine & vbNewLine & "D 79998 Ort" & _kuerzel & vbNewLine, Clipboard.GetText)
+    Assert.Null(Ctl(Of TextBox)("txtAdrNrA").ContextMenu)
+    Ctl(Of TextBox)("txtAdrNrA").ContextMenuStrip.Items("mnuPopUpAdresskürzelCopy").PerformClick()
+    Assert.Equal(sAdr, Clipboard.GetText)
+  End Sub
+
+  ' L1: listing with "delete while listing" deletes the old unused address and keeps and names
+  ' the one with an invoice.
+  <Fact>
+  Public Sub L1_LoeschenBeimListen()
+    Environment.SetEnvironmentVariable("LISTLABEL_OUTPUT", Path.GetTempFileName())
+    Dim sAlt As String = Anlegen("Alt KG"), sBenutzt As String = Anlegen("Benutzt KG")
+    Sql("UPDATE adrAdressen SET DatumErfasst = ? WHERE AdrNrGes IN (?, ?)", New Date(2019, 5, 5), sAlt, sBenutzt)
+    Sql("INSERT INTO Rechnung (RechNr, AdrKuerz, ZahlungStatus, BruttoWert, ZahlBetr, RestBetrag, ErstDat) VALUES (?, ?, 0, 10, 0, 10, ?)", _kuerzel & "L", sBenutzt, New Date(2019, 5, 5))
+    Oeffnen(sAlt & "," & sBenutzt)
+    _dialogName = "frmExport"
+    _dialog = Sub(f)
+                Ctl(Of RadioButton)("optList", f).Checked = True
+                Ctl(Of CheckBox)("chkDel", f).Checked = True
+                Ctl(Of TextBox)("txtDel", f).Text = "12"
+                Ctl(Of Button)("btnStart", f).PerformClick()
+              End Sub
+    Ctl(Of Button)("btnPrint").PerformClick()
+    Dim sMeldungen As String = String.Join("|", _meldungen)
+    Assert.Contains("insgesamt 1 Adressen gelöscht", sMeldungen)
+    Assert.Contains(sBenutzt, sMeldungen)
+    Dim oAdr As New Adressen(_srv)
+    Assert.False(oAdr.Find(sAlt, Adressen.enuAddressRange.AdrNrGes) AndAlso oAdr.Count > 0)
+  End Sub
+
+  ' Selection from-to, sorted by code descending: the list prints those addresses in that order.
+  <Fact>
+  Public Sub Auswahl_VonBisAbsteigend()
+    Dim sAusgabe As String = Path.GetTempFileName()
+    Environment.SetEnvironmentVariable("LISTLABEL_OUTPUT", sAusgabe)
+    Dim sErste As String = Anlegen("Erste KG"), sZweite As String = Anlegen("Zweite KG")
+    Oeffnen(sErste)
+    _dialogName = "frmExport"
+    _dialog = Sub(f)
+                Ctl(Of RadioButton)("optFromTo", f).Checked = True
+                Ctl(Of TextBox)("txtAdressFrom", f).Text = _kuerzel
+                Ctl(Of TextBox)("txtAdressTo", f).Text = _kuerzel & "Z"
+                Ctl(Of ComboBox)("cboSortOrder", f).SelectedIndex = 1
+                Ctl(Of Button)("btnStart", f).PerformClick()
+              End Sub
+    Ctl(Of Button)("btnPrint").PerformClick()
+    Assert.Empty(_meldungen)
+    Dim aKuerzel = File.ReadAllLines(sAusgabe).SelectMany(Function(z) z.Split(";"c)).Select(Function(t) t.Trim).Where(Function(t) t.StartsWith("Adress_Kuerzel=")).ToList()
+    Assert.Equal({"Adress_Kuerzel=" & sZweite, "Adress_Kuerzel=" & sErste}, aKuerzel)
+    File.Delete(sAusgabe)
+  End Sub
+
+  ' K2: a file in the own semicolon format becomes an address with code, place and contacts.
+  <Fact>
+  Public Sub K2_ImportAusDatei()
+    Oeffnen(Anlegen("Datei KG"))
+    Dim sDatei As String = Path.Combine(Path.GetTempPath(), _kuerzel & ".txt")
+    File.WriteAllText(sDatei, "ADRESSKUERZEL;ANREDE;VORNAME;NAME" & vbCrLf & ";Herr;Kai;" & _kuerzel & "Datei;;Dateiweg 7;D;79100;Freiburg;0761 1;0761 2;kai@example.org;;;;;;;;;;;" & vbCrLf)
+    Dateiauswahl(sDatei)
+    Menue("mnuToolsImportFromFile")
+    File.Delete(sDatei)
+    Assert.Contains("1 von 1 Adressen erfolgreich", String.Join("|", _meldungen))
+    Dim oAdr As New Adressen(_srv)
+    Assert.True(oAdr.Find(_kuerzel & "DATEI1", Adressen.enuAddressRange.AdrNrGes))
+    Assert.Equal({"Kai", "Dateiweg 7", "79100", "0761 2"}, {oAdr(0).Vorname, oAdr(0).Strasse, oAdr(0).Ort(0).PLZ, oAdr(0).Kontakte(1).Kontakt})
+  End Sub
+
+  ' K3: a vCard becomes an address with name, street, place and its mail as main contact 3.
+  <Fact>
+  Public Sub K3_ImportVCard()
+    Oeffnen(Anlegen("Karte KG"))
+    Dim sDatei As String = Path.Combine(Path.GetTempPath(), _kuerzel & ".vcf")
+    File.WriteAllText(sDatei, String.Join(vbCrLf, "BEGIN:VCARD", "VERSION:2.1", "N:" & _kuerzel & "Karte;Vera", "TEL;WORK;VOICE:0761 55",
+                                           "EMAIL;PREF;INTERNET:vera@example.org", "ADR;WORK:;;Kartenweg 9;Freiburg;;79100;Deutschland", "END:VCARD", ""))
+    Dateiauswahl(sDatei)
+    Menue("mnuToolsImportFromVCard")
+    File.Delete(sDatei)
+    Dim oAdr As New Adressen(_srv)
+    Assert.True(oAdr.Find(_kuerzel & "KARTE1", Adressen.enuAddressRange.AdrNrGes))
+    Assert.Equal({"Vera", "Kartenweg 9", "D", "Freiburg"}, {oAdr(0).Vorname, oAdr(0).Strasse, oAdr(0).Ort(0).Land, oAdr(0).Ort(0).Ort})
+    Assert.Equal("vera@example.org", oAdr(0).Kontakt3(0).Kontakt)
   End Sub
 
 End Class

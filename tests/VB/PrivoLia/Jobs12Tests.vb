@@ -31,6 +31,8 @@ Public Class Jobs12Tests
     Loop
     _appPath = Path.Combine(dir.FullName, "bnwin") & Path.DirectorySeparatorChar
     _srv.Init(_appPath, "1" & vbTab & "test", False, True)
+    ALVEDOR.Common.bnNETBasis.clsBnNETInit.ResetAppPath()
+    ALVEDOR.Common.bnNETBasis.clsBnNETInit.ResetLoginInfo()
     Assert.True(_privoLia.Init(_appPath, "FIRMA" & vbTab & "ADMIN", False, False, "", False))
     _tmrMeldungen.Start()
   End Sub

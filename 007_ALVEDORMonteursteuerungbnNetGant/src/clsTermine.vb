@@ -1830,7 +1830,7 @@ Public Class clsTermine
                     Delete = False
                     Exit Function
                 Else
-                    Delete = False
+                    Return False
                 End If
             End If
         End If
@@ -2135,7 +2135,7 @@ Public Class clsTermine
                         Exit Function
                     End If
                 Else
-                    Save = False
+                    Return False
                 End If
             End If
         End If
@@ -2416,7 +2416,7 @@ Public Class clsTermine
                         Exit Function
                     End If
                 Else
-                    SaveAnzeige = False
+                    Return False
                 End If
 
             End If
@@ -2510,7 +2510,7 @@ Public Class clsTermine
                         Exit Function
                     End If
                 Else
-                    SaveAnzeigeGantt = False
+                    Return False
                 End If
             End If
         End If
@@ -2837,7 +2837,7 @@ Fehler:
                         Exit Function
                     End If
                 Else
-                    SaveSyncDate = False
+                    Return False
                 End If
             End If
         End If
@@ -2930,7 +2930,7 @@ Fehler:
                         Exit Function
                     End If
                 Else
-                    SaveSyncDateTobit = False
+                    Return False
                 End If
             End If
         End If
@@ -3382,8 +3382,8 @@ Fehler:
             objterminserie = objTermin
 
             ' The check runs before each one-year step. A first appointment in year Y therefore
-            ' yields copies for Y+1 through Y+51.
-            Do Until objterminserie.TerminVon > dDatumBis
+            ' yields copies for Y+1 through Y+50, the end of its series.
+            Do Until objterminserie.TerminVon >= dDatumBis
                 ' Folgetermin anlegen
                 objterminserie.TerminID = 0
 

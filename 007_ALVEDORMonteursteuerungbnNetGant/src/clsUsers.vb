@@ -1341,10 +1341,9 @@ Public Class clsUsers
             Dim dbRSTermine As New ALVEDOR.Basics.bnNETDbConn.clsConnRS
             Dim sSQL As String
             ' The query window is shortened by one minute at each end: 08:00–10:00 becomes 08:01
-            ' to 09:59, so neighbours that only touch are not listed. Only the time part is
-            ' shifted; the date part comes from the unshifted values.
-            Dim sVon As String = "#" & Format(dVon, "MM") & "/" & Format(dVon, "dd") & "/" & Format(dVon, "yyyy") & " " & dVon.AddMinutes(1).ToLongTimeString & "#"
-            Dim sBis As String = "#" & Format(dBis, "MM") & "/" & Format(dBis, "dd") & "/" & Format(dBis, "yyyy") & " " & dBis.AddMinutes(-1).ToLongTimeString & "#"
+            ' to 09:59, so neighbours that only touch are not listed.
+            Dim sVon As String = "#" & Format(dVon.AddMinutes(1), "MM") & "/" & Format(dVon.AddMinutes(1), "dd") & "/" & Format(dVon.AddMinutes(1), "yyyy") & " " & dVon.AddMinutes(1).ToLongTimeString & "#"
+            Dim sBis As String = "#" & Format(dBis.AddMinutes(-1), "MM") & "/" & Format(dBis.AddMinutes(-1), "dd") & "/" & Format(dBis.AddMinutes(-1), "yyyy") & " " & dBis.AddMinutes(-1).ToLongTimeString & "#"
             Dim i As Integer = 0
             Dim sAlle As String = ""
             Dim sBenutzerListe As String = ""

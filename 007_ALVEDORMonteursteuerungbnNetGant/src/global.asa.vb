@@ -539,9 +539,8 @@ Public Class clsTermin
                         'find muss hier in der aktuellen Klasse folgendermassen gemacht werden
                         '==> Speichern des Zeigers ausserhalb der Monteursklasse
                         objUsers = New clsUsers
-                        ' Each row's own terminID selects its fitters. However, the period passed
-                        ' to ermittleRAZ below is this object's TerminVon and TerminBis for every
-                        ' row, not the row's dates.
+                        ' Each row's own terminID selects its fitters, and the row's own period
+                        ' is passed to ermittleRAZ below.
                         intSucheMonteure = rs.Field("terminID")
                         objUsers.FindMonteure(intSucheMonteure)
 
@@ -559,7 +558,7 @@ Public Class clsTermin
                             Dim Stringname As String = ""
 
                             s3login.Init(AppPath, LoginInfo, ALVEDOR.Common.bnNETBasis.clsBnNETInit.EigeneGrundDaten)
-                            s3login.ermittleRAZ(TerminVon, TerminBis, intPersNr, strIstZeit, Stringname)
+                            s3login.ermittleRAZ(rs.Field("TerminVon"), rs.Field("TerminBis"), intPersNr, strIstZeit, Stringname)
 
                             ' Inside the getter, IstZeit names the return value, not the property,
                             ' so this adds without recursion. It starts at 0 on each read. For
@@ -614,9 +613,8 @@ Public Class clsTermin
                 '++++++++++++++++++++++++++
                 DatumToday = "#" & Format(Today, "MM") & "/" & Format(Today, "dd") & "/" & Format(Today, "yyyy") & "#"
                 ' "terminbis <= today" keeps appointments that ended before today. One ending
-                ' later today with a time part is left out. Only the choice of appointments
-                ' depends on today; the hours are still requested for this object's TerminVon to
-                ' TerminBis.
+                ' later today with a time part is left out. The hours are requested for each
+                ' appointment's own period.
                 strSQL = "select * from MontStrgTermine where TypNr = '" & Replace(TypNr, "'", "''") & "' and terminbis <= " & DatumToday & " ORDER BY TerminID;"
 
                 db = New ALVEDOR.Basics.bnNETDbConn.clsConnDB
@@ -656,7 +654,7 @@ Public Class clsTermin
                             Dim Stringname As String = ""
 
                             s3login.Init(AppPath, LoginInfo, ALVEDOR.Common.bnNETBasis.clsBnNETInit.EigeneGrundDaten)
-                            s3login.ermittleRAZ(TerminVon, TerminBis, intPersNr, strIstZeit, Stringname)
+                            s3login.ermittleRAZ(rs.Field("TerminVon"), rs.Field("TerminBis"), intPersNr, strIstZeit, Stringname)
 
                             ' As in IstZeit, the name refers to the return value, which starts at
                             ' 0 on each read.

@@ -24,6 +24,7 @@ Public Class GanttTests
     Private Sub Aufraeumen()
         Sql("DELETE FROM MontStrgPers WHERE PersNr LIKE 'GT%' OR PersNr = @p0 OR fkTerminID IN (SELECT TerminID FROM MontStrgTermine WHERE Kurzbezeichnung LIKE 'GanttTest%')", CStr(PERS))
         Sql("DELETE FROM MontStrgTerminVerschiebungMM WHERE fkTerminID IN (SELECT TerminID FROM MontStrgTermine WHERE Kurzbezeichnung LIKE 'GanttTest%')")
+        Sql("DELETE FROM MontJournMobLog WHERE fkMontJournID IN (SELECT MontJournID FROM Montjourn WHERE TerminID IN (SELECT TerminID FROM MontStrgTermine WHERE Kurzbezeichnung LIKE 'GanttTest%'))")
         Sql("DELETE FROM Montjourn WHERE TerminID IN (SELECT TerminID FROM MontStrgTermine WHERE Kurzbezeichnung LIKE 'GanttTest%')")
         Sql("DELETE FROM MontStrgTerminSerie WHERE SerienID IN (SELECT IDSERIE FROM MontStrgTermine WHERE Kurzbezeichnung LIKE 'GanttTest%')")
         Sql("DELETE FROM MontStrgTermine WHERE Kurzbezeichnung LIKE 'GanttTest%'")
@@ -100,6 +101,25 @@ Public Class GanttTests
     End Sub
 
     <Fact>
+    Public Sub Ueberschneidung_EndeUmMitternacht()
+        Anlegen("Folgetag", TAG.AddDays(1).AddHours(10), TAG.AddDays(1).AddHours(12))
+        Dim sText As String = "", iEinzige As Integer
+        Assert.False(oUsers.TerminUeberschneidungenArray({"GT1"}, Nothing, Nothing, TAG.AddHours(8), TAG.AddDays(1), 0, sText, iEinzige))
+        Assert.Equal("", sText)
+    End Sub
+
+    <Fact>
+    Public Sub MobilerMonteur_StillerModusSchreibtNicht()
+        Dim x = Anlegen("Gesperrt", TAG.AddHours(8), TAG.AddHours(10))
+        Sql("INSERT INTO Montjourn (TerminID, Status) VALUES (@p0, 41)", x.TerminID)
+        Sql("INSERT INTO MontJournMobLog (fkMontJournID) SELECT MontJournID FROM Montjourn WHERE TerminID = @p0", x.TerminID)
+        x.TerminVon = TAG.AddHours(11) : x.TerminBis = TAG.AddHours(13)
+        Assert.False(oTermine.SaveAnzeige(x))
+        Assert.False(oTermine.Delete(x))
+        Assert.Equal(TAG.AddHours(8), Wert("SELECT TerminVon FROM MontStrgTermine WHERE TerminID = @p0", x.TerminID))
+    End Sub
+
+    <Fact>
     Public Sub Loeschen_EntferntTeilnehmer()
         Dim x = Anlegen("Weg", TAG.AddHours(8), TAG.AddHours(10))
         Assert.True(oTermine.Delete(x))
@@ -143,8 +163,9 @@ Public Class GanttTests
     Public Sub Geburtstagsserie()
         Dim sFehler As String = "", sParam As String = ""
         Assert.True(oTermine.GeburtstagsSerienterminAusPersonalstamm(#5/17/1980#, "GT3", "GanttTest Geburtstag", sFehler, sParam))
-        Assert.Equal(52L, Wert("SELECT COUNT(*) FROM MontStrgTermine WHERE Kurzbezeichnung = 'GanttTest Geburtstag'"))
-        Assert.Equal(52L, Wert("SELECT COUNT(*) FROM MontStrgPers WHERE PersNr = 'GT3'"))
+        ' The first appointment and one a year up to the series' end 50 years later.
+        Assert.Equal(51L, Wert("SELECT COUNT(*) FROM MontStrgTermine WHERE Kurzbezeichnung = 'GanttTest Geburtstag'"))
+        Assert.Equal(51L, Wert("SELECT COUNT(*) FROM MontStrgPers WHERE PersNr = 'GT3'"))
     End Sub
 
     <Fact>
@@ -159,11 +180,13 @@ Public Class GanttTests
         Sql("INSERT INTO RegelArbeitsZeit (ID, MonVon1, MonBis1, MonVon2, MonBis2, MonVon3, MonBis3) VALUES (@p0, '07:00', '12:00', '12:30', '16:00', '00:00', '00:00')", PERS)
         Sql("INSERT INTO Personal (PersonalNr, Name, fkRegelarbeitszeit) VALUES (@p0, 'GanttTest Monteur', @p0)", PERS)
         Dim x = Anlegen("Ist", TAG.AddHours(9), TAG.AddHours(15), CStr(PERS))
-        Sql("UPDATE MontStrgTermine SET TypNr = 'GT-P1' WHERE TerminID = @p0", x.TerminID)
-        Sql("UPDATE MontStrgPers SET PersArt = 1 WHERE fkTerminID = @p0", x.TerminID)
+        Dim y = Anlegen("Ist2", TAG.AddDays(7).AddHours(7), TAG.AddDays(7).AddHours(12), CStr(PERS))
+        Sql("UPDATE MontStrgTermine SET TypNr = 'GT-P1' WHERE TerminID IN (@p0, @p1)", x.TerminID, y.TerminID)
+        Sql("UPDATE MontStrgPers SET PersArt = 1 WHERE fkTerminID IN (@p0, @p1)", x.TerminID, y.TerminID)
         x.TypNr = "GT-P1"
-        ' Whole scheduled day from the appointment's start: 09:00-12:00 and 12:30-16:00.
-        Assert.Equal(6.5!, x.IstZeit, 2)
+        ' Each appointment of the order counts its whole scheduled day from its own start:
+        ' 09:00-12:00 and 12:30-16:00 on the first, 07:00-12:00 and 12:30-16:00 on the second.
+        Assert.Equal(6.5! + 8.5!, x.IstZeit, 2)
     End Sub
 
     <Fact>

@@ -71,7 +71,7 @@ Partial Class clsAdress
     Friend bSonderPreiseChanged As Boolean
     Friend bZahlungsKonditionChanged As Boolean
     Friend bSonderFaktorChanged As Boolean
-    Private oTabPages() As TabPage
+    Private oTabPages(7) As TabPage
     Friend bSammelSMS As Boolean
     Friend bALVEDORMail As Boolean
     Friend bELO As Boolean

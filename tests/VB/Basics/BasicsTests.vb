@@ -22,7 +22,7 @@ Public Class BasicsTests
     Return Path.Combine(dir.FullName, "bnwin")
   End Function
 
-  Private Shared Sub Ausführen(ByVal sql As String, ByVal ParamArray werte() As Object)
+  Friend Shared Sub Ausführen(ByVal sql As String, ByVal ParamArray werte() As Object)
     Using con As New DBConnect, db As New clsConnDB
       con.Init(AppPath, "1" & vbTab & "test", False)
       db.OpenDatabase(con.GetDBPfad(DBArten.GRD_DB), 0)

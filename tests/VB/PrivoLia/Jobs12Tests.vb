@@ -22,6 +22,7 @@ Public Class Jobs12Tests
   Private _antwort As DialogResult = DialogResult.Yes
   Private _form As Form
   Private _uebernommen As String = ""
+  Private _geschlossen As Boolean
 
   Public Sub New()
     Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
@@ -37,8 +38,8 @@ Public Class Jobs12Tests
 
   Public Sub Dispose() Implements IDisposable.Dispose
     _privoLia.SchliesseProgramm()
+    If _form IsNot Nothing Then Warten(Function() If(Application.OpenForms.Cast(Of Form).Contains(_form), Nothing, _form))
     _tmrMeldungen.Stop()
-    Application.DoEvents()
     Dim oAlt As New Adressen(_srv)
     oAlt.FindLike(_kuerzel, Adressen.enuAddressRange.All)
     For i As Integer = oAlt.Count - 1 To 0 Step -1
@@ -46,13 +47,15 @@ Public Class Jobs12Tests
     Next
   End Sub
 
-  ' Stores an address as another workstation would; gives its AdrNrGes.
+  ' Stores a prospect as the form does; gives its AdrNrGes.
   Private Function Anlegen(ByVal sZusatz As String, ByVal sName As String, Optional ByVal sVorname As String = "") As String
     Dim oNeu As New Adressen(_srv)
     oNeu.NewAdresse()
     oNeu(0).AdrNrA = _kuerzel & sZusatz
     oNeu(0).Name = sName
     oNeu(0).Vorname = sVorname
+    oNeu(0).AdressArt = 2
+    oNeu(0).DebitKreditNr = 0
     Assert.True(oNeu.Add(oNeu(0), Adressen.enuAddressSave.CreateNewAddress, False))
     Return oNeu(0).AdrNrGes
   End Function
@@ -81,11 +84,19 @@ Public Class Jobs12Tests
   ' Types into the search box and starts the search; gives the rows found.
   Private Function Suchen(ByVal sText As String, ByVal bNurKuerzel As Boolean) As Integer
     Ctl(Of CheckBox)("chkSucheNurAdresskürzel").Checked = bNurKuerzel
-    Grid.Rows.Count = 1
     Ctl(Of TextBox)("txtSuche").Text = sText
     Ctl(Of Button)("btnSuche").PerformClick()
-    Warten(Function() If(Grid.Rows.Count > 1, _form, Nothing))
+    Warten(Function() If(Sucht(), Nothing, _form))
     Return Grid.Rows.Count - 1
+  End Function
+
+  ' True while one of the window's background searches runs.
+  Private Function Sucht() As Boolean
+    For Each sName In {"bgwAdressGet", "bgwSearchTextRech", "bgwSpecialSearch"}
+      Dim oBgw = CType(_form.GetType.GetProperty(sName, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(_form), System.ComponentModel.BackgroundWorker)
+      If oBgw IsNot Nothing AndAlso oBgw.IsBusy Then Return True
+    Next
+    Return False
   End Function
 
   ' Answers each message box the program shows with _antwort and keeps its text.
@@ -98,6 +109,10 @@ Public Class Jobs12Tests
         Exit For
       End If
     Next
+  End Sub
+
+  Private Sub _privoLia_AdrClosed() Handles _privoLia.AdrClosed
+    _geschlossen = True
   End Sub
 
   Private Sub _privoLia_AdrÜbernahme(ByVal sAdrNrGes As String) Handles _privoLia.AdrÜbernahme
@@ -141,6 +156,119 @@ Public Class Jobs12Tests
     Dim oAdr As New Adressen(_srv)
     oAdr.Find(sAdrNrGes, Adressen.enuAddressRange.AdrNrGes)
     Assert.Equal("ADMIN", oAdr(0).UserLetzterZugriff)
+  End Sub
+
+  ' Demo mode (the licence stand-in refuses): with five addresses stored, a sixth is refused.
+  <Fact>
+  Public Sub Demo_SechsteAdresseAbgelehnt()
+    Dim oAlle As New Adressen(_srv)
+    oAlle.FindLike("%", Adressen.enuAddressRange.All)
+    For i As Integer = oAlle.Count To 4
+      Anlegen("D" & i.ToString, "Demo")
+    Next
+    Oeffnen()
+    Ctl(Of Button)("btnNew").PerformClick()
+    Ctl(Of TextBox)("txtAdrNrA").Text = _kuerzel & "SECHS"
+    Ctl(Of TextBox)("txtName").Text = "Sechste GmbH"
+    Ctl(Of Button)("btnSave").PerformClick()
+    Assert.Contains("Das Anlegen von mehr als 5 Adressen ist in der Demoversion nicht möglich!", _meldungen)
+    Assert.False(New Adressen(_srv).Find(_kuerzel & "SECHS1", Adressen.enuAddressRange.AdrNrGes))
+  End Sub
+
+  ' C2/C8: a changed address is offered for saving before the next search; Yes stores it and
+  ' keeps when it was captured.
+  <Fact>
+  Public Sub C2_AenderungVorSucheGespeichert()
+    Dim sAdrNrGes As String = Anlegen("C", "Alt GmbH")
+    Dim oAdr As New Adressen(_srv)
+    oAdr.Find(sAdrNrGes, Adressen.enuAddressRange.AdrNrGes)
+    oAdr(0).DatumErfasst = "01.02.2024 10:30:00"
+    oAdr.Update(oAdr(0), Adressen.enuAddressSave.Normal, False)
+    Oeffnen(sAdrNrGes)
+    Ctl(Of TextBox)("txtName").Text = "Neu GmbH"
+    Assert.True(Ctl(Of Button)("btnSave").Enabled)
+    Suchen(sAdrNrGes, True)
+    Assert.Contains("Die aktuelle Adresse wurde geändert!" & vbCrLf & "Sollen die Änderungen jetzt gespeichert werden?", _meldungen)
+    oAdr.Find(sAdrNrGes, Adressen.enuAddressRange.AdrNrGes)
+    Assert.Equal("Neu GmbH", oAdr(0).Name)
+    Assert.Equal("ADMIN", oAdr(0).UserÄnderung)
+    Assert.Equal(#2/1/2024 10:30:00 AM#, CDate(oAdr(0).DatumErfasst))
+  End Sub
+
+  ' C6: delete after the question removes the address from the database and the list; the
+  ' emptied window still closes for the host (SchliesseProgramm, AdrClosed).
+  <Fact>
+  Public Sub C6_AdresseLoeschen()
+    Dim sAdrNrGes As String = Anlegen("L", "Weg GmbH")
+    Oeffnen(sAdrNrGes)
+    Ctl(Of Button)("btnDel").PerformClick()
+    Assert.Contains("Möchten Sie die Adresse '" & sAdrNrGes & "' wirklich löschen?", _meldungen)
+    Assert.False(New Adressen(_srv).Find(sAdrNrGes, Adressen.enuAddressRange.AdrNrGes))
+    Assert.Equal(1, Grid.Rows.Count)
+    _privoLia.SchliesseProgramm()
+    Assert.True(_geschlossen)
+    Assert.Equal(1, _meldungen.Count)
+  End Sub
+
+  ' C7: a copy that is not to be linked waits in the form as a new address with the original's data.
+  <Fact>
+  Public Sub C7_AdresseKopieren()
+    Dim sAdrNrGes As String = Anlegen("K", "Vorlage AG", "Eva")
+    Oeffnen(sAdrNrGes)
+    _antwort = DialogResult.No
+    Ctl(Of Button)("btnCopy").PerformClick()
+    Assert.Contains("Soll die kopierte Adresse mit der Adresse '" & sAdrNrGes & "' verknüpft werden?", _meldungen)
+    Assert.Equal("&Anlegen", Ctl(Of Button)("btnSave").Text)
+    Assert.Equal("Vorlage AG", Ctl(Of TextBox)("txtName").Text)
+    Assert.Equal("", Ctl(Of TextBox)("txtAdrNrN").Text)
+  End Sub
+
+  ' A4: "next" shows the address that follows in code order and adds it to the list.
+  <Fact>
+  Public Sub A4_BlaetternZurNaechstenAdresse()
+    Dim sErste As String = Anlegen("A", "Erste")
+    Dim sZweite As String = Anlegen("B", "Zweite")
+    Oeffnen(sErste)
+    Ctl(Of Button)("btnMoveNext").PerformClick()
+    Assert.Equal("Zweite", Ctl(Of TextBox)("txtName").Text)
+    Assert.Equal(sZweite, Zelle(Grid.Row, "AdrNrGes"))
+  End Sub
+
+  ' A2: the special search finds addresses by the fields filled in as an example (the search
+  ' form offers "no department" before the company's departments, so there is one).
+  <Fact>
+  Public Sub A2_Spezialsuche()
+    Dim sAdrNrGes As String = Anlegen("S", "Spezial " & _kuerzel)
+    Dim nAbteilung As Integer = 900000 + New Random().Next(99999)
+    BasicsTests.Ausführen("INSERT INTO Abteilungen (AbteilungsNr, Bezeichnung) VALUES (?, ?)", nAbteilung, _kuerzel)
+    Oeffnen()
+    BasicsTests.Ausführen("DELETE FROM Abteilungen WHERE AbteilungsNr = ?", nAbteilung)
+    Ctl(Of Button)("btnSearchSpecial").PerformClick()
+    Ctl(Of TextBox)("txtName").Text = "Spezial " & _kuerzel
+    Ctl(Of Button)("btnSearchStart").PerformClick()
+    Warten(Function() If(Sucht(), Nothing, _form))
+    Assert.Equal(2, Grid.Rows.Count)
+    Assert.Equal(sAdrNrGes, Zelle(1, "AdrNrGes"))
+  End Sub
+
+  ' C3: a customer number another customer has is refused when the question is answered No.
+  <Fact>
+  Public Sub C3_DoppelteDebitorennummer()
+    Dim nNr As Integer = New Random().Next(100000000, 999999999)
+    Dim oAdr As New Adressen(_srv)
+    For Each sZusatz In {"X", "Y"}
+      oAdr.Find(Anlegen(sZusatz, "Kunde " & sZusatz), Adressen.enuAddressRange.AdrNrGes)
+      oAdr(0).AdressArt = 0
+      oAdr(0).DebitKreditNr = If(sZusatz = "X", nNr, 0)
+      oAdr.Update(oAdr(0), Adressen.enuAddressSave.Normal, False)
+    Next
+    Oeffnen(oAdr(0).AdrNrGes)
+    _antwort = DialogResult.No
+    Ctl(Of TextBox)("txtDebitKreditNr").Text = nNr.ToString
+    Ctl(Of Button)("btnSave").PerformClick()
+    Assert.Contains("Die Debitorennummer '" & nNr.ToString & "' ist bereits vergeben!" & vbNewLine & "Soll sie als diverse Debitorennummer erneut vergeben werden?", _meldungen)
+    oAdr.Find(oAdr(0).AdrNrGes, Adressen.enuAddressRange.AdrNrGes)
+    Assert.Equal(0, oAdr(0).DebitKreditNr)
   End Sub
 
 End Class

@@ -160,11 +160,13 @@ Public Class Adressen
     End Function
 
     ''' <summary>
-    ''' Keeps only the addresses that meet the restriction (a condition on adrAdressen).
+    ''' Keeps only the addresses whose code fits one of the user's comma-separated wildcards
+    ''' ("*" for any text), as the user administration gives them.
     ''' </summary>
     Public Sub AdresseEinschraenken(ByVal sEinschraenkung As String)
         Dim lErlaubt As New List(Of String)
-        Using oRS = oAdrSrv.Oeffnen("SELECT AdrNrGes FROM adrAdressen WHERE " & sEinschraenkung)
+        Dim aMuster() As String = sEinschraenkung.Replace("*", "%").Split(","c)
+        Using oRS = oAdrSrv.Oeffnen("SELECT AdrNrGes FROM adrAdressen WHERE 1 = 0" & String.Concat(Linq.Enumerable.Repeat(" OR AdrNrGes LIKE ?", aMuster.Length)), aMuster)
             Do Until oRS.EOF
                 lErlaubt.Add(CStr(oRS.Field("AdrNrGes")))
                 oRS.MoveNext()

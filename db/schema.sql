@@ -154,6 +154,7 @@ CREATE TABLE IF NOT EXISTS WartAnlagen (
   Selekt VARCHAR(50), AbteilungsNr INT);
 CREATE TABLE IF NOT EXISTS WartGeraeteEbenen (ID INT AUTO_INCREMENT PRIMARY KEY, AnlagenNr VARCHAR(20), Ebene INT, EbeneBeschr VARCHAR(255));
 CREATE TABLE IF NOT EXISTS benWildcards (ID INT AUTO_INCREMENT PRIMARY KEY, Anmeldekuerzel VARCHAR(50), Art VARCHAR(20), Wildcard VARCHAR(100));
+CREATE TABLE IF NOT EXISTS benRechte (Anmeldekuerzel VARCHAR(50), Programmteil INT, Recht INT, PRIMARY KEY (Anmeldekuerzel, Programmteil));
 CREATE TABLE IF NOT EXISTS SonderFaktorKostenarten (
   KostenArt INT PRIMARY KEY, Bezeichnung VARCHAR(100), Material VARCHAR(50), MaterialFaktor DOUBLE, Lohn DOUBLE);
 

@@ -271,4 +271,24 @@ Public Class Jobs12Tests
     Assert.Equal(0, oAdr(0).DebitKreditNr)
   End Sub
 
+  ' A3: a user with an address wildcard sees only the addresses that fit it, and no browse buttons.
+  <Fact>
+  Public Sub A3_EinschraenkungDurchBenutzer()
+    Dim sBenutzer As String = "U" & _kuerzel
+    Dim sErlaubt As String = Anlegen("A", "Erlaubt")
+    Anlegen("B", "Verborgen")
+    BasicsTests.Ausführen("INSERT INTO benRechte (Anmeldekuerzel, Programmteil, Recht) VALUES (?, 160, 30)", sBenutzer)
+    BasicsTests.Ausführen("INSERT INTO benWildcards (Anmeldekuerzel, Art, Wildcard) VALUES (?, 'Adresse', ?)", sBenutzer, _kuerzel & "A*")
+    Try
+      Assert.True(_privoLia.Init(_appPath, "FIRMA" & vbTab & sBenutzer, False, False, "", False))
+      Oeffnen()
+      Assert.Equal(1, Suchen(_kuerzel, True))
+      Assert.Equal(sErlaubt, Zelle(1, "AdrNrGes"))
+      Assert.False(Ctl(Of Button)("btnMoveNext").Visible)
+    Finally
+      BasicsTests.Ausführen("DELETE FROM benRechte WHERE Anmeldekuerzel = ?", sBenutzer)
+      BasicsTests.Ausführen("DELETE FROM benWildcards WHERE Anmeldekuerzel = ?", sBenutzer)
+    End Try
+  End Sub
+
 End Class

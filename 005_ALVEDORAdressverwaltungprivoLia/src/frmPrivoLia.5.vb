@@ -249,14 +249,14 @@ Partial Friend Class frmPrivoLia
 						modSQL.UpdateLetzterZugriff(Me.oClsAdress.oAdressen(Me.oClsAdress.nActiveAddressIndex).AdrNrGes, Common.bnNETBasis.clsBnNETInit.BenutzerID, Now.ToString)
 						modSQL.dbAdressen.Dispose()
 						modSQL.dbAdressen = Nothing
-						' DialogResult is set before the events, so a modal caller reads OK once
-						' Close runs.
-						Me.DialogResult = DialogResult.OK
 						' Three events are raised in turn for the same active address: number,
 						' object, then object plus contact person.
 						RaiseEvent Uebernahme(Me.oClsAdress.oAdressen(Me.oClsAdress.nActiveAddressIndex).AdrNrGes)
 						RaiseEvent UebernahmeObjekt(Me.oClsAdress.oAdressen(Me.oClsAdress.nActiveAddressIndex))
 						RaiseEvent UebernahmeAnsprechpartner(Me.oClsAdress.oAdressen(Me.oClsAdress.nActiveAddressIndex), Me._ansprechpartner)
+						' DialogResult is set after the events (Mono closes a modal form as soon as it is set)
+						' and before Close, so a modal caller reads OK.
+						Me.DialogResult = DialogResult.OK
 						Me.Close()
 					End If
 				End If

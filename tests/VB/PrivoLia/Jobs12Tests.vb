@@ -23,6 +23,7 @@ Public Class Jobs12Tests
   Private _form As Form
   Private _uebernommen As String = ""
   Private _geschlossen As Boolean
+  Private _okKlicken As Boolean
 
   Public Sub New()
     Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
@@ -100,7 +101,13 @@ Public Class Jobs12Tests
   End Function
 
   ' Answers each message box the program shows with _antwort and keeps its text.
+  ' With _okKlicken it also presses OK in the modal takeover window once its list is filled.
   Private Sub _tmrMeldungen_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles _tmrMeldungen.Tick
+    Dim oFrm As Form = Application.OpenForms("frmPrivoLia")
+    If _okKlicken AndAlso oFrm IsNot Nothing AndAlso CType(oFrm.Controls.Find("C1fgAdressen", True)(0), C1FlexGrid).Rows.Count > 1 Then
+      _okKlicken = False
+      CType(oFrm.Controls.Find("btnOk", True)(0), Button).PerformClick()
+    End If
     For Each oForm As Form In Application.OpenForms
       Dim fText As FieldInfo = oForm.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
       If fText IsNot Nothing AndAlso oForm.Visible Then
@@ -289,6 +296,39 @@ Public Class Jobs12Tests
       BasicsTests.Ausführen("DELETE FROM benRechte WHERE Anmeldekuerzel = ?", sBenutzer)
       BasicsTests.Ausführen("DELETE FROM benWildcards WHERE Anmeldekuerzel = ?", sBenutzer)
     End Try
+  End Sub
+
+  ' P: AdressUebernahme shows the window modally and returns the address taken over with OK, not
+  ' by event.
+  <Fact>
+  Public Sub P_AdressUebernahmeGibtAdresse()
+    Dim sAdrNrGes As String = Anlegen("M", "Modal GmbH")
+    _okKlicken = True
+    Dim oAdresse As Adresse = _privoLia.AdressUebernahme(sAdrNrGes)
+    Assert.Equal(sAdrNrGes, oAdresse.AdrNrGes)
+    Assert.Equal("", _uebernommen)
+  End Sub
+
+  ' P: an address locked with mark 2 cannot be taken over (OK stays disabled).
+  <Fact>
+  Public Sub P_GesperrteAdresseNichtUebernommen()
+    Dim oAdr As New Adressen(_srv)
+    oAdr.Find(Anlegen("G", "Gesperrt"), Adressen.enuAddressRange.AdrNrGes)
+    oAdr(0).SperrVermerk = 2
+    oAdr.Update(oAdr(0), Adressen.enuAddressSave.Normal, False)
+    Oeffnen(oAdr(0).AdrNrGes, True)
+    Assert.False(Ctl(Of Button)("btnOk").Enabled)
+    Ctl(Of Button)("btnOk").PerformClick()
+    Assert.Equal("", _uebernommen)
+  End Sub
+
+  ' C1: the host's adressVerwaltungNeuanlage opens the window with its address as a new one.
+  <Fact>
+  Public Sub C1_NeuanlageDurchHost()
+    Assert.True(_privoLia.adressVerwaltungNeuanlage(False, New Adresse With {.AdrNrA = _kuerzel & "N", .Name = "Vom Host"}))
+    _form = Warten(Function() Application.OpenForms("frmPrivoLia"))
+    Warten(Function() If(Ctl(Of TextBox)("txtName").Text = "Vom Host", _form, Nothing))
+    Assert.Equal("&Anlegen", Ctl(Of Button)("btnSave").Text)
   End Sub
 
 End Class

@@ -479,9 +479,8 @@ Partial Friend Class frmPrivoLia
 	End Sub
 
 	Private Sub txtKreditLimit_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtKreditLimit.Validating
-		' An empty limit is accepted: in a special search it means no filter, elsewhere Leave makes it
-		' 0 (Mono validates every field on closing, also those never entered).
-		If txtKreditLimit.Text = "" Then Exit Sub
+		' In a special search an empty limit means no filter and is accepted.
+		If oClsAdress.bSpecialSearch And txtKreditLimit.Text = "" Then Exit Sub
 
 		If Not IsNumeric(txtKreditLimit.Text) Then
 			MessageBox.Show("Bitte geben sie eine gültige Zahl für das Kreditlimit ein!", APP_NAME, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)

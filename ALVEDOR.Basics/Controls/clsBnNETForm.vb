@@ -193,6 +193,14 @@ Namespace Controls.bnNETForm
                             Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
         End Sub
 
+        ''' <summary>
+        ''' Mono validates every child when a window closes, Windows only the active control: so does
+        ''' this, so that a field never entered does not keep the window open.
+        ''' </summary>
+        Public Overrides Function ValidateChildren() As Boolean
+            Return Validate()
+        End Function
+
         Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)
             If e.KeyCode = Keys.F1 AndAlso btnHilfe.Visible Then
                 RaiseEvent bnButtonClicked(enuButton.Hilfe)

@@ -38,14 +38,19 @@ Public Class Jobs12Tests
   End Sub
 
   Public Sub Dispose() Implements IDisposable.Dispose
-    _privoLia.SchliesseProgramm()
-    If _form IsNot Nothing Then Warten(Function() If(Application.OpenForms.Cast(Of Form).Contains(_form), Nothing, _form))
+    Schliessen()
     _tmrMeldungen.Stop()
     Dim oAlt As New Adressen(_srv)
     oAlt.FindLike(_kuerzel, Adressen.enuAddressRange.All)
     For i As Integer = oAlt.Count - 1 To 0 Step -1
       oAlt.Delete(i)
     Next
+  End Sub
+
+  ' Closes the window as the host does and waits until it is gone.
+  Private Sub Schliessen()
+    _privoLia.SchliesseProgramm()
+    If _form IsNot Nothing Then Warten(Function() If(Application.OpenForms.Cast(Of Form).Contains(_form), Nothing, _form))
   End Sub
 
   ' Stores a prospect as the form does; gives its AdrNrGes.
@@ -91,10 +96,15 @@ Public Class Jobs12Tests
     Return Grid.Rows.Count - 1
   End Function
 
+  ' A member of the window the designer makes (components, menus, workers).
+  Private Function Feld(ByVal sName As String) As Object
+    Return _form.GetType.GetProperty(sName, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(_form)
+  End Function
+
   ' True while one of the window's background searches runs.
   Private Function Sucht() As Boolean
     For Each sName In {"bgwAdressGet", "bgwSearchTextRech", "bgwSpecialSearch"}
-      Dim oBgw = CType(_form.GetType.GetProperty(sName, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(_form), System.ComponentModel.BackgroundWorker)
+      Dim oBgw As System.ComponentModel.BackgroundWorker = Feld(sName)
       If oBgw IsNot Nothing AndAlso oBgw.IsBusy Then Return True
     Next
     Return False
@@ -329,6 +339,21 @@ Public Class Jobs12Tests
     _form = Warten(Function() Application.OpenForms("frmPrivoLia"))
     Warten(Function() If(Ctl(Of TextBox)("txtName").Text = "Vom Host", _form, Nothing))
     Assert.Equal("&Anlegen", Ctl(Of Button)("btnSave").Text)
+  End Sub
+
+  ' A5: a column switched off in the list's column menu stays off when the window opens again.
+  <Fact>
+  Public Sub A5_SpaltenauswahlBleibt()
+    Oeffnen()
+    CType(Feld("mnuPopUpAddressZusatz"), ToolStripMenuItem).PerformClick()
+    Assert.False(Grid.Cols("Zusatz").Visible)
+    Schliessen()
+    Oeffnen()
+    Try
+      Assert.False(Grid.Cols("Zusatz").Visible)
+    Finally
+      CType(Feld("mnuPopUpAddressZusatz"), ToolStripMenuItem).PerformClick()
+    End Try
   End Sub
 
 End Class

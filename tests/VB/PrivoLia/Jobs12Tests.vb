@@ -356,4 +356,21 @@ Public Class Jobs12Tests
     End Try
   End Sub
 
+  ' B1: an address whose unpaid invoices pass its credit limit shows the limit in red.
+  <Fact>
+  Public Sub B1_KreditlimitUeberschritten()
+    Dim oAdr As New Adressen(_srv)
+    oAdr.Find(Anlegen("R", "Schuldner"), Adressen.enuAddressRange.AdrNrGes)
+    oAdr(0).KreditLimit = 1000
+    oAdr.Update(oAdr(0), Adressen.enuAddressSave.Normal, False)
+    BasicsTests.Ausführen("INSERT INTO Rechnung (RechNr, AdrKuerz, ZahlungStatus, BruttoWert, RestBetrag, ZahlBetr, ErstDat) VALUES (?, ?, 0, 2000, 0, 0, ?)", _kuerzel, oAdr(0).AdrNrGes, Today)
+    Try
+      Oeffnen(oAdr(0).AdrNrGes)
+      Assert.Equal(Drawing.Color.Red, Ctl(Of TextBox)("txtKreditLimit").BackColor)
+      Assert.Empty(_meldungen)
+    Finally
+      BasicsTests.Ausführen("DELETE FROM Rechnung WHERE RechNr = ?", _kuerzel)
+    End Try
+  End Sub
+
 End Class

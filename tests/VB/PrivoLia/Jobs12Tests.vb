@@ -38,13 +38,16 @@ Public Class Jobs12Tests
   End Sub
 
   Public Sub Dispose() Implements IDisposable.Dispose
-    Schliessen()
-    _tmrMeldungen.Stop()
-    Dim oAlt As New Adressen(_srv)
-    oAlt.FindLike(_kuerzel, Adressen.enuAddressRange.All)
-    For i As Integer = oAlt.Count - 1 To 0 Step -1
-      oAlt.Delete(i)
-    Next
+    Try
+      Schliessen()
+    Finally
+      _tmrMeldungen.Stop()
+      Dim oAlt As New Adressen(_srv)
+      oAlt.FindLike(_kuerzel, Adressen.enuAddressRange.All)
+      For i As Integer = oAlt.Count - 1 To 0 Step -1
+        oAlt.Delete(i)
+      Next
+    End Try
   End Sub
 
   ' Closes the window as the host does and waits until it is gone.

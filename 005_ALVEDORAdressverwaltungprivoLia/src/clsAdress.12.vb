@@ -253,7 +253,7 @@ Partial Class clsAdress
     ' ---------------------------------------------------------------
     Private Sub AktualisiereInfoBoard(ByVal adresskürzel As String)
         ' The info board is only refreshed while it is visible.
-        If Not _infoVisible Then Return
+        If Not Infoboard Then Return
 
         ' Info board errors are logged and swallowed, so the rest of the address stays displayed.
         Try

@@ -248,7 +248,7 @@ Partial Friend Class clsAdress
 
                 ' The info board is kept only when it is visible, which grows the array to
                 ' nine elements.
-                If _infoVisible Then
+                If Infoboard Then
                     ReDim Preserve oTabPages(8)
                     oTabPages(8) = .tabInfoboard
                 End If

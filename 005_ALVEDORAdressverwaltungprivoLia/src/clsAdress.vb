@@ -117,7 +117,6 @@ Partial Class clsAdress
 
     Private _dta As DTA
     Friend nVIS As Integer
-    Private _infoVisible As Boolean
 
     Private sVerknüpfungAdrs() As String
     ''' <summary>

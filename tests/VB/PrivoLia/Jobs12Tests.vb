@@ -3,6 +3,8 @@ Imports System.Reflection
 Imports System.Windows.Forms
 Imports ALVEDOR.Adressverwaltung.bnNETAdrSrv
 Imports ALVEDOR.Adressverwaltung.privoLia
+Imports ALVEDOR.Basics.bnNETGrdSrv
+Imports ALVEDOR.Basics.bnNETXMLSrv
 Imports C1.Win.C1FlexGrid
 Imports Xunit
 
@@ -359,19 +361,26 @@ Public Class Jobs12Tests
     End Try
   End Sub
 
-  ' B1: an address whose unpaid invoices pass its credit limit shows the limit in red.
+  ' B1: an address whose unpaid invoices pass its credit limit shows the limit in red; the info
+  ' board, switched on in the base data, shows the address's open items.
   <Fact>
-  Public Sub B1_KreditlimitUeberschritten()
+  Public Sub B1_KreditlimitUndInfoboard()
     Dim oAdr As New Adressen(_srv)
     oAdr.Find(Anlegen("R", "Schuldner"), Adressen.enuAddressRange.AdrNrGes)
     oAdr(0).KreditLimit = 1000
     oAdr.Update(oAdr(0), Adressen.enuAddressSave.Normal, False)
     BasicsTests.Ausführen("INSERT INTO Rechnung (RechNr, AdrKuerz, ZahlungStatus, BruttoWert, RestBetrag, ZahlBetr, ErstDat) VALUES (?, ?, 0, 2000, 0, 0, ?)", _kuerzel, oAdr(0).AdrNrGes, Today)
+    Dim oGrd As New clsBnNETGrdSrv
+    oGrd.init(_appPath, "1" & vbTab & "test", False, "")
+    Dim sInfoBoard As String = oGrd.Lesen("AdrInfoBoard")
+    oGrd.Schreiben("AdrInfoBoard", enumFeldtyp.EigeneFelder, "1")
     Try
       Oeffnen(oAdr(0).AdrNrGes)
       Assert.Equal(Drawing.Color.Red, Ctl(Of TextBox)("txtKreditLimit").BackColor)
+      Assert.StartsWith("Offene Rechnungen: 0 (0,00)", Ctl(Of Control)("AdressInfoBoard1").Controls(0).Text)
       Assert.Empty(_meldungen)
     Finally
+      oGrd.Schreiben("AdrInfoBoard", enumFeldtyp.EigeneFelder, sInfoBoard)
       BasicsTests.Ausführen("DELETE FROM Rechnung WHERE RechNr = ?", _kuerzel)
     End Try
   End Sub

@@ -2,14 +2,12 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using System.Text;
-using bnNETBasis;
-using braleNex.Extensions;
 using braleNex.Models;
 using ALVEDOR.Basics.bnNETDBConnect;
 using ALVEDOR.Basics.bnNETDbConn;
 using Microsoft.Exchange.WebServices.Data;
 using NLog;
-using Logging = braleNex.Helper.Logging;
+using Logging = braleNex.Logging;
 
 namespace braleNex.Services
 {
@@ -107,7 +105,7 @@ namespace braleNex.Services
             selectSTS.Remove(selectSTS.Length - 4, 4);
             selectSTS.Append(";");
 
-            var dBConnection = dbZugriff.CreateDbConnection(DBArten.WF);
+            using (var dBConnection = dbZugriff.CreateDbConnection(DBArten.WF))
             using (var recordset = new clsConnRS())
             {
                 var err = (short)0;
@@ -161,7 +159,7 @@ namespace braleNex.Services
 
             //Sonst save
             var dbZugriff = new AlvedorDatenbankzugriff("ADMIN");
-            var dBconnection = dbZugriff.CreateDbConnection(DBArten.WF);
+            using (var dBconnection = dbZugriff.CreateDbConnection(DBArten.WF))
             using (var recordset = new clsConnRS())
             {
                 var err = (short)0;
@@ -191,7 +189,7 @@ namespace braleNex.Services
         public void Update(SyncTermine syncTermine)
         {
             var dbZugriff = new AlvedorDatenbankzugriff("ADMIN");
-            var dBconnection = dbZugriff.CreateDbConnection(DBArten.WF);
+            using (var dBconnection = dbZugriff.CreateDbConnection(DBArten.WF))
             using (var recordset = new clsConnRS())
             {
                 var err = (short)0;

@@ -200,7 +200,6 @@ Partial Friend Class clsAdress
                     Infoboard = False
                 End If
             End Using
-            _infoVisible = Infoboard
 
             If clsBnNETInit.EigeneGrundDaten Then
                 If clsBnNETInit.BenutzerID.Length >= 5 Then

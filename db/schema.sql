@@ -154,6 +154,7 @@ CREATE TABLE IF NOT EXISTS WartAnlagen (
   Selekt VARCHAR(50), AbteilungsNr INT);
 CREATE TABLE IF NOT EXISTS WartGeraeteEbenen (ID INT AUTO_INCREMENT PRIMARY KEY, AnlagenNr VARCHAR(20), Ebene INT, EbeneBeschr VARCHAR(255));
 CREATE TABLE IF NOT EXISTS benWildcards (ID INT AUTO_INCREMENT PRIMARY KEY, Anmeldekuerzel VARCHAR(50), Art VARCHAR(20), Wildcard VARCHAR(100));
+CREATE TABLE IF NOT EXISTS benRechte (Anmeldekuerzel VARCHAR(50), Programmteil INT, Recht INT, PRIMARY KEY (Anmeldekuerzel, Programmteil));
 CREATE TABLE IF NOT EXISTS SonderFaktorKostenarten (
   KostenArt INT PRIMARY KEY, Bezeichnung VARCHAR(100), Material VARCHAR(50), MaterialFaktor DOUBLE, Lohn DOUBLE);
 
@@ -174,3 +175,6 @@ CREATE TABLE IF NOT EXISTS WartAuftragPos (
 CREATE TABLE IF NOT EXISTS RabTab (RabGr VARCHAR(20) PRIMARY KEY, RabBesch VARCHAR(255), RabWert DOUBLE);
 -- Sales restriction of the orders tab (bnContrl.ini [ProjektVerwaltung] Vertrieb_Restriktion).
 ALTER TABLE Projekt ADD COLUMN IF NOT EXISTS Vertrieb VARCHAR(100);
+-- The payment-terms editor keeps a fixed set of numbered terms (it changes and empties them, never adds one).
+INSERT IGNORE INTO adrKonditionen (KonditionsNr, SkontoArt, SkontoText, SkontoTextAngebot, SkontoKurzText, NichtSkontoFaehigeKostenArten, SkontoUmfang)
+  WITH RECURSIVE n (i) AS (SELECT 0 UNION ALL SELECT i + 1 FROM n WHERE i < 99) SELECT i, -1, '', '', '', '', -1 FROM n;

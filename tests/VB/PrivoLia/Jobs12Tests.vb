@@ -3,6 +3,8 @@ Imports System.Reflection
 Imports System.Windows.Forms
 Imports ALVEDOR.Adressverwaltung.bnNETAdrSrv
 Imports ALVEDOR.Adressverwaltung.privoLia
+Imports ALVEDOR.Basics.bnNETGrdSrv
+Imports ALVEDOR.Basics.bnNETXMLSrv
 Imports C1.Win.C1FlexGrid
 Imports Xunit
 
@@ -22,6 +24,8 @@ Public Class Jobs12Tests
   Private _antwort As DialogResult = DialogResult.Yes
   Private _form As Form
   Private _uebernommen As String = ""
+  Private _geschlossen As Boolean
+  Private _okKlicken As Boolean
 
   Public Sub New()
     Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
@@ -31,28 +35,40 @@ Public Class Jobs12Tests
     Loop
     _appPath = Path.Combine(dir.FullName, "bnwin") & Path.DirectorySeparatorChar
     _srv.Init(_appPath, "1" & vbTab & "test", False, True)
+    ALVEDOR.Common.bnNETBasis.clsBnNETInit.ResetAppPath()
+    ALVEDOR.Common.bnNETBasis.clsBnNETInit.ResetLoginInfo()
     Assert.True(_privoLia.Init(_appPath, "FIRMA" & vbTab & "ADMIN", False, False, "", False))
     _tmrMeldungen.Start()
   End Sub
 
   Public Sub Dispose() Implements IDisposable.Dispose
-    _privoLia.SchliesseProgramm()
-    _tmrMeldungen.Stop()
-    Application.DoEvents()
-    Dim oAlt As New Adressen(_srv)
-    oAlt.FindLike(_kuerzel, Adressen.enuAddressRange.All)
-    For i As Integer = oAlt.Count - 1 To 0 Step -1
-      oAlt.Delete(i)
-    Next
+    Try
+      Schliessen()
+    Finally
+      _tmrMeldungen.Stop()
+      Dim oAlt As New Adressen(_srv)
+      oAlt.FindLike(_kuerzel, Adressen.enuAddressRange.All)
+      For i As Integer = oAlt.Count - 1 To 0 Step -1
+        oAlt.Delete(i)
+      Next
+    End Try
   End Sub
 
-  ' Stores an address as another workstation would; gives its AdrNrGes.
+  ' Closes the window as the host does and waits until it is gone.
+  Private Sub Schliessen()
+    _privoLia.SchliesseProgramm()
+    If _form IsNot Nothing Then Warten(Function() If(Application.OpenForms.Cast(Of Form).Contains(_form), Nothing, _form))
+  End Sub
+
+  ' Stores a prospect as the form does; gives its AdrNrGes.
   Private Function Anlegen(ByVal sZusatz As String, ByVal sName As String, Optional ByVal sVorname As String = "") As String
     Dim oNeu As New Adressen(_srv)
     oNeu.NewAdresse()
     oNeu(0).AdrNrA = _kuerzel & sZusatz
     oNeu(0).Name = sName
     oNeu(0).Vorname = sVorname
+    oNeu(0).AdressArt = 2
+    oNeu(0).DebitKreditNr = 0
     Assert.True(oNeu.Add(oNeu(0), Adressen.enuAddressSave.CreateNewAddress, False))
     Return oNeu(0).AdrNrGes
   End Function
@@ -81,15 +97,34 @@ Public Class Jobs12Tests
   ' Types into the search box and starts the search; gives the rows found.
   Private Function Suchen(ByVal sText As String, ByVal bNurKuerzel As Boolean) As Integer
     Ctl(Of CheckBox)("chkSucheNurAdresskürzel").Checked = bNurKuerzel
-    Grid.Rows.Count = 1
     Ctl(Of TextBox)("txtSuche").Text = sText
     Ctl(Of Button)("btnSuche").PerformClick()
-    Warten(Function() If(Grid.Rows.Count > 1, _form, Nothing))
+    Warten(Function() If(Sucht(), Nothing, _form))
     Return Grid.Rows.Count - 1
   End Function
 
+  ' A member of the window the designer makes (components, menus, workers).
+  Private Function Feld(ByVal sName As String) As Object
+    Return _form.GetType.GetProperty(sName, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(_form)
+  End Function
+
+  ' True while one of the window's background searches runs.
+  Private Function Sucht() As Boolean
+    For Each sName In {"bgwAdressGet", "bgwSearchTextRech", "bgwSpecialSearch"}
+      Dim oBgw As System.ComponentModel.BackgroundWorker = Feld(sName)
+      If oBgw IsNot Nothing AndAlso oBgw.IsBusy Then Return True
+    Next
+    Return False
+  End Function
+
   ' Answers each message box the program shows with _antwort and keeps its text.
+  ' With _okKlicken it also presses OK in the modal takeover window once its list is filled.
   Private Sub _tmrMeldungen_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles _tmrMeldungen.Tick
+    Dim oFrm As Form = Application.OpenForms("frmPrivoLia")
+    If _okKlicken AndAlso oFrm IsNot Nothing AndAlso CType(oFrm.Controls.Find("C1fgAdressen", True)(0), C1FlexGrid).Rows.Count > 1 Then
+      _okKlicken = False
+      CType(oFrm.Controls.Find("btnOk", True)(0), Button).PerformClick()
+    End If
     For Each oForm As Form In Application.OpenForms
       Dim fText As FieldInfo = oForm.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
       If fText IsNot Nothing AndAlso oForm.Visible Then
@@ -98,6 +133,10 @@ Public Class Jobs12Tests
         Exit For
       End If
     Next
+  End Sub
+
+  Private Sub _privoLia_AdrClosed() Handles _privoLia.AdrClosed
+    _geschlossen = True
   End Sub
 
   Private Sub _privoLia_AdrÜbernahme(ByVal sAdrNrGes As String) Handles _privoLia.AdrÜbernahme
@@ -141,6 +180,211 @@ Public Class Jobs12Tests
     Dim oAdr As New Adressen(_srv)
     oAdr.Find(sAdrNrGes, Adressen.enuAddressRange.AdrNrGes)
     Assert.Equal("ADMIN", oAdr(0).UserLetzterZugriff)
+  End Sub
+
+  ' Demo mode (the licence stand-in refuses): with five addresses stored, a sixth is refused.
+  <Fact>
+  Public Sub Demo_SechsteAdresseAbgelehnt()
+    Dim oAlle As New Adressen(_srv)
+    oAlle.FindLike("%", Adressen.enuAddressRange.All)
+    For i As Integer = oAlle.Count To 4
+      Anlegen("D" & i.ToString, "Demo")
+    Next
+    Oeffnen()
+    Ctl(Of Button)("btnNew").PerformClick()
+    Ctl(Of TextBox)("txtAdrNrA").Text = _kuerzel & "SECHS"
+    Ctl(Of TextBox)("txtName").Text = "Sechste GmbH"
+    Ctl(Of Button)("btnSave").PerformClick()
+    Assert.Contains("Das Anlegen von mehr als 5 Adressen ist in der Demoversion nicht möglich!", _meldungen)
+    Assert.False(New Adressen(_srv).Find(_kuerzel & "SECHS1", Adressen.enuAddressRange.AdrNrGes))
+  End Sub
+
+  ' C2/C8: a changed address is offered for saving before the next search; Yes stores it and
+  ' keeps when it was captured.
+  <Fact>
+  Public Sub C2_AenderungVorSucheGespeichert()
+    Dim sAdrNrGes As String = Anlegen("C", "Alt GmbH")
+    Dim oAdr As New Adressen(_srv)
+    oAdr.Find(sAdrNrGes, Adressen.enuAddressRange.AdrNrGes)
+    oAdr(0).DatumErfasst = "01.02.2024 10:30:00"
+    oAdr.Update(oAdr(0), Adressen.enuAddressSave.Normal, False)
+    Oeffnen(sAdrNrGes)
+    Ctl(Of TextBox)("txtName").Text = "Neu GmbH"
+    Assert.True(Ctl(Of Button)("btnSave").Enabled)
+    Suchen(sAdrNrGes, True)
+    Assert.Contains("Die aktuelle Adresse wurde geändert!" & vbCrLf & "Sollen die Änderungen jetzt gespeichert werden?", _meldungen)
+    oAdr.Find(sAdrNrGes, Adressen.enuAddressRange.AdrNrGes)
+    Assert.Equal("Neu GmbH", oAdr(0).Name)
+    Assert.Equal("ADMIN", oAdr(0).UserÄnderung)
+    Assert.Equal(#2/1/2024 10:30:00 AM#, CDate(oAdr(0).DatumErfasst))
+  End Sub
+
+  ' C6: delete after the question removes the address from the database and the list; the
+  ' emptied window still closes for the host (SchliesseProgramm, AdrClosed).
+  <Fact>
+  Public Sub C6_AdresseLoeschen()
+    Dim sAdrNrGes As String = Anlegen("L", "Weg GmbH")
+    Oeffnen(sAdrNrGes)
+    Ctl(Of Button)("btnDel").PerformClick()
+    Assert.Contains("Möchten Sie die Adresse '" & sAdrNrGes & "' wirklich löschen?", _meldungen)
+    Assert.False(New Adressen(_srv).Find(sAdrNrGes, Adressen.enuAddressRange.AdrNrGes))
+    Assert.Equal(1, Grid.Rows.Count)
+    _privoLia.SchliesseProgramm()
+    Assert.True(_geschlossen)
+    Assert.Equal(1, _meldungen.Count)
+  End Sub
+
+  ' C7: a copy that is not to be linked waits in the form as a new address with the original's data.
+  <Fact>
+  Public Sub C7_AdresseKopieren()
+    Dim sAdrNrGes As String = Anlegen("K", "Vorlage AG", "Eva")
+    Oeffnen(sAdrNrGes)
+    _antwort = DialogResult.No
+    Ctl(Of Button)("btnCopy").PerformClick()
+    Assert.Contains("Soll die kopierte Adresse mit der Adresse '" & sAdrNrGes & "' verknüpft werden?", _meldungen)
+    Assert.Equal("&Anlegen", Ctl(Of Button)("btnSave").Text)
+    Assert.Equal("Vorlage AG", Ctl(Of TextBox)("txtName").Text)
+    Assert.Equal("", Ctl(Of TextBox)("txtAdrNrN").Text)
+  End Sub
+
+  ' A4: "next" shows the address that follows in code order and adds it to the list.
+  <Fact>
+  Public Sub A4_BlaetternZurNaechstenAdresse()
+    Dim sErste As String = Anlegen("A", "Erste")
+    Dim sZweite As String = Anlegen("B", "Zweite")
+    Oeffnen(sErste)
+    Ctl(Of Button)("btnMoveNext").PerformClick()
+    Assert.Equal("Zweite", Ctl(Of TextBox)("txtName").Text)
+    Assert.Equal(sZweite, Zelle(Grid.Row, "AdrNrGes"))
+  End Sub
+
+  ' A2: the special search finds addresses by the fields filled in as an example (the search
+  ' form offers "no department" before the company's departments, so there is one).
+  <Fact>
+  Public Sub A2_Spezialsuche()
+    Dim sAdrNrGes As String = Anlegen("S", "Spezial " & _kuerzel)
+    Dim nAbteilung As Integer = 900000 + New Random().Next(99999)
+    BasicsTests.Ausführen("INSERT INTO Abteilungen (AbteilungsNr, Bezeichnung) VALUES (?, ?)", nAbteilung, _kuerzel)
+    Oeffnen()
+    BasicsTests.Ausführen("DELETE FROM Abteilungen WHERE AbteilungsNr = ?", nAbteilung)
+    Ctl(Of Button)("btnSearchSpecial").PerformClick()
+    Ctl(Of TextBox)("txtName").Text = "Spezial " & _kuerzel
+    Ctl(Of Button)("btnSearchStart").PerformClick()
+    Warten(Function() If(Sucht(), Nothing, _form))
+    Assert.Equal(2, Grid.Rows.Count)
+    Assert.Equal(sAdrNrGes, Zelle(1, "AdrNrGes"))
+  End Sub
+
+  ' C3: a customer number another customer has is refused when the question is answered No.
+  <Fact>
+  Public Sub C3_DoppelteDebitorennummer()
+    Dim nNr As Integer = New Random().Next(100000000, 999999999)
+    Dim oAdr As New Adressen(_srv)
+    For Each sZusatz In {"X", "Y"}
+      oAdr.Find(Anlegen(sZusatz, "Kunde " & sZusatz), Adressen.enuAddressRange.AdrNrGes)
+      oAdr(0).AdressArt = 0
+      oAdr(0).DebitKreditNr = If(sZusatz = "X", nNr, 0)
+      oAdr.Update(oAdr(0), Adressen.enuAddressSave.Normal, False)
+    Next
+    Oeffnen(oAdr(0).AdrNrGes)
+    _antwort = DialogResult.No
+    Ctl(Of TextBox)("txtDebitKreditNr").Text = nNr.ToString
+    Ctl(Of Button)("btnSave").PerformClick()
+    Assert.Contains("Die Debitorennummer '" & nNr.ToString & "' ist bereits vergeben!" & vbNewLine & "Soll sie als diverse Debitorennummer erneut vergeben werden?", _meldungen)
+    oAdr.Find(oAdr(0).AdrNrGes, Adressen.enuAddressRange.AdrNrGes)
+    Assert.Equal(0, oAdr(0).DebitKreditNr)
+  End Sub
+
+  ' A3: a user with an address wildcard sees only the addresses that fit it, and no browse buttons.
+  <Fact>
+  Public Sub A3_EinschraenkungDurchBenutzer()
+    Dim sBenutzer As String = "U" & _kuerzel
+    Dim sErlaubt As String = Anlegen("A", "Erlaubt")
+    Anlegen("B", "Verborgen")
+    BasicsTests.Ausführen("INSERT INTO benRechte (Anmeldekuerzel, Programmteil, Recht) VALUES (?, 160, 30)", sBenutzer)
+    BasicsTests.Ausführen("INSERT INTO benWildcards (Anmeldekuerzel, Art, Wildcard) VALUES (?, 'Adresse', ?)", sBenutzer, _kuerzel & "A*")
+    Try
+      Assert.True(_privoLia.Init(_appPath, "FIRMA" & vbTab & sBenutzer, False, False, "", False))
+      Oeffnen()
+      Assert.Equal(1, Suchen(_kuerzel, True))
+      Assert.Equal(sErlaubt, Zelle(1, "AdrNrGes"))
+      Assert.False(Ctl(Of Button)("btnMoveNext").Visible)
+    Finally
+      BasicsTests.Ausführen("DELETE FROM benRechte WHERE Anmeldekuerzel = ?", sBenutzer)
+      BasicsTests.Ausführen("DELETE FROM benWildcards WHERE Anmeldekuerzel = ?", sBenutzer)
+    End Try
+  End Sub
+
+  ' P: AdressUebernahme shows the window modally and returns the address taken over with OK, not
+  ' by event.
+  <Fact>
+  Public Sub P_AdressUebernahmeGibtAdresse()
+    Dim sAdrNrGes As String = Anlegen("M", "Modal GmbH")
+    _okKlicken = True
+    Dim oAdresse As Adresse = _privoLia.AdressUebernahme(sAdrNrGes)
+    Assert.Equal(sAdrNrGes, oAdresse.AdrNrGes)
+    Assert.Equal("", _uebernommen)
+  End Sub
+
+  ' P: an address locked with mark 2 cannot be taken over (OK stays disabled).
+  <Fact>
+  Public Sub P_GesperrteAdresseNichtUebernommen()
+    Dim oAdr As New Adressen(_srv)
+    oAdr.Find(Anlegen("G", "Gesperrt"), Adressen.enuAddressRange.AdrNrGes)
+    oAdr(0).SperrVermerk = 2
+    oAdr.Update(oAdr(0), Adressen.enuAddressSave.Normal, False)
+    Oeffnen(oAdr(0).AdrNrGes, True)
+    Assert.False(Ctl(Of Button)("btnOk").Enabled)
+    Ctl(Of Button)("btnOk").PerformClick()
+    Assert.Equal("", _uebernommen)
+  End Sub
+
+  ' C1: the host's adressVerwaltungNeuanlage opens the window with its address as a new one.
+  <Fact>
+  Public Sub C1_NeuanlageDurchHost()
+    Assert.True(_privoLia.adressVerwaltungNeuanlage(False, New Adresse With {.AdrNrA = _kuerzel & "N", .Name = "Vom Host"}))
+    _form = Warten(Function() Application.OpenForms("frmPrivoLia"))
+    Warten(Function() If(Ctl(Of TextBox)("txtName").Text = "Vom Host", _form, Nothing))
+    Assert.Equal("&Anlegen", Ctl(Of Button)("btnSave").Text)
+  End Sub
+
+  ' A5: a column switched off in the list's column menu stays off when the window opens again.
+  <Fact>
+  Public Sub A5_SpaltenauswahlBleibt()
+    Oeffnen()
+    CType(Feld("mnuPopUpAddressZusatz"), ToolStripMenuItem).PerformClick()
+    Assert.False(Grid.Cols("Zusatz").Visible)
+    Schliessen()
+    Oeffnen()
+    Try
+      Assert.False(Grid.Cols("Zusatz").Visible)
+    Finally
+      CType(Feld("mnuPopUpAddressZusatz"), ToolStripMenuItem).PerformClick()
+    End Try
+  End Sub
+
+  ' B1: an address whose unpaid invoices pass its credit limit shows the limit in red; the info
+  ' board, switched on in the base data, shows the address's open items.
+  <Fact>
+  Public Sub B1_KreditlimitUndInfoboard()
+    Dim oAdr As New Adressen(_srv)
+    oAdr.Find(Anlegen("R", "Schuldner"), Adressen.enuAddressRange.AdrNrGes)
+    oAdr(0).KreditLimit = 1000
+    oAdr.Update(oAdr(0), Adressen.enuAddressSave.Normal, False)
+    BasicsTests.Ausführen("INSERT INTO Rechnung (RechNr, AdrKuerz, ZahlungStatus, BruttoWert, RestBetrag, ZahlBetr, ErstDat) VALUES (?, ?, 0, 2000, 0, 0, ?)", _kuerzel, oAdr(0).AdrNrGes, Today)
+    Dim oGrd As New clsBnNETGrdSrv
+    oGrd.init(_appPath, "1" & vbTab & "test", False, "")
+    Dim sInfoBoard As String = oGrd.Lesen("AdrInfoBoard")
+    oGrd.Schreiben("AdrInfoBoard", enumFeldtyp.EigeneFelder, "1")
+    Try
+      Oeffnen(oAdr(0).AdrNrGes)
+      Assert.Equal(Drawing.Color.Red, Ctl(Of TextBox)("txtKreditLimit").BackColor)
+      Assert.StartsWith("Offene Rechnungen: 0 (0,00)", Ctl(Of Control)("AdressInfoBoard1").Controls(0).Text)
+      Assert.Empty(_meldungen)
+    Finally
+      oGrd.Schreiben("AdrInfoBoard", enumFeldtyp.EigeneFelder, sInfoBoard)
+      BasicsTests.Ausführen("DELETE FROM Rechnung WHERE RechNr = ?", _kuerzel)
+    End Try
   End Sub
 
 End Class

@@ -1,0 +1,341 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports ALVEDOR.Adressverwaltung.bnNETAdrSrv
+Imports ALVEDOR.Adressverwaltung.privoLia
+Imports C1.Win.C1FlexGrid
+Imports Xunit
+
+' Jobs of issue 13 in the running address management: clsPrivoLia opens the main window on an
+' address the address server stored (Xvfb display, shared MariaDB server, bnwin/ as AppPath);
+' each test works through the window's controls and clsAdress and reads the tables back.
+Public Class Jobs13Tests
+  Implements IDisposable
+
+  Private ReadOnly _srv As New clsNETAdrSrv
+  Private ReadOnly _appPath As String
+  Private ReadOnly _adr As New Adressen(_srv)
+  Private ReadOnly _host As New clsPrivoLia
+  Private _frm As frmPrivoLia
+
+  Public Sub New()
+    Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+    Dim dir = New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+    Do Until Directory.Exists(Path.Combine(dir.FullName, "bnwin"))
+      dir = dir.Parent
+    Loop
+    _appPath = Path.Combine(dir.FullName, "bnwin") & Path.DirectorySeparatorChar
+    _srv.Init(_appPath, "1" & vbTab & "test", False, True)
+    _adr.NewAdresse()
+    _adr(0).AdrNrA = "J" & Guid.NewGuid().ToString("N").Substring(0, 7).ToUpper
+    _adr(0).Name = "Dreizehn GmbH"
+    _adr(0).DebitKreditNr = 0
+    _adr(0).Kontakte.NewKontakt(0)
+    With _adr(0).Kontakte(0)
+      .Name = "Telefon" : .Kontakt = "0711 123" : .KontaktArt = Kontakt.enuKontaktArt.Telefon : .KontaktID = -4711
+    End With
+    Assert.True(New Adressen(_srv).Save(_adr(0), Adressen.enuAddressSave.Medium, True))
+  End Sub
+
+  ' Opens the main window on the test address.
+  Private Function Oeffnen() As frmPrivoLia
+    Assert.True(_host.Init(_appPath, "FIRMA" & vbTab & "ADMIN", False, False, "", False))
+    _host.AdressVerwaltung(False, _adr(0).AdrNrGes)
+    _frm = CType(Warten(Function() Application.OpenForms("frmPrivoLia")), frmPrivoLia)
+    Warten(Function() If(_frm.bNoEvents OrElse _frm.oClsAdress.nActiveAddressIndex < 0, Nothing, _frm))
+    Return _frm
+  End Function
+
+  Public Sub Dispose() Implements IDisposable.Dispose
+    If _frm IsNot Nothing Then _frm.oClsAdress.AddressChanged = False
+    _host.SchliesseProgramm()
+    Application.DoEvents()
+    Dim oAlt As New Adressen(_srv)
+    If oAlt.Find(_adr(0).AdrNrGes, Adressen.enuAddressRange.AdrNrGes) Then oAlt.Delete(0)
+  End Sub
+
+  ' Lets the window work until the condition gives an object.
+  Private Shared Function Warten(Of T As Class)(ByVal fBedingung As Func(Of T)) As T
+    Dim dEnde As Date = Now.AddSeconds(30)
+    Do
+      Application.DoEvents()
+      Dim oErgebnis As T = fBedingung()
+      If oErgebnis IsNot Nothing Then Return oErgebnis
+      Threading.Thread.Sleep(50)
+    Loop While Now < dEnde
+    Throw New TimeoutException()
+  End Function
+
+  ' Answers the next dialog that opens (message box or form) by the given action once it is shown.
+  Private Shared Sub Antworten(ByVal fAktion As Action(Of Form))
+    Dim oTimer As New Timer With {.Interval = 200}
+    AddHandler oTimer.Tick, Sub()
+                              Dim oDlg = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Modal OrElse f.Name = "")
+                              If oDlg Is Nothing Then Return
+                              oTimer.Stop()
+                              fAktion(oDlg)
+                            End Sub
+    oTimer.Start()
+  End Sub
+
+  ' Presses the cell button of a grid cell as a click on it does.
+  Private Shared Sub Knopf(ByVal g As C1FlexGrid, ByVal nRow As Integer, ByVal sCol As String)
+    g.Select(nRow, g.Cols(sCol).Index)
+    Dim d = CType(GetType(C1FlexGrid).GetField("CellButtonClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(g), [Delegate])
+    d.DynamicInvoke(g, New RowColEventArgs(nRow, g.Cols(sCol).Index))
+  End Sub
+
+  ' Clicks a control as the mouse does (its Click event).
+  Private Shared Sub Klicken(ByVal c As Control)
+    GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
+  End Sub
+
+  Private Shared Function Feld(Of T As Control)(ByVal f As Form, ByVal sName As String) As T
+    Return CType(f.Controls.Find(sName, True)(0), T)
+  End Function
+
+  <Fact>
+  Public Sub D1_KontaktImGridAnlegenUndLoeschen()
+    Dim frm = Oeffnen()
+    With frm.C1fgKontakte
+      .SetData(2, .Cols("KontaktArt").Index, CInt(Kontakt.enuKontaktArt.Telefon))
+      .SetData(2, .Cols("Name").Index, "Zentrale")
+      .SetData(2, .Cols("Kontakt").Index, "+49 711 4711")
+    End With
+    frm.oClsAdress.AddressChanged = True
+    Assert.True(frm.oClsAdress.AddressSave())
+    Dim oK As New Kontakte(_srv)
+    oK.Find(_adr(0).AdrNrGes)
+    Assert.Equal("0049 711 4711", oK(1).Kontakt)
+    Antworten(Sub(dlg) dlg.DialogResult = DialogResult.Yes)
+    frm.C1fgKontakte.Row = 1
+    frm.oClsAdress.KontaktDel()
+    oK.Find(_adr(0).AdrNrGes)
+    Assert.Equal("Zentrale", oK(0).Name)
+    Assert.Equal(1, oK.Count)
+  End Sub
+
+
+  <Fact>
+  Public Sub F3_RabattgruppeAusRabTabWirdNachlass()
+    Dim frm = Oeffnen()
+    frm.tabDetails.SelectedTab = frm.tabDetailsPgZahlungsVereinbarungen
+    frm.tabZahlungsKonditionen.SelectedTab = frm.tabZahlungsKonditionenPgNachlässe
+    Antworten(Sub(dlg)
+                Dim g = CType(dlg.Controls.Find("C1fgRabattGruppen", True)(0), C1FlexGrid)
+                g.Rows(g.FindRow("J13KA01", 1, 0, False)).Selected = True
+                CType(dlg.Controls.Find("btnOK", True)(0), Button).PerformClick()
+              End Sub)
+    frm.C1fgNachlässe.Row = 1
+    frm.oClsAdress.RabattGruppeGet()
+    With frm.C1fgNachlässe
+      Assert.Equal("J13K", .GetData(1, .Cols("Katalog").Index))
+      Assert.Equal("A01", .GetData(1, .Cols("RabattGruppe").Index))
+      Assert.Equal("Dreizehn Gruppe A", .GetData(1, .Cols("Bezeichnung").Index))
+      .SetData(1, .Cols("KundenNachlass").Index, "3,50")
+    End With
+    Assert.True(frm.oClsAdress.AddressSave())
+    Dim oRab As New Rabatte(_srv)
+    oRab.Find(_adr(0).AdrNrGes)
+    Assert.Equal(3.5, oRab(0).Rabatt)
+  End Sub
+
+  <Fact>
+  Public Sub D2_D3_KontaktartWaehlenUndBemerkungBearbeiten()
+    Dim frm = Oeffnen()
+    Knopf(frm.C1fgKontakte, 2, "KontaktArt")
+    Dim oArt = CType(Application.OpenForms("frmKontaktArt"), frmKontaktArt)
+    oArt.C1fgKontaktArt.Row = Kontakt.enuKontaktArt.E_Mail
+    Klicken(oArt.C1fgKontaktArt)
+    Antworten(Sub(dlg)
+                dlg.Controls.OfType(Of TextBox).First.Text = "Buchhaltung"
+                dlg.AcceptButton.PerformClick()
+              End Sub)
+    Knopf(frm.C1fgKontakte, 2, "Bemerkung")
+    With frm.C1fgKontakte
+      Assert.Equal(CInt(Kontakt.enuKontaktArt.E_Mail), CInt(.GetData(2, .Cols("KontaktArt").Index)))
+      Assert.Equal("E-Mail", .GetData(2, .Cols("Name").Index))
+      Assert.Equal("Buchhaltung", .GetData(2, .Cols("Bemerkung").Index))
+    End With
+    Assert.Null(Application.OpenForms("frmKontaktArt"))
+  End Sub
+
+  <Fact>
+  Public Sub D4_HauptkontaktWirdGespeichert()
+    Dim frm = Oeffnen()
+    frm.C1cboKontakt1.SelectedIndex = 0
+    Assert.Equal("0711 123", frm.txtKontakt1.Text)
+    frm.oClsAdress.AddressChanged = True
+    Assert.True(frm.oClsAdress.AddressSave())
+    Dim oGelesen As New Adressen(_srv)
+    oGelesen.Find(_adr(0).AdrNrGes, Adressen.enuAddressRange.AdrNrGes)
+    Assert.Equal("0711 123", oGelesen(0).Kontakt1(0).Kontakt)
+  End Sub
+
+  <Fact>
+  Public Sub D5_AnrufGehtAnDieTelefonie()
+    Dim frm = Oeffnen()
+    Dim sLog As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "log", "Module.log")
+    Dim nVorher As Long = If(File.Exists(sLog), New FileInfo(sLog).Length, 0)
+    frm.oClsAdress.CallAddress("0711 123", clsAdress.enuKontakte.Telefon)
+    Assert.Contains("Phone(0711 123)", File.ReadAllText(sLog).Substring(CInt(nVorher)))
+  End Sub
+
+  <Fact>
+  Public Sub D6_E_AnsprechpartnerAnlegenUndKontaktZuweisen()
+    Dim frm = Oeffnen()
+    frm.tabDetails.SelectedTab = frm.tabDetailsPgAnsprechpartner
+    Dim oKachel = Warten(Function() frm.flpAnsprechpartner.Controls.Cast(Of Control).FirstOrDefault)
+    Antworten(Sub(dlg)
+                Feld(Of TextBox)(dlg, "txtName").Text = "Berger"
+                Feld(Of TextBox)(dlg, "txtMobilGeschäftlich").Text = "0171 999"
+                Feld(Of Button)(dlg, "btnSave").PerformClick()
+                Feld(Of Button)(dlg, "btnClose").PerformClick()
+              End Sub)
+    Klicken(oKachel)
+    Dim oAp As New Ansprechpartnern(_srv)
+    Assert.True(oAp.Find(_adr(0).AdrNrGes))
+    Assert.Equal("Berger", oAp(0).Nachname)
+    Assert.Equal(2, frm.flpAnsprechpartner.Controls.Count)
+    With frm.C1fgKontakte
+      Assert.Equal("0171 999", .GetData(2, .Cols("Kontakt").Index))
+      Antworten(Sub(dlg)
+                  Feld(Of C1FlexGrid)(dlg, "C1fgAnsprechpartner").Row = 1
+                  Feld(Of Button)(dlg, "btnOk").PerformClick()
+                End Sub)
+      .Row = 1
+      frm.mnuPopUpKontakteEinemAnsprechpartnerZuweisen.PerformClick()
+      Assert.Equal(oAp(0).AnsprechpartnerID, CInt(.GetData(1, .Cols("AnsprechpartnerId").Index)))
+    End With
+    Dim oK As New Kontakte(_srv)
+    oK.Find(_adr(0).AdrNrGes)
+    Assert.Equal(oAp(0).AnsprechpartnerID, Enumerable.Range(0, oK.Count).Select(Function(i) oK(i)).First(Function(k) k.Kontakt = "0711 123").AnsprechpartnerID)
+    oAp.Delete(oAp(0).AnsprechpartnerID)
+  End Sub
+
+  ' Cost types of the calculation data (the special-factor server's table), numbered from 1.
+  Private Sub KostenartenAnlegen()
+    Using con As New ALVEDOR.Basics.bnNETDBConnect.DBConnect, db As New ALVEDOR.Basics.bnNETDbConn.clsConnDB
+      con.Init(_appPath, "", False)
+      db.OpenDatabase(con.GetDBPfad(ALVEDOR.Basics.bnNETDBConnect.DBArten.GrundDaten), 0)
+      For n As Integer = 1 To 2
+        db.ExecuteSQL("INSERT IGNORE INTO SonderFaktorKostenarten (KostenArt, Bezeichnung, Material, MaterialFaktor, Lohn) VALUES (?, ?, ?, ?, ?)", n, "Kostenart " & n, "0", 1, 0)
+      Next
+    End Using
+  End Sub
+
+  <Fact>
+  Public Sub F2_KonditionenDesHostsMitNichtSkontofaehigenKostenarten()
+    KostenartenAnlegen()
+    Assert.True(_host.Init(_appPath, "FIRMA" & vbTab & "ADMIN", False, False, "", False))
+    Dim nGeaendert As Integer = -1
+    AddHandler _host.KonditionsNrChanged, Sub(n) nGeaendert = n
+    Antworten(Sub(dlg)
+                Dim g = Feld(Of C1FlexGrid)(dlg, "C1fgZahlungsKonditionen")
+                g.Select(4, 1)
+                Feld(Of TextBox)(dlg, "txtSkontoPercent").Text = "abc"
+                Antworten(Sub(m) m.DialogResult = DialogResult.OK)
+                Feld(Of Button)(dlg, "btnSave").PerformClick()
+                Assert.Equal(0.0, CDbl(g.GetData(4, g.Cols("Skonto").Index)))
+                Feld(Of TextBox)(dlg, "txtSkontoPercent").Text = "3"
+                Feld(Of ComboBox)(dlg, "cboSkontoArt").SelectedIndex = 1
+                Feld(Of TextBox)(dlg, "txtSkontoTage").Text = "14"
+                Feld(Of TextBox)(dlg, "txtNettoTage").Text = "30"
+                Antworten(Sub(k)
+                            Dim gk = Feld(Of C1FlexGrid)(k, "C1fgNichtSkontoKA")
+                            gk.SetData(2, gk.Cols("Selected").Index, True)
+                            Feld(Of Button)(k, "btnOK").PerformClick()
+                          End Sub)
+                Feld(Of Button)(dlg, "btnNichtSkontoKaEdit").PerformClick()
+                Feld(Of Button)(dlg, "btnSave").PerformClick()
+                Feld(Of Button)(dlg, "btnOK").PerformClick()
+              End Sub)
+    _host.ShowKonditionen(1)
+    Assert.Equal(3, nGeaendert)
+    Dim oKond As New Konditionen(_srv)
+    Assert.True(oKond.Find(3))
+    Assert.Equal(3.0, oKond(0).Skonto)
+    Assert.Equal(CInt(Konditionen.enuSkontoArt.zahlbarAmNTagDesMonats), oKond(0).SkontoArt)
+    Assert.Equal("2", oKond(0).NichtSkontoFaehigeKostenArten)
+  End Sub
+
+  <Fact>
+  Public Sub F4_SonderpreisMitArtikelUndGueltigkeit()
+    Dim frm = Oeffnen()
+    frm.tabDetails.SelectedTab = frm.tabDetailsPgZahlungsVereinbarungen
+    frm.tabZahlungsKonditionen.SelectedTab = frm.tabZahlungsKonditionenPgSonderPreise
+    Antworten(Sub(a)
+                Antworten(Sub(b)
+                            b.Controls.OfType(Of TextBox).First.Text = "Schraube M8"
+                            b.AcceptButton.PerformClick()
+                          End Sub)
+                a.Controls.OfType(Of TextBox).First.Text = "J13-4711"
+                a.AcceptButton.PerformClick()
+              End Sub)
+    Knopf(frm.C1fgSonderPreise, 1, "ArtikelNummer")
+    With frm.C1fgSonderPreise
+      .SetData(1, .Cols("Preis").Index, "12,50")
+      .SetData(1, .Cols("GueltigBis").Index, New Date(2030, 6, 30))
+    End With
+    Assert.True(frm.oClsAdress.AddressSave())
+    Dim oSp As New SonderPreise(_srv)
+    oSp.Find(_adr(0).AdrNrGes)
+    Assert.Equal("J13-4711", oSp(0).ArtikelNr)
+    Assert.Equal(12.5, oSp(0).SonderPreis)
+    Assert.Equal(New Date(2030, 6, 30), CDate(oSp(0).GueltigBis))
+  End Sub
+
+  <Fact>
+  Public Sub F5_SonderfaktorenDerAdresseMitAlleSetzen()
+    KostenartenAnlegen()
+    Dim frm = Oeffnen()
+    frm.tabDetails.SelectedTab = frm.tabDetailsPgZahlungsVereinbarungen
+    frm.tabZahlungsKonditionen.SelectedTab = frm.tabZahlungsKonditionenPgSonderFaktoren
+    frm.cboSonderFaktoren.SelectedIndex = 2
+    Antworten(Sub(dlg)
+                Antworten(Sub(a)
+                            Dim ga = Feld(Of C1FlexGrid)(a, "C1fgSonderFaktorenSetAll")
+                            ga.SetData(1, ga.Cols("SonderFaktorMaterial").Index, "Vk. Preis 1")
+                            ga.SetData(1, ga.Cols("SonderFaktorMaterialFaktor").Index, "1,5")
+                            ga.SetData(1, ga.Cols("SonderFaktorLohn").Index, "Vk.Montage")
+                            Feld(Of Button)(a, "btnOK").PerformClick()
+                          End Sub)
+                Feld(Of Button)(dlg, "btnSetAll").PerformClick()
+                Feld(Of Button)(dlg, "btnSave").PerformClick()
+                Feld(Of Button)(dlg, "btnCancel").PerformClick()
+              End Sub)
+    frm.btnEditSonderFaktoren.PerformClick()
+    Assert.True(frm.oClsAdress.AddressSave())
+    Dim oSf As New SonderFaktoren(_srv)
+    Assert.True(oSf.Find(_adr(0).AdrNrGes))
+    Assert.Equal(1.5, oSf(0).SonderFaktor)
+    Assert.Equal(1, oSf(0).Material)
+    Assert.Equal(1, oSf(0).Lohn)
+    Dim oGelesen As New Adressen(_srv)
+    oGelesen.Find(_adr(0).AdrNrGes, Adressen.enuAddressRange.AdrNrGes)
+    Assert.Equal(2, oGelesen(0).SonderFaktor)
+    oSf.Delete(_adr(0).AdrNrGes)
+  End Sub
+
+  <Fact>
+  Public Sub G_IbanPruefenUndBankAusBankleitzahl()
+    Dim frm = Oeffnen()
+    Antworten(Sub(m) m.DialogResult = DialogResult.OK)
+    Assert.False(frm.oClsAdress.CheckIBAN("DE00370400440532013000"))
+    For Each sEingabe In {"D", "DE"}
+      frm.txtIBAN.Text = sEingabe
+    Next
+    Assert.Equal(">LLAA AAAA AAAA AAAA AAAA AA", frm.txtIBAN.Mask)
+    frm.txtIBAN.Text = "DE89370400440532013000"
+    frm.oClsAdress.BankdatenErgänzen(frm.txtIBAN.Text)
+    Assert.Equal("COBADEFFXXX", frm.txtBIC.Text)
+    Assert.Equal("Commerzbank", frm.cboBank.Text)
+    frm.oClsAdress.AddressChanged = True
+    Assert.True(frm.oClsAdress.AddressSave())
+    Dim oGelesen As New Adressen(_srv)
+    oGelesen.Find(_adr(0).AdrNrGes, Adressen.enuAddressRange.AdrNrGes)
+    Assert.Equal("COBADEFFXXX", oGelesen(0).Bank(0).BIC)
+    Dim oBanken As New Banken(_srv)
+    If oBanken.Find("COBADEFFXXX") Then oBanken.Delete(0)
+  End Sub
+
+End Class

@@ -359,14 +359,19 @@ Public Class Jobs14Tests
     Assert.True(oNeu.Save(oNeu(0), Adressen.enuAddressSave.Medium, True))
     Oeffnen(oNeu(0).AdrNrGes)
     Clipboard.SetText("-")
+    Exportieren(frmExportTo.ClipBoardEMail, "optList")
+    Assert.Contains("post@" & _kuerzel.ToLower & ".example", Clipboard.GetText.ToLower)
+  End Sub
+
+  ' Exports the addresses chosen by sAuswahl through the export dialog to eZiel.
+  Private Sub Exportieren(ByVal eZiel As frmExportTo, ByVal sAuswahl As String)
     _dialogName = "frmExport"
     _dialog = Sub(f)
-                Ctl(Of ComboBox)("cboExportTo", f).SelectedIndex = CInt(frmExportTo.ClipBoardEMail) - 1
-                Ctl(Of RadioButton)("optList", f).Checked = True
+                Ctl(Of ComboBox)("cboExportTo", f).SelectedIndex = CInt(eZiel) - 1
+                Ctl(Of RadioButton)(sAuswahl, f).Checked = True
                 Ctl(Of Button)("btnStart", f).PerformClick()
               End Sub
     Ctl(Of Button)("btnExport").PerformClick()
-    Assert.Contains("post@" & _kuerzel.ToLower & ".example", Clipboard.GetText.ToLower)
   End Sub
 
   Private Enum frmExportTo
@@ -545,13 +550,7 @@ Public Class Jobs14Tests
     Dim sAdr As String = AnlegenMitOrt("SMS KG", "Funkweg 2")
     Oeffnen(sAdr)
     Dim nLog As Integer = ModulLogZeilen()
-    _dialogName = "frmExport"
-    _dialog = Sub(f)
-                Ctl(Of ComboBox)("cboExportTo", f).SelectedIndex = CInt(frmExportTo.SMS) - 1
-                Ctl(Of RadioButton)("optActiveAddress", f).Checked = True
-                Ctl(Of Button)("btnStart", f).PerformClick()
-              End Sub
-    Ctl(Of Button)("btnExport").PerformClick()
+    Exportieren(frmExportTo.SMS, "optActiveAddress")
     Assert.Contains("SendSMS(SMS KG" & vbLf & "Funkweg 2" & vbLf & "79998 Ort" & _kuerzel, Modulaufrufe(nLog))
   End Sub
 

@@ -35,8 +35,9 @@ Public Class Jobs12Tests
     Loop
     _appPath = Path.Combine(dir.FullName, "bnwin") & Path.DirectorySeparatorChar
     _srv.Init(_appPath, "1" & vbTab & "test", False, True)
-    Assert.True(_privoLia.Init(_appPath, "FIRMA" & vbTab & "ADMIN", False, False, "", False))
     _tmrMeldungen.Start()
+    Assert.True(_privoLia.Init(_appPath, "FIRMA" & vbTab & "ADMIN", False, False, "", False))
+    _meldungen.Clear()
   End Sub
 
   Public Sub Dispose() Implements IDisposable.Dispose

@@ -117,6 +117,7 @@ Public Class Jobs13Tests
 
   <Fact>
   Public Sub F3_RabattgruppeAusRabTabWirdNachlass()
+    KostenartenAnlegen()
     Dim frm = Oeffnen()
     frm.tabDetails.SelectedTab = frm.tabDetailsPgZahlungsVereinbarungen
     frm.tabZahlungsKonditionen.SelectedTab = frm.tabZahlungsKonditionenPgNachlässe
@@ -212,7 +213,8 @@ Public Class Jobs13Tests
     oAp.Delete(oAp(0).AnsprechpartnerID)
   End Sub
 
-  ' Cost types of the calculation data (the special-factor server's table), numbered from 1.
+  ' Cost types of the calculation data (the special-factor server's table), numbered from 1, and a
+  ' discount group of catalogue J13K in the article database.
   Private Sub KostenartenAnlegen()
     Using con As New ALVEDOR.Basics.bnNETDBConnect.DBConnect, db As New ALVEDOR.Basics.bnNETDbConn.clsConnDB
       con.Init(_appPath, "", False)
@@ -220,6 +222,7 @@ Public Class Jobs13Tests
       For n As Integer = 1 To 2
         db.ExecuteSQL("INSERT IGNORE INTO SonderFaktorKostenarten (KostenArt, Bezeichnung, Material, MaterialFaktor, Lohn) VALUES (?, ?, ?, ?, ?)", n, "Kostenart " & n, "0", 1, 0)
       Next
+      db.ExecuteSQL("INSERT IGNORE INTO RabTab (RabGr, RabBesch, RabWert) VALUES (?, ?, ?)", "J13KA01", "Dreizehn Gruppe A", 5)
     End Using
   End Sub
 

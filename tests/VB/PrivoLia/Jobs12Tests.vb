@@ -304,6 +304,8 @@ Public Class Jobs12Tests
     BasicsTests.Ausführen("INSERT INTO benRechte (Anmeldekuerzel, Programmteil, Recht) VALUES (?, 160, 30)", sBenutzer)
     BasicsTests.Ausführen("INSERT INTO benWildcards (Anmeldekuerzel, Art, Wildcard) VALUES (?, 'Adresse', ?)", sBenutzer, _kuerzel & "A*")
     Try
+      ALVEDOR.Common.bnNETBasis.clsBnNETInit.ResetAppPath()
+      ALVEDOR.Common.bnNETBasis.clsBnNETInit.ResetLoginInfo()
       Assert.True(_privoLia.Init(_appPath, "FIRMA" & vbTab & sBenutzer, False, False, "", False))
       Oeffnen()
       Assert.Equal(1, Suchen(_kuerzel, True))

@@ -38,6 +38,8 @@ Public Class Jobs13Tests
 
   ' Opens the main window on the test address.
   Private Function Oeffnen() As frmPrivoLia
+    ALVEDOR.Common.bnNETBasis.clsBnNETInit.ResetAppPath()
+    ALVEDOR.Common.bnNETBasis.clsBnNETInit.ResetLoginInfo()
     Assert.True(_host.Init(_appPath, "FIRMA" & vbTab & "ADMIN", False, False, "", False))
     _host.AdressVerwaltung(False, _adr(0).AdrNrGes)
     _frm = CType(Warten(Function() Application.OpenForms("frmPrivoLia")), frmPrivoLia)
@@ -229,6 +231,8 @@ Public Class Jobs13Tests
   <Fact>
   Public Sub F2_KonditionenDesHostsMitNichtSkontofaehigenKostenarten()
     KostenartenAnlegen()
+    ALVEDOR.Common.bnNETBasis.clsBnNETInit.ResetAppPath()
+    ALVEDOR.Common.bnNETBasis.clsBnNETInit.ResetLoginInfo()
     Assert.True(_host.Init(_appPath, "FIRMA" & vbTab & "ADMIN", False, False, "", False))
     Call New Konditionen(_srv).Update(New Kondition With {.KonditionsNr = 3, .SkontoArt = -1})
     Dim nGeaendert As Integer = -1

@@ -20,11 +20,11 @@ if ! locale -a 2>/dev/null | grep -qi '^de_DE.utf8$'; then
 fi
 source "$ROOT/scripts/env.sh"
 if [ -z "${DISPLAY:-}" ] || ! xdpyinfo >/dev/null 2>&1; then
-  export DISPLAY=:99
-  if ! [ -e /tmp/.X11-unix/X99 ]; then
-    (Xvfb :99 -screen 0 1280x1024x24 >/dev/null 2>&1 &)
-    sleep 2
-  fi
+  # Xvfb picks a free display itself and prints its number once it is ready
+  mkdir -p out && rm -f out/xvfb.display
+  (Xvfb -displayfd 3 -screen 0 1280x1024x24 3>out/xvfb.display >/dev/null 2>&1 &)
+  for _ in $(seq 1 150); do [ -s out/xvfb.display ] && break; sleep 0.2; done
+  export DISPLAY=":$(head -1 out/xvfb.display)"
 fi
 [ -x "$ROOT/scripts/db-start.sh" ] && "$ROOT/scripts/db-start.sh"
 export DOTNET_CLI_UI_LANGUAGE=en

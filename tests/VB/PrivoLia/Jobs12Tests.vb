@@ -26,6 +26,7 @@ Public Class Jobs12Tests
   Private _uebernommen As String = ""
   Private _geschlossen As Boolean
   Private _okKlicken As Boolean
+  Private _anlegenKlicken As Boolean
 
   Public Sub New()
     Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
@@ -118,9 +119,14 @@ Public Class Jobs12Tests
   End Function
 
   ' Answers each message box the program shows with _antwort and keeps its text.
-  ' With _okKlicken it also presses OK in the modal takeover window once its list is filled.
+  ' With _okKlicken it also presses OK in the modal takeover window once its list is filled;
+  ' with _anlegenKlicken it first stores the new address shown there.
   Private Sub _tmrMeldungen_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles _tmrMeldungen.Tick
     Dim oFrm As Form = Application.OpenForms("frmPrivoLia")
+    If _anlegenKlicken AndAlso oFrm IsNot Nothing AndAlso oFrm.Controls.Find("txtName", True)(0).Text <> "" Then
+      _anlegenKlicken = False
+      CType(oFrm.Controls.Find("btnSave", True)(0), Button).PerformClick()
+    End If
     If _okKlicken AndAlso oFrm IsNot Nothing AndAlso CType(oFrm.Controls.Find("C1fgAdressen", True)(0), C1FlexGrid).Rows.Count > 1 Then
       _okKlicken = False
       CType(oFrm.Controls.Find("btnOk", True)(0), Button).PerformClick()
@@ -217,6 +223,22 @@ Public Class Jobs12Tests
     Assert.Equal("Neu GmbH", oAdr(0).Name)
     Assert.Equal("ADMIN", oAdr(0).UserÄnderung)
     Assert.Equal(#2/1/2024 10:30:00 AM#, CDate(oAdr(0).DatumErfasst))
+  End Sub
+
+  ' C2: a customer the address server stored without a number (as imports and the host's new
+  ' addresses come) keeps a plain edit when saved.
+  <Fact>
+  Public Sub C2_KundeOhneNummerGespeichert()
+    Dim oAdr As New Adressen(_srv)
+    oAdr.NewAdresse()
+    oAdr(0).AdrNrA = _kuerzel & "O"
+    oAdr(0).Name = "Ohne Nummer"
+    Assert.True(oAdr.Add(oAdr(0), Adressen.enuAddressSave.CreateNewAddress, False))
+    Oeffnen(oAdr(0).AdrNrGes)
+    Ctl(Of TextBox)("txtZusatz").Text = "Filiale"
+    Ctl(Of Button)("btnSave").PerformClick()
+    oAdr.Find(oAdr(0).AdrNrGes, Adressen.enuAddressRange.AdrNrGes)
+    Assert.Equal("Filiale", oAdr(0).Zusatz)
   End Sub
 
   ' C6: delete after the question removes the address from the database and the list; the
@@ -326,6 +348,45 @@ Public Class Jobs12Tests
     Dim oAdresse As Adresse = _privoLia.AdressUebernahme(sAdrNrGes)
     Assert.Equal(sAdrNrGes, oAdresse.AdrNrGes)
     Assert.Equal("", _uebernommen)
+  End Sub
+
+  ' P: AdressUebernahmeNeuanlage opens the host's address as a new one; once stored, OK
+  ' returns it.
+  <Fact>
+  Public Sub P_UebernahmeNeuanlageGibtGespeicherteAdresse()
+    _anlegenKlicken = True
+    _okKlicken = True
+    Dim oAdresse As Adresse = _privoLia.AdressUebernahmeNeuanlage(New Adresse With {.AdrNrA = _kuerzel & "U", .Name = "Neu vom Host"})
+    Assert.Equal(_kuerzel & "U1", oAdresse.AdrNrGes)
+    Assert.True(New Adressen(_srv).Find(_kuerzel & "U1", Adressen.enuAddressRange.AdrNrGes))
+  End Sub
+
+  ' C4: with the duplicate check switched on in the options, a new address with the place,
+  ' street and name of a stored one is named as a duplicate; No leaves it unstored.
+  <Fact>
+  Public Sub C4_DoublettenpruefungBeiNeuanlage()
+    Dim oGrd As New clsBnNETGrdSrv
+    oGrd.init(_appPath, "1" & vbTab & "test", False, "")
+    Dim sDoubChk As String = oGrd.Lesen("ADRESSDoubChk")
+    oGrd.Schreiben("ADRESSDoubChk", enumFeldtyp.As_String, "1")
+    Try
+      Oeffnen()
+      Dim sPlz As String = New Random().Next(10000, 99999).ToString
+      For Each sZusatz In {"A", "B"}
+        Ctl(Of Button)("btnNew").PerformClick()
+        Ctl(Of TextBox)("txtAdrNrA").Text = _kuerzel & sZusatz
+        Ctl(Of TextBox)("txtName").Text = "Doppel GmbH"
+        Ctl(Of TextBox)("txtStrassePostfach").Text = "Ringstr. 4"
+        Ctl(Of ComboBox)("cboPlz").Text = sPlz
+        Ctl(Of ComboBox)("cboOrt").Text = "Ort " & _kuerzel
+        _antwort = DialogResult.No
+        Ctl(Of Button)("btnSave").PerformClick()
+      Next
+    Finally
+      oGrd.Schreiben("ADRESSDoubChk", enumFeldtyp.As_String, sDoubChk)
+    End Try
+    Assert.Equal("Die Adresse ist bereits als '" & _kuerzel & "A1' angelegt." & vbNewLine & "Soll diese Adresse trotzdem noch einmal neu angelegt werden?", Assert.Single(_meldungen))
+    Assert.False(New Adressen(_srv).Find(_kuerzel & "B1", Adressen.enuAddressRange.AdrNrGes))
   End Sub
 
   ' P: an address locked with mark 2 cannot be taken over (OK stays disabled).

@@ -37,10 +37,10 @@ Public Class Jobs13Tests
   End Sub
 
   ' Opens the main window on the test address.
-  Private Function Oeffnen() As frmPrivoLia
+  Private Function Oeffnen(Optional ByVal sBenutzer As String = "ADMIN") As frmPrivoLia
     ALVEDOR.Common.bnNETBasis.clsBnNETInit.ResetAppPath()
     ALVEDOR.Common.bnNETBasis.clsBnNETInit.ResetLoginInfo()
-    Assert.True(_host.Init(_appPath, "FIRMA" & vbTab & "ADMIN", False, False, "", False))
+    Assert.True(_host.Init(_appPath, "FIRMA" & vbTab & sBenutzer, False, False, "", False))
     _host.AdressVerwaltung(False, _adr(0).AdrNrGes)
     _frm = CType(Warten(Function() Application.OpenForms("frmPrivoLia")), frmPrivoLia)
     Warten(Function() If(_frm.bNoEvents OrElse _frm.oClsAdress.nActiveAddressIndex < 0, Nothing, _frm))
@@ -181,6 +181,22 @@ Public Class Jobs13Tests
     Dim nVorher As Long = If(File.Exists(sLog), New FileInfo(sLog).Length, 0)
     frm.oClsAdress.CallAddress("0711 123", clsAdress.enuKontakte.Telefon)
     Assert.Contains("Phone(0711 123)", File.ReadAllText(sLog).Substring(CInt(nVorher)))
+  End Sub
+
+  ' Mail and web contacts go to the shell start; with no mail program or browser here the code's
+  ' own report is written to the program's log.
+  <Fact>
+  Public Sub D5_MailUndWebOhneProgrammWerdenProtokolliert()
+    Dim frm = Oeffnen()
+    Dim sLog As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "log", "privoLia.log")
+    Dim nVorher As Long = If(File.Exists(sLog), New FileInfo(sLog).Length, 0)
+    For Each nArt In {clsAdress.enuKontakte.eMail, clsAdress.enuKontakte.Internet}
+      Antworten(Sub(m) m.DialogResult = DialogResult.OK)
+      frm.oClsAdress.CallAddress(If(nArt = clsAdress.enuKontakte.eMail, "info@dreizehn.de", "www.dreizehn.de"), nArt)
+    Next
+    Dim sNeu As String = File.ReadAllText(sLog).Substring(CInt(nVorher))
+    Assert.Contains("Fehler beim Öffnen des Mailprogramms!", sNeu)
+    Assert.Contains("Fehler beim Öffnen des Browsers!", sNeu)
   End Sub
 
   <Fact>
@@ -324,6 +340,37 @@ Public Class Jobs13Tests
     oGelesen.Find(_adr(0).AdrNrGes, Adressen.enuAddressRange.AdrNrGes)
     Assert.Equal(2, oGelesen(0).SonderFaktor)
     oSf.Delete(_adr(0).AdrNrGes)
+  End Sub
+
+  ' Right 250 read only: the payment-terms editor offers neither save nor delete and locks its
+  ' inputs; the special factors can be neither edited nor saved.
+  <Fact>
+  Public Sub F_Recht250NurLesen()
+    Dim sBenutzer As String = "U" & _adr(0).AdrNrA
+    BasicsTests.Ausführen("INSERT INTO benRechte (Anmeldekuerzel, Programmteil, Recht) VALUES (?, 160, 30), (?, 250, 10)", sBenutzer, sBenutzer)
+    Try
+      Dim frm = Oeffnen(sBenutzer)
+      frm.tabDetails.SelectedTab = frm.tabDetailsPgZahlungsVereinbarungen
+      Dim aRechte As New List(Of Boolean)
+      Antworten(Sub(dlg)
+                  aRechte.Add(Feld(Of Basics.Controls.bnNETButton.clsBnNETButton)(dlg, "btnSave").bnRechtVorhanden)
+                  aRechte.Add(Feld(Of Basics.Controls.bnNETButton.clsBnNETButton)(dlg, "btnDel").bnRechtVorhanden)
+                  aRechte.Add(Not Feld(Of TextBox)(dlg, "txtSkontoPercent").ReadOnly)
+                  Feld(Of Button)(dlg, "btnCancel").PerformClick()
+                End Sub)
+      frm.btnEditZahlungsKonditionen.PerformClick()
+      frm.tabZahlungsKonditionen.SelectedTab = frm.tabZahlungsKonditionenPgSonderFaktoren
+      frm.cboSonderFaktoren.SelectedIndex = 2
+      Antworten(Sub(dlg)
+                  aRechte.Add(Feld(Of Basics.Controls.bnNETButton.clsBnNETButton)(dlg, "btnSave").bnRechtVorhanden)
+                  aRechte.Add(Feld(Of C1FlexGrid)(dlg, "C1fgSonderFaktoren").AllowEditing)
+                  Feld(Of Button)(dlg, "btnCancel").PerformClick()
+                End Sub)
+      frm.btnEditSonderFaktoren.PerformClick()
+      Assert.Equal({False, False, False, False, False}, aRechte.ToArray)
+    Finally
+      BasicsTests.Ausführen("DELETE FROM benRechte WHERE Anmeldekuerzel = ?", sBenutzer)
+    End Try
   End Sub
 
   <Fact>

@@ -189,7 +189,7 @@ Partial Friend Class frmPrivoLia
      ' Going back below two characters resets the mask to the country code alone, so a different
      ' code can be typed.
      If txtIBAN.Text.Trim.Length < 2 Then
-       txtIBAN.Mask = ">LL"
+       IbanMaskeSetzen(">LL")
        Exit Sub
      End If
 
@@ -255,9 +255,19 @@ Partial Friend Class frmPrivoLia
        nSpaceCounter = nSpaceCounter + 1
        nCount = nCount + 1
      Loop While nCount < sMaskTemp.Length
-     txtIBAN.Mask = sMaskTemp
+     IbanMaskeSetzen(sMaskTemp)
    End If
    End Sub
+
+  ' Mono's MaskedTextBox drops its text whenever Mask is set, also to the same mask; the mask is
+  ' set only when it changes and the typed text is kept, as the framework does on Windows.
+  Private Sub IbanMaskeSetzen(ByVal sMask As String)
+    If txtIBAN.Mask = sMask Then Exit Sub
+    Dim sText As String = txtIBAN.Text.Trim
+    txtIBAN.Mask = sMask
+    txtIBAN.Text = sText
+    txtIBAN.SelectionStart = sText.Length
+  End Sub
 
   Private Sub lblGesetzteFilter_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblGesetzteFilter.DoubleClick
     chkSucheNurAdresskürzel.Checked = Not (chkSucheNurAdresskürzel.Checked)

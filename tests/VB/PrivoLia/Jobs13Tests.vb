@@ -381,6 +381,7 @@ Public Class Jobs13Tests
     For Each sEingabe In {"D", "DE"}
       frm.txtIBAN.Text = sEingabe
     Next
+    Assert.Equal("DE", frm.txtIBAN.Text.Trim)
     Assert.Equal(">LLAA AAAA AAAA AAAA AAAA AA", frm.txtIBAN.Mask)
     frm.txtIBAN.Text = "DE89370400440532013000"
     frm.oClsAdress.BankdatenErgänzen(frm.txtIBAN.Text)

@@ -46,7 +46,7 @@ Public Class Adresse
     Public Property UmsatzSteuerID As String = ""
     Public Property MwStPflicht As Boolean
     Public Property MahnSperre As Boolean
-    Public Property DebitKreditNr As Integer = -1
+    Public Property DebitKreditNr As Integer
     Public Property EigeneKundenNr As String = ""
     Public Property KreditLimit As Double
     Public Property KST As String = ""

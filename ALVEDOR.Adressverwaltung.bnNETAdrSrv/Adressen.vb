@@ -235,7 +235,8 @@ Public Class Adressen
     End Function
 
     ''' <summary>
-    ''' Writes an address with its contacts and its places not yet stored (the import's path).
+    ''' Writes an address with its contacts and the places, salutations, selections and bank it
+    ''' names by text only (the import's path).
     ''' </summary>
     Public Function Save(ByVal oAdresse As Adresse, ByVal eSave As enuAddressSave, ByVal bInListe As Boolean) As Boolean
         Return Speichern(oAdresse, bInListe, True)
@@ -267,12 +268,20 @@ Public Class Adressen
             Dim nId As Integer = oAdresse.HauptKontaktId(n)
             If nId < -1 AndAlso dNeu.ContainsKey(nId) Then oAdresse.HauptKontaktSetzen(n, dNeu(nId))
         Next
-        For Each oOrte As Orte In If(bKontakte, {oAdresse.Ort, oAdresse.OrtPstf}, New Orte() {})
-            With oOrte(0)
-                If .OrtId < 0 AndAlso .Ort <> "" Then .OrtId = oOrte.Exists(.Land, .PLZ, .Ort, .Typ, enuSearchType.Exact)
-                If .OrtId < 0 AndAlso .Ort <> "" Then oOrte.Add(oOrte(0))
+        If bKontakte Then
+            With oAdresse
+                For Each oOrte As Orte In {.Ort, .OrtPstf}
+                    If oOrte(0).OrtId < 0 AndAlso oOrte(0).Ort <> "" Then oOrte.Zuordnen(oOrte.Exists(oOrte(0).Land, oOrte(0).PLZ, oOrte(0).Ort, oOrte(0).Typ, enuSearchType.Exact))
+                Next
+                If .Anrede(0).AnredeID < 0 AndAlso .Anrede(0).Anrede <> "" Then .Anrede.Zuordnen(.Anrede.Exists(.Anrede(0).Anrede, enuSearchType.Exact))
+                If .Briefanrede(0).BriefAnredeID < 0 AndAlso .Briefanrede(0).BriefAnrede <> "" Then .Briefanrede.Zuordnen(.Briefanrede.Exists(.Briefanrede(0).BriefAnrede, enuSearchType.Exact))
+                For n As Integer = 1 To 2
+                    Dim oSelekts As Selekts = If(n = 1, .Selekt1, .Selekt2)
+                    If oSelekts(0).SelektId < 0 AndAlso oSelekts(0).Selekt <> "" Then oSelekts(0).SelektIndex = n : oSelekts.Zuordnen(oSelekts.Exists(oSelekts(0).Selekt, n, enuSearchType.Exact))
+                Next
+                If .Bank(0).BankID < 0 AndAlso .Bank(0).Bank <> "" Then .Bank.Zuordnen(.Bank.Exists(.Bank(0).BIC, .Bank(0).Bank, enuSearchType.Exact))
             End With
-        Next
+        End If
         oAdrSrv.Schreiben("adrAdressen", "AdrNrGes", oAdresse.AdrNrGes, oAdresse.Spalten())
         TextRechSchreiben(oAdresse)
         If bInListe Then
@@ -369,7 +378,7 @@ Public Class Adressen
         Dim oAlle As New Adressen(oAdrSrv)
         If oAdresse Is Nothing Then oAlle.Laden(SQL_ADRESSEN & "1 = 1" & SQL_ORDER) Else oAlle.lItems.Add(oAdresse)
         For i As Integer = 0 To oAlle.Count - 1
-            RaiseEvent TextRechCreating(oAlle(i).AdrNrGes, i, oAlle.Count)
+            RaiseEvent TextRechCreating(oAlle(i).AdrNrGes, i + 1, oAlle.Count)
             TextRechSchreiben(oAlle(i))
         Next
         Return True

@@ -70,6 +70,14 @@ Public MustInherit Class clsStammListe(Of T As {clsStamm, New})
         Return oNeu.Id
     End Function
 
+    ''' <summary>
+    ''' The entry 0 takes the ID of the row found for it, or is stored as a new row when none was.
+    ''' </summary>
+    Friend Sub Zuordnen(ByVal nVorhanden As Integer)
+        lItems(0).Id = nVorhanden
+        If nVorhanden < 0 Then Add(lItems(0))
+    End Sub
+
     Public Function Update(ByVal oGeaendert As T) As Boolean
         oAdrSrv.Schreiben(sTabelle, sKey, oGeaendert.Id, oGeaendert.Spalten())
         Dim nIndex As Integer = IndexFromId(oGeaendert.Id)

@@ -95,7 +95,7 @@ CREATE TABLE IF NOT EXISTS adrAdressen (
   Kontakt1 INT DEFAULT -1, Kontakt2 INT DEFAULT -1, Kontakt3 INT DEFAULT -1,
   BenutzerFeld1 VARCHAR(100), BenutzerFeld2 VARCHAR(100), BenutzerFeld3 VARCHAR(100), BenutzerFeld4 VARCHAR(100),
   BenutzerFeld5 VARCHAR(100), RechnungsMail VARCHAR(255), UmsatzSteuerID VARCHAR(50), MwStPflicht BOOLEAN DEFAULT 0,
-  MahnSperre BOOLEAN DEFAULT 0, DebitKreditNr INT DEFAULT -1, EigeneKundenNr VARCHAR(50), KreditLimit DOUBLE DEFAULT 0,
+  MahnSperre BOOLEAN DEFAULT 0, DebitKreditNr INT DEFAULT 0, EigeneKundenNr VARCHAR(50), KreditLimit DOUBLE DEFAULT 0,
   KST VARCHAR(50), Selekt1 INT DEFAULT -1, Selekt2 INT DEFAULT -1, IBAN VARCHAR(50), KtoNr VARCHAR(50),
   Bank INT DEFAULT -1, AbteilungsNr INT DEFAULT 0, FibuStatus INT DEFAULT 0, InfoText TEXT,
   DatumErfasst DATETIME, UserErfasst VARCHAR(50), DatumAenderung DATETIME, UserAenderung VARCHAR(50),

@@ -48,6 +48,7 @@ Public Class Jobs14Tests
     For Each sSQL In {"DELETE FROM Rechnung WHERE AdrKuerz LIKE ?", "DELETE FROM Angebot WHERE AngAdresse LIKE ?",
                       "DELETE FROM Projekt WHERE ProjAdr LIKE ?", "DELETE FROM WartAnlagen WHERE AnlagenAdr LIKE ?",
                       "DELETE FROM adrWunschtermin WHERE AdrNrGes LIKE ?", "DELETE FROM adrKontakte WHERE AdrNrGes LIKE ?",
+                      "DELETE FROM adrSelekts WHERE Selekt LIKE ?", "DELETE FROM adrBanken WHERE Bank LIKE ?", "DELETE FROM adrBriefAnreden WHERE BriefAnrede LIKE ?",
                       "DELETE FROM adrAdressen WHERE AdrNrGes LIKE ?"}
       Sql(sSQL, _kuerzel & "%")
     Next
@@ -292,7 +293,9 @@ Public Class Jobs14Tests
     Assert.Contains(Globalization.CultureInfo.CurrentCulture.Calendar.GetWeekOfYear(Today, Globalization.CalendarWeekRule.FirstFourDayWeek, DayOfWeek.Monday).ToString, sKW)
   End Sub
 
-  ' K1: a KlickTel line from the clipboard becomes an address with code, place and phone.
+  ' K1 (mended: the address server gave an imported address the debtor number -1, which the window
+  ' refuses to save): a KlickTel line from the clipboard becomes an address with code, place and
+  ' phone; made a customer in the window, it is saved.
   <Fact>
   Public Sub K1_ImportAusZwischenablage()
     Oeffnen(Anlegen("Import KG"))
@@ -303,6 +306,10 @@ Public Class Jobs14Tests
     Assert.True(oAdr.Find(_kuerzel & "KLICK1", Adressen.enuAddressRange.AdrNrGes))
     Assert.Equal("Freiburg", oAdr(0).Ort(0).Ort)
     Assert.Equal("0761 441", oAdr(0).Kontakte(0).Kontakt)
+    Ctl(Of ComboBox)("cboAdressArt").SelectedIndex = 0
+    Ctl(Of Button)("btnSave").PerformClick()
+    oAdr.Find(_kuerzel & "KLICK1", Adressen.enuAddressRange.AdrNrGes)
+    Assert.Equal(0, oAdr(0).AdressArt)
   End Sub
 
   ' L1 (mended: the criteria selection with no criteria set built SQL without WHERE): the print
@@ -406,6 +413,31 @@ Public Class Jobs14Tests
     End Using
   End Sub
 
+  ' O: for a user with the address right but without the right to presets (365) the options
+  ' show their settings groups disabled; the info board stays free as the code leaves it.
+  <Fact>
+  Public Sub O_OptionenOhneVoreinstellungsrecht()
+    Dim sBenutzer As String = "U" & _kuerzel
+    Dim sAdr As String = Anlegen("Rechte KG")
+    Sql("INSERT INTO benRechte (Anmeldekuerzel, Programmteil, Recht) VALUES (?, 160, 30)", sBenutzer)
+    Try
+      ALVEDOR.Common.bnNETBasis.clsBnNETInit.ResetAppPath()
+      ALVEDOR.Common.bnNETBasis.clsBnNETInit.ResetLoginInfo()
+      Assert.True(_privoLia.Init(_appPath, "FIRMA" & vbTab & sBenutzer, False, False, "", False))
+      Oeffnen(sAdr)
+      Dim aFrei() As Boolean = Nothing
+      _dialogName = "frmOptions"
+      _dialog = Sub(f)
+                  aFrei = {"gbDoublettenCheck", "gbDebitoren", "gbStandardKontakte", "chkInfoboard"}.Select(Function(c) Ctl(Of Control)(c, f).Enabled).ToArray
+                  f.Close()
+                End Sub
+      Ctl(Of Button)("btnKopfEinstellungen").PerformClick()
+      Assert.Equal({False, False, False, True}, aFrei)
+    Finally
+      Sql("DELETE FROM benRechte WHERE Anmeldekuerzel = ?", sBenutzer)
+    End Try
+  End Sub
+
   ' Address with street and place, as another workstation stores it; gives its AdrNrGes.
   Private Function AnlegenMitOrt(ByVal sName As String, ByVal sStrasse As String) As String
     Dim oOrte As New Orte(_srv)
@@ -467,7 +499,8 @@ Public Class Jobs14Tests
     Assert.Contains("ShowEditor(Adresse, " & sAdr & ", ADR:=" & sAdr & ";Kurzbrief)", Modulaufrufe(nLog))
   End Sub
 
-  ' M4: the full-text index is rebuilt for the shown address, which the text search then finds.
+  ' M4 (mended: the progress counted from 0, so it ended one short): the full-text index is rebuilt
+  ' for the shown address, which the text search then finds.
   <Fact>
   Public Sub M4_TextrechercheAufbauen()
     Dim sAdr As String = Anlegen("Volltext" & _kuerzel)
@@ -480,6 +513,7 @@ Public Class Jobs14Tests
               End Sub
     Menue("mnuEditTextrecherche")
     Assert.Contains("erfolgreich aufgebaut", String.Join("|", _meldungen))
+    Assert.Contains("(1/1)", CType(GetType(ALVEDOR.Basics.Controls.bnNETForm.clsBnNETForm).GetField("lblProgress", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(_form), Label).Text)
     Dim oAdr As New Adressen(_srv)
     oAdr.SearchTextRech("Volltext" & _kuerzel, Adressen.enuAddressRange.All)
     Assert.Equal(sAdr, oAdr(0).AdrNrGes)
@@ -613,12 +647,14 @@ Public Class Jobs14Tests
     File.Delete(sAusgabe)
   End Sub
 
-  ' K2: a file in the own semicolon format becomes an address with code, place and contacts.
+  ' K2 (mended: the address server dropped the salutation, letter salutation, selection and bank
+  ' named by text): a file in the own semicolon format becomes an address with code, place,
+  ' contacts and those master data.
   <Fact>
   Public Sub K2_ImportAusDatei()
     Oeffnen(Anlegen("Datei KG"))
     Dim sDatei As String = Path.Combine(Path.GetTempPath(), _kuerzel & ".txt")
-    File.WriteAllText(sDatei, "ADRESSKUERZEL;ANREDE;VORNAME;NAME" & vbCrLf & ";Herr;Kai;" & _kuerzel & "Datei;;Dateiweg 7;D;79100;Freiburg;0761 1;0761 2;kai@example.org;;;;;;;;;;;" & vbCrLf)
+    File.WriteAllText(sDatei, "ADRESSKUERZEL;ANREDE;VORNAME;NAME" & vbCrLf & ";Herr;Kai;" & _kuerzel & "Datei;;Dateiweg 7;D;79100;Freiburg;0761 1;0761 2;kai@example.org;;;;" & _kuerzel & " Hallo;" & _kuerzel & ";;;;;" & _kuerzel & ";" & vbCrLf)
     Dateiauswahl(sDatei)
     Menue("mnuToolsImportFromFile")
     File.Delete(sDatei)
@@ -626,6 +662,7 @@ Public Class Jobs14Tests
     Dim oAdr As New Adressen(_srv)
     Assert.True(oAdr.Find(_kuerzel & "DATEI1", Adressen.enuAddressRange.AdrNrGes))
     Assert.Equal({"Kai", "Dateiweg 7", "79100", "0761 2"}, {oAdr(0).Vorname, oAdr(0).Strasse, oAdr(0).Ort(0).PLZ, oAdr(0).Kontakte(1).Kontakt})
+    Assert.Equal({"Herr", _kuerzel & " Hallo", _kuerzel, _kuerzel}, {oAdr(0).Anrede(0).Anrede, oAdr(0).Briefanrede(0).BriefAnrede, oAdr(0).Selekt1(0).Selekt, oAdr(0).Bank(0).Bank})
   End Sub
 
   ' K3: a vCard becomes an address with name, street, place and its mail as main contact 3.

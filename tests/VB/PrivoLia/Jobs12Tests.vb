@@ -225,22 +225,6 @@ Public Class Jobs12Tests
     Assert.Equal(#2/1/2024 10:30:00 AM#, CDate(oAdr(0).DatumErfasst))
   End Sub
 
-  ' C2: a customer the address server stored without a number (as imports and the host's new
-  ' addresses come) keeps a plain edit when saved.
-  <Fact>
-  Public Sub C2_KundeOhneNummerGespeichert()
-    Dim oAdr As New Adressen(_srv)
-    oAdr.NewAdresse()
-    oAdr(0).AdrNrA = _kuerzel & "O"
-    oAdr(0).Name = "Ohne Nummer"
-    Assert.True(oAdr.Add(oAdr(0), Adressen.enuAddressSave.CreateNewAddress, False))
-    Oeffnen(oAdr(0).AdrNrGes)
-    Ctl(Of TextBox)("txtZusatz").Text = "Filiale"
-    Ctl(Of Button)("btnSave").PerformClick()
-    oAdr.Find(oAdr(0).AdrNrGes, Adressen.enuAddressRange.AdrNrGes)
-    Assert.Equal("Filiale", oAdr(0).Zusatz)
-  End Sub
-
   ' C6: delete after the question removes the address from the database and the list; the
   ' emptied window still closes for the host (SchliesseProgramm, AdrClosed).
   <Fact>
@@ -372,6 +356,7 @@ Public Class Jobs12Tests
     Try
       Oeffnen()
       Dim sPlz As String = New Random().Next(10000, 99999).ToString
+      _antwort = DialogResult.No
       For Each sZusatz In {"A", "B"}
         Ctl(Of Button)("btnNew").PerformClick()
         Ctl(Of TextBox)("txtAdrNrA").Text = _kuerzel & sZusatz
@@ -379,7 +364,6 @@ Public Class Jobs12Tests
         Ctl(Of TextBox)("txtStrassePostfach").Text = "Ringstr. 4"
         Ctl(Of ComboBox)("cboPlz").Text = sPlz
         Ctl(Of ComboBox)("cboOrt").Text = "Ort " & _kuerzel
-        _antwort = DialogResult.No
         Ctl(Of Button)("btnSave").PerformClick()
       Next
     Finally

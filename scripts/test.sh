@@ -12,6 +12,7 @@ command -v mariadbd >/dev/null || need="$need mariadb-server"
 if [ -n "$need" ]; then
   apt-get update -qq
   DEBIAN_FRONTEND=noninteractive apt-get install -y -qq $need >/dev/null
+  service mariadb stop >/dev/null 2>&1 || true   # the packaged server would hold port 3306
 fi
 if ! locale -a 2>/dev/null | grep -qi '^de_DE.utf8$'; then
   sed -i 's/^# *de_DE.UTF-8 UTF-8/de_DE.UTF-8 UTF-8/' /etc/locale.gen
@@ -26,6 +27,10 @@ if [ -z "${DISPLAY:-}" ] || ! xdpyinfo >/dev/null 2>&1; then
   for _ in $(seq 1 150); do [ -s out/xvfb.display ] && break; sleep 0.2; done
   export DISPLAY=":$(head -1 out/xvfb.display)"
 fi
+# the tests run on a database of their own, new for every run
+export ALVEDOR_DB_DIR=/var/tmp/alvedor-test-db
+mariadb-admin --protocol=socket -S "$ALVEDOR_DB_DIR/mariadb.sock" -uroot shutdown >/dev/null 2>&1 || true
+rm -rf "$ALVEDOR_DB_DIR"
 [ -x "$ROOT/scripts/db-start.sh" ] && "$ROOT/scripts/db-start.sh"
 export DOTNET_CLI_UI_LANGUAGE=en
 dotnet build ALVEDOR.sln -c Debug -nologo -v q

@@ -50,15 +50,11 @@ Public Class Jobs14Tests
                       "DELETE FROM adrWunschtermin WHERE AdrNrGes LIKE ?", "DELETE FROM adrKontakte WHERE AdrNrGes LIKE ?",
                       "DELETE FROM adrSelekts WHERE Selekt LIKE ?", "DELETE FROM adrBanken WHERE Bank LIKE ?", "DELETE FROM adrBriefAnreden WHERE BriefAnrede LIKE ?",
                       "DELETE FROM adrAdressen WHERE AdrNrGes LIKE ?"}
-      Sql(sSQL, _kuerzel & "%")
+      BasicsTests.Ausführen(sSQL, _kuerzel & "%")
     Next
     For Each nOrt In _orte
-      Sql("DELETE FROM adrOrte WHERE OrtID = ?", nOrt)
+      BasicsTests.Ausführen("DELETE FROM adrOrte WHERE OrtID = ?", nOrt)
     Next
-  End Sub
-
-  Private Sub Sql(ByVal sSQL As String, ByVal ParamArray aWerte() As Object)
-    _srv.GetType.GetMethod("Ausfuehren", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(_srv, New Object() {sSQL, aWerte})
   End Sub
 
   ' Stores an address as another workstation would; gives its AdrNrGes.
@@ -163,7 +159,7 @@ Public Class Jobs14Tests
   <Fact>
   Public Sub J1_RechnungenUndRechnungsjournal()
     Dim sAdr As String = Anlegen("Rechnung KG")
-    Sql("INSERT INTO Rechnung (RechNr, ProjNr, Betreff, AdrKuerz, ZahlungStatus, Mahnstatus, BruttoWert, ZahlBetr, RestBetrag, ErstDat) VALUES (?, 'P1', 'Heizung', ?, 1, 0, 238, 100, 138, ?)",
+    BasicsTests.Ausführen("INSERT INTO Rechnung (RechNr, ProjNr, Betreff, AdrKuerz, ZahlungStatus, Mahnstatus, BruttoWert, ZahlBetr, RestBetrag, ErstDat) VALUES (?, 'P1', 'Heizung', ?, 1, 0, 238, 100, 138, ?)",
         _kuerzel & "R", sAdr, Today)
     Oeffnen(sAdr)
     Dim oGrid As C1FlexGrid = Register("tabDetailsPgRechnungsJournal", "C1fgRechnungen")
@@ -180,7 +176,7 @@ Public Class Jobs14Tests
   <Fact>
   Public Sub J2_AngeboteMitStatustext()
     Dim sAdr As String = Anlegen("Angebot KG")
-    Sql("INSERT INTO Angebot (AngebotsNr, ProjektNr, Betreff, AngArt, AngAdresse, AngStatus, AAngStatus, BAngStatus, ErstellungsDatum) VALUES (?, 'P1', 'Bad', 'P', ?, 1, 1, 1, ?)",
+    BasicsTests.Ausführen("INSERT INTO Angebot (AngebotsNr, ProjektNr, Betreff, AngArt, AngAdresse, AngStatus, AAngStatus, BAngStatus, ErstellungsDatum) VALUES (?, 'P1', 'Bad', 'P', ?, 1, 1, 1, ?)",
         _kuerzel & "A", sAdr, Today)
     Oeffnen(sAdr)
     Dim oGrid As C1FlexGrid = Register("tabDetailsPgAngebotsJournal", "C1fgAngebote")
@@ -194,9 +190,9 @@ Public Class Jobs14Tests
   <Fact>
   Public Sub J3_AuftraegeSummeUndNeuesProjekt()
     Dim sAdr As String = Anlegen("Auftrag KG")
-    Sql("INSERT INTO Projekt (ProjNr, ProjBezeichnung, ProjAnlage, FestPreis, ProjAdr, RechAdr, AuftragStatus, AAuftragStatus, BAuftragStatus) VALUES (?, 'Heizung', ?, 0, ?, ?, 1, 1, 1)",
+    BasicsTests.Ausführen("INSERT INTO Projekt (ProjNr, ProjBezeichnung, ProjAnlage, FestPreis, ProjAdr, RechAdr, AuftragStatus, AAuftragStatus, BAuftragStatus) VALUES (?, 'Heizung', ?, 0, ?, ?, 1, 1, 1)",
         _kuerzel & "P", Today, sAdr, sAdr)
-    Sql("INSERT INTO `Position` (PosProj, PosGP, PosSAKZ, PosSASZ) VALUES (?, 400, 'P', 'N'), (?, 99, 'P', 'J')", _kuerzel & "P", _kuerzel & "P")
+    BasicsTests.Ausführen("INSERT INTO `Position` (PosProj, PosGP, PosSAKZ, PosSASZ) VALUES (?, 400, 'P', 'N'), (?, 99, 'P', 'J')", _kuerzel & "P", _kuerzel & "P")
     Try
       Oeffnen(sAdr)
       Dim oGrid As C1FlexGrid = Register("tabDetailsPgAuftragsJournal", "C1fgAuftraege")
@@ -206,7 +202,7 @@ Public Class Jobs14Tests
       Ereignis("mnuPopUpAufträgeProjektNeu_Click")
       Assert.Contains("Neuanlage(" & sAdr & ")", Modulaufrufe(nLog))
     Finally
-      Sql("DELETE FROM `Position` WHERE PosProj = ?", _kuerzel & "P")
+      BasicsTests.Ausführen("DELETE FROM `Position` WHERE PosProj = ?", _kuerzel & "P")
     End Try
   End Sub
 
@@ -215,7 +211,7 @@ Public Class Jobs14Tests
   <Fact>
   Public Sub J4_J5_WartungUndAktivitaetenOhneLizenz()
     Dim sAdr As String = Anlegen("Wartung KG")
-    Sql("INSERT INTO WartAnlagen (AnlagenNr, Bezeichnung, AnlagenAdr, EigentuemerAdr) VALUES (?, 'Therme', ?, ?)", _kuerzel & "W", sAdr, sAdr)
+    BasicsTests.Ausführen("INSERT INTO WartAnlagen (AnlagenNr, Bezeichnung, AnlagenAdr, EigentuemerAdr) VALUES (?, 'Therme', ?, ?)", _kuerzel & "W", sAdr, sAdr)
     Oeffnen(sAdr)
     Assert.Empty(_form.Controls.Find("tabDetailsPgAktivitaeten", True))
     Dim oGrid As C1FlexGrid = Register("tabDetailsPgWartung", "C1fgWartungen")
@@ -232,7 +228,7 @@ Public Class Jobs14Tests
   <Fact>
   Public Sub J6_InfoboardZeigtOffeneRechnungen()
     Dim sAdr As String = Anlegen("Infoboard KG")
-    Sql("INSERT INTO Rechnung (RechNr, AdrKuerz, ZahlungStatus, BruttoWert, ZahlBetr, RestBetrag, ErstDat) VALUES (?, ?, 0, 50, 0, 50, ?)", _kuerzel & "I", sAdr, Today)
+    BasicsTests.Ausführen("INSERT INTO Rechnung (RechNr, AdrKuerz, ZahlungStatus, BruttoWert, ZahlBetr, RestBetrag, ErstDat) VALUES (?, ?, 0, 50, 0, 50, ?)", _kuerzel & "I", sAdr, Today)
     Using oGrd As New clsBnNETGrdSrv
       oGrd.init(_appPath, "FIRMA" & vbTab & "ADMIN", False, "")
       Dim sAlt As String = oGrd.Lesen("AdrInfoBoard")
@@ -346,8 +342,8 @@ Public Class Jobs14Tests
     Assert.Empty(_meldungen)
     Assert.Equal(2, File.ReadAllLines(sAusgabe).Count(Function(z) z.Contains("Adress_Kuerzel=" & sAdr & ";")))
     File.Delete(sAusgabe)
-    Sql("DELETE FROM adrOrte WHERE OrtID = ?", oOrte(0).OrtId)
-    Sql("DELETE FROM adrSelekts WHERE SelektID = ?", oSelekts(0).SelektId)
+    BasicsTests.Ausführen("DELETE FROM adrOrte WHERE OrtID = ?", oOrte(0).OrtId)
+    BasicsTests.Ausführen("DELETE FROM adrSelekts WHERE SelektID = ?", oSelekts(0).SelektId)
   End Sub
 
   ' L8: the main mail addresses of the list go to the clipboard.
@@ -419,7 +415,7 @@ Public Class Jobs14Tests
   Public Sub O_OptionenOhneVoreinstellungsrecht()
     Dim sBenutzer As String = "U" & _kuerzel
     Dim sAdr As String = Anlegen("Rechte KG")
-    Sql("INSERT INTO benRechte (Anmeldekuerzel, Programmteil, Recht) VALUES (?, 160, 30)", sBenutzer)
+    BasicsTests.Ausführen("INSERT INTO benRechte (Anmeldekuerzel, Programmteil, Recht) VALUES (?, 160, 30)", sBenutzer)
     Try
       ALVEDOR.Common.bnNETBasis.clsBnNETInit.ResetAppPath()
       ALVEDOR.Common.bnNETBasis.clsBnNETInit.ResetLoginInfo()
@@ -434,7 +430,7 @@ Public Class Jobs14Tests
       Ctl(Of Button)("btnKopfEinstellungen").PerformClick()
       Assert.Equal({False, False, False, True}, aFrei)
     Finally
-      Sql("DELETE FROM benRechte WHERE Anmeldekuerzel = ?", sBenutzer)
+      BasicsTests.Ausführen("DELETE FROM benRechte WHERE Anmeldekuerzel = ?", sBenutzer)
     End Try
   End Sub
 
@@ -504,7 +500,7 @@ Public Class Jobs14Tests
   <Fact>
   Public Sub M4_TextrechercheAufbauen()
     Dim sAdr As String = Anlegen("Volltext" & _kuerzel)
-    Sql("UPDATE adrAdressen SET TextRech = NULL WHERE AdrNrGes = ?", sAdr)
+    BasicsTests.Ausführen("UPDATE adrAdressen SET TextRech = NULL WHERE AdrNrGes = ?", sAdr)
     Oeffnen(sAdr)
     _dialogName = "frmTextRech"
     _dialog = Sub(f)
@@ -607,8 +603,8 @@ Public Class Jobs14Tests
   Public Sub L1_LoeschenBeimListen()
     Environment.SetEnvironmentVariable("LISTLABEL_OUTPUT", Path.GetTempFileName())
     Dim sAlt As String = Anlegen("Alt KG"), sBenutzt As String = Anlegen("Benutzt KG")
-    Sql("UPDATE adrAdressen SET DatumErfasst = ? WHERE AdrNrGes IN (?, ?)", New Date(2019, 5, 5), sAlt, sBenutzt)
-    Sql("INSERT INTO Rechnung (RechNr, AdrKuerz, ZahlungStatus, BruttoWert, ZahlBetr, RestBetrag, ErstDat) VALUES (?, ?, 0, 10, 0, 10, ?)", _kuerzel & "L", sBenutzt, New Date(2019, 5, 5))
+    BasicsTests.Ausführen("UPDATE adrAdressen SET DatumErfasst = ? WHERE AdrNrGes IN (?, ?)", New Date(2019, 5, 5), sAlt, sBenutzt)
+    BasicsTests.Ausführen("INSERT INTO Rechnung (RechNr, AdrKuerz, ZahlungStatus, BruttoWert, ZahlBetr, RestBetrag, ErstDat) VALUES (?, ?, 0, 10, 0, 10, ?)", _kuerzel & "L", sBenutzt, New Date(2019, 5, 5))
     Oeffnen(sAlt & "," & sBenutzt)
     _dialogName = "frmExport"
     _dialog = Sub(f)

@@ -4,7 +4,8 @@ Imports MySqlConnector
 
 ''' <summary>
 ''' Session and rows for the tests of 002 and 007: AppPath is the repository's bnwin folder (its
-''' bnContrl.ini names the database); rows are written with parameters straight into that database.
+''' bnContrl.ini names the database; the other VB tests use it too); rows are written with parameters
+''' straight into that database. Warten serves the tests that work the address management's windows.
 ''' </summary>
 Friend Module GanttDb
 
@@ -62,6 +63,18 @@ Friend Module GanttDb
         Using c = Verbindung(), cmd = Befehl(c, sSql, werte)
             Return cmd.ExecuteScalar()
         End Using
+    End Function
+
+    ''' <summary>Lets the windows work (message loop, background search) until the condition gives an object.</summary>
+    Friend Function Warten(Of T As Class)(ByVal fBedingung As Func(Of T)) As T
+        Dim dEnde As Date = Now.AddSeconds(30)
+        Do
+            Windows.Forms.Application.DoEvents()
+            Dim oErgebnis As T = fBedingung()
+            If oErgebnis IsNot Nothing Then Return oErgebnis
+            Threading.Thread.Sleep(20)
+        Loop While Now < dEnde
+        Throw New TimeoutException()
     End Function
 
 End Module

@@ -149,18 +149,6 @@ Public Class Jobs12Tests
     _uebernommen = sAdrNrGes
   End Sub
 
-  ' Lets the window work (message loop, background search) until the condition gives an object.
-  Private Shared Function Warten(Of T As Class)(ByVal fBedingung As Func(Of T)) As T
-    Dim dEnde As Date = Now.AddSeconds(30)
-    Do
-      Application.DoEvents()
-      Dim oErgebnis As T = fBedingung()
-      If oErgebnis IsNot Nothing Then Return oErgebnis
-      Threading.Thread.Sleep(20)
-    Loop While Now < dEnde
-    Throw New TimeoutException()
-  End Function
-
   ' A1: the code search finds "MUELLER" typed as "MÜLLER"; the full-text search finds an address
   ' stored a moment ago by two of its words.
   <Fact>

@@ -55,18 +55,6 @@ Public Class Jobs13Tests
     If oAlt.Find(_adr(0).AdrNrGes, Adressen.enuAddressRange.AdrNrGes) Then oAlt.Delete(0)
   End Sub
 
-  ' Lets the window work until the condition gives an object.
-  Private Shared Function Warten(Of T As Class)(ByVal fBedingung As Func(Of T)) As T
-    Dim dEnde As Date = Now.AddSeconds(30)
-    Do
-      Application.DoEvents()
-      Dim oErgebnis As T = fBedingung()
-      If oErgebnis IsNot Nothing Then Return oErgebnis
-      Threading.Thread.Sleep(50)
-    Loop While Now < dEnde
-    Throw New TimeoutException()
-  End Function
-
   ' Answers the next dialog that opens (message box or form) by the given action once it is shown.
   Private Shared Sub Antworten(ByVal fAktion As Action(Of Form))
     Dim oTimer As New Timer With {.Interval = 200}

@@ -143,17 +143,6 @@ Public Class Jobs14Tests
     End If
   End Sub
 
-  Private Shared Function Warten(Of T As Class)(ByVal fBedingung As Func(Of T)) As T
-    Dim dEnde As Date = Now.AddSeconds(30)
-    Do
-      Application.DoEvents()
-      Dim oErgebnis As T = fBedingung()
-      If oErgebnis IsNot Nothing Then Return oErgebnis
-      Threading.Thread.Sleep(20)
-    Loop While Now < dEnde
-    Throw New TimeoutException()
-  End Function
-
   ' J1: the invoices tab lists the address's invoices with their payment status; a double click
   ' opens the invoice journal on the chosen invoice.
   <Fact>

@@ -1,4 +1,3 @@
-Imports System.IO
 Imports ALVEDOR.Adressverwaltung.bnNETAdrSrv
 Imports Xunit
 
@@ -8,16 +7,10 @@ Public Class AdrSrvTests
 
   Private ReadOnly _kuerzel As String = "T" & Guid.NewGuid().ToString("N").Substring(0, 8).ToUpper
   Private ReadOnly _srv As New clsNETAdrSrv
-  Private ReadOnly _bnwin As String
 
   Public Sub New()
     Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
-    Dim dir = New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-    Do Until Directory.Exists(Path.Combine(dir.FullName, "bnwin"))
-      dir = dir.Parent
-    Loop
-    _bnwin = Path.Combine(dir.FullName, "bnwin")
-    _srv.Init(_bnwin, "1" & vbTab & "test", False, True)
+    _srv.Init(AppPath, "1" & vbTab & "test", False, True)
   End Sub
 
   ' An address as the import makes it: contacts with placeholder IDs, main contact 1 naming one.
@@ -173,7 +166,7 @@ Public Class AdrSrvTests
 
     liste.Delete(0)
     Using con As New ALVEDOR.Basics.bnNETDBConnect.DBConnect, db As New ALVEDOR.Basics.bnNETDbConn.clsConnDB
-      con.Init(_bnwin, "", False)
+      con.Init(AppPath, "", False)
       db.OpenDatabase(con.GetDBPfad(ALVEDOR.Basics.bnNETDBConnect.DBArten.Adressen), 0)
       db.ExecuteSQL("DELETE FROM adrKonditionen WHERE KonditionsNr = ?", nNr)
     End Using

@@ -1,4 +1,3 @@
-Imports System.IO
 Imports ALVEDOR.Basics.bnNETDbConn
 Imports ALVEDOR.Basics.bnNETDBConnect
 Imports Xunit
@@ -16,12 +15,8 @@ Public Class DbConnTests
   End Sub
 
   Private Shared Function Pfad(ByVal art As DBArten) As String
-    Dim dir = New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-    Do Until Directory.Exists(Path.Combine(dir.FullName, "bnwin"))
-      dir = dir.Parent
-    Loop
     Using con As New DBConnect
-      con.Init(Path.Combine(dir.FullName, "bnwin"), "1" & vbTab & "test", False)
+      con.Init(AppPath, "1" & vbTab & "test", False)
       Return con.GetDBPfad(art)
     End Using
   End Function

@@ -1,4 +1,3 @@
-Imports System.IO
 Imports System.Windows.Forms
 Imports ALVEDOR.Basics
 Imports ALVEDOR.Basics.bnNETDbConn
@@ -13,14 +12,6 @@ Imports Xunit
 Public Class BasicsTests
 
   Private ReadOnly _key As String = "t" & Guid.NewGuid().ToString("N").Substring(0, 12)
-
-  Private Shared Function AppPath() As String
-    Dim dir = New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-    Do Until Directory.Exists(Path.Combine(dir.FullName, "bnwin"))
-      dir = dir.Parent
-    Loop
-    Return Path.Combine(dir.FullName, "bnwin")
-  End Function
 
   Friend Shared Sub Ausführen(ByVal sql As String, ByVal ParamArray werte() As Object)
     Using con As New DBConnect, db As New clsConnDB

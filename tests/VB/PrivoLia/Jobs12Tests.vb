@@ -16,7 +16,6 @@ Public Class Jobs12Tests
   Implements IDisposable
 
   Private ReadOnly _srv As New clsNETAdrSrv
-  Private ReadOnly _appPath As String
   Private ReadOnly _kuerzel As String = "J" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper
   Private WithEvents _privoLia As New clsPrivoLia
   Private WithEvents _tmrMeldungen As New Timer With {.Interval = 100}
@@ -30,15 +29,10 @@ Public Class Jobs12Tests
 
   Public Sub New()
     Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
-    Dim dir = New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-    Do Until Directory.Exists(Path.Combine(dir.FullName, "bnwin"))
-      dir = dir.Parent
-    Loop
-    _appPath = Path.Combine(dir.FullName, "bnwin") & Path.DirectorySeparatorChar
-    _srv.Init(_appPath, "1" & vbTab & "test", False, True)
+    _srv.Init(AppPath, "1" & vbTab & "test", False, True)
     ALVEDOR.Common.bnNETBasis.clsBnNETInit.ResetAppPath()
     ALVEDOR.Common.bnNETBasis.clsBnNETInit.ResetLoginInfo()
-    Assert.True(_privoLia.Init(_appPath, "FIRMA" & vbTab & "ADMIN", False, False, "", False))
+    Assert.True(_privoLia.Init(AppPath, "FIRMA" & vbTab & "ADMIN", False, False, "", False))
     _tmrMeldungen.Start()
   End Sub
 
@@ -300,7 +294,7 @@ Public Class Jobs12Tests
     Try
       ALVEDOR.Common.bnNETBasis.clsBnNETInit.ResetAppPath()
       ALVEDOR.Common.bnNETBasis.clsBnNETInit.ResetLoginInfo()
-      Assert.True(_privoLia.Init(_appPath, "FIRMA" & vbTab & sBenutzer, False, False, "", False))
+      Assert.True(_privoLia.Init(AppPath, "FIRMA" & vbTab & sBenutzer, False, False, "", False))
       Oeffnen()
       Assert.Equal(1, Suchen(_kuerzel, True))
       Assert.Equal(sErlaubt, Zelle(1, "AdrNrGes"))
@@ -338,7 +332,7 @@ Public Class Jobs12Tests
   <Fact>
   Public Sub C4_DoublettenpruefungBeiNeuanlage()
     Dim oGrd As New clsBnNETGrdSrv
-    oGrd.init(_appPath, "1" & vbTab & "test", False, "")
+    oGrd.init(AppPath, "1" & vbTab & "test", False, "")
     Dim sDoubChk As String = oGrd.Lesen("ADRESSDoubChk")
     oGrd.Schreiben("ADRESSDoubChk", enumFeldtyp.As_String, "1")
     Try
@@ -408,7 +402,7 @@ Public Class Jobs12Tests
     oAdr.Update(oAdr(0), Adressen.enuAddressSave.Normal, False)
     BasicsTests.Ausführen("INSERT INTO Rechnung (RechNr, AdrKuerz, ZahlungStatus, BruttoWert, RestBetrag, ZahlBetr, ErstDat) VALUES (?, ?, 0, 2000, 0, 0, ?)", _kuerzel, oAdr(0).AdrNrGes, Today)
     Dim oGrd As New clsBnNETGrdSrv
-    oGrd.init(_appPath, "1" & vbTab & "test", False, "")
+    oGrd.init(AppPath, "1" & vbTab & "test", False, "")
     Dim sInfoBoard As String = oGrd.Lesen("AdrInfoBoard")
     oGrd.Schreiben("AdrInfoBoard", enumFeldtyp.EigeneFelder, "1")
     Try

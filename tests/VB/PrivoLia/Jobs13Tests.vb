@@ -12,19 +12,13 @@ Public Class Jobs13Tests
   Implements IDisposable
 
   Private ReadOnly _srv As New clsNETAdrSrv
-  Private ReadOnly _appPath As String
   Private ReadOnly _adr As New Adressen(_srv)
   Private ReadOnly _host As New clsPrivoLia
   Private _frm As frmPrivoLia
 
   Public Sub New()
     Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
-    Dim dir = New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-    Do Until Directory.Exists(Path.Combine(dir.FullName, "bnwin"))
-      dir = dir.Parent
-    Loop
-    _appPath = Path.Combine(dir.FullName, "bnwin") & Path.DirectorySeparatorChar
-    _srv.Init(_appPath, "1" & vbTab & "test", False, True)
+    _srv.Init(AppPath, "1" & vbTab & "test", False, True)
     _adr.NewAdresse()
     _adr(0).AdrNrA = "J" & Guid.NewGuid().ToString("N").Substring(0, 7).ToUpper
     _adr(0).Name = "Dreizehn GmbH"
@@ -40,7 +34,7 @@ Public Class Jobs13Tests
   Private Function Oeffnen(Optional ByVal sBenutzer As String = "ADMIN") As frmPrivoLia
     ALVEDOR.Common.bnNETBasis.clsBnNETInit.ResetAppPath()
     ALVEDOR.Common.bnNETBasis.clsBnNETInit.ResetLoginInfo()
-    Assert.True(_host.Init(_appPath, "FIRMA" & vbTab & sBenutzer, False, False, "", False))
+    Assert.True(_host.Init(AppPath, "FIRMA" & vbTab & sBenutzer, False, False, "", False))
     _host.AdressVerwaltung(False, _adr(0).AdrNrGes)
     _frm = CType(Warten(Function() Application.OpenForms("frmPrivoLia")), frmPrivoLia)
     Warten(Function() If(_frm.bNoEvents OrElse _frm.oClsAdress.nActiveAddressIndex < 0, Nothing, _frm))
@@ -223,7 +217,7 @@ Public Class Jobs13Tests
   ' discount group of catalogue J13K in the article database.
   Private Sub KostenartenAnlegen()
     Using con As New ALVEDOR.Basics.bnNETDBConnect.DBConnect, db As New ALVEDOR.Basics.bnNETDbConn.clsConnDB
-      con.Init(_appPath, "", False)
+      con.Init(AppPath, "", False)
       db.OpenDatabase(con.GetDBPfad(ALVEDOR.Basics.bnNETDBConnect.DBArten.GrundDaten), 0)
       For n As Integer = 1 To 2
         db.ExecuteSQL("INSERT IGNORE INTO SonderFaktorKostenarten (KostenArt, Bezeichnung, Material, MaterialFaktor, Lohn) VALUES (?, ?, ?, ?, ?)", n, "Kostenart " & n, "0", 1, 0)
@@ -237,7 +231,7 @@ Public Class Jobs13Tests
     KostenartenAnlegen()
     ALVEDOR.Common.bnNETBasis.clsBnNETInit.ResetAppPath()
     ALVEDOR.Common.bnNETBasis.clsBnNETInit.ResetLoginInfo()
-    Assert.True(_host.Init(_appPath, "FIRMA" & vbTab & "ADMIN", False, False, "", False))
+    Assert.True(_host.Init(AppPath, "FIRMA" & vbTab & "ADMIN", False, False, "", False))
     Call New Konditionen(_srv).Update(New Kondition With {.KonditionsNr = 3, .SkontoArt = -1})
     Dim nGeaendert As Integer = -1
     Dim oNachAbc As Object = Nothing

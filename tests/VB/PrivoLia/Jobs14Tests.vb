@@ -17,7 +17,6 @@ Public Class Jobs14Tests
   Implements IDisposable
 
   Private ReadOnly _srv As New clsNETAdrSrv
-  Private ReadOnly _appPath As String
   Private ReadOnly _kuerzel As String = "V" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper
   Private ReadOnly _modulLog As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "log", "Module.log")
   Private WithEvents _privoLia As New clsPrivoLia
@@ -29,15 +28,10 @@ Public Class Jobs14Tests
 
   Public Sub New()
     Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
-    Dim dir = New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-    Do Until Directory.Exists(Path.Combine(dir.FullName, "bnwin"))
-      dir = dir.Parent
-    Loop
-    _appPath = Path.Combine(dir.FullName, "bnwin") & Path.DirectorySeparatorChar
-    _srv.Init(_appPath, "1" & vbTab & "test", False, True)
+    _srv.Init(AppPath, "1" & vbTab & "test", False, True)
     ALVEDOR.Common.bnNETBasis.clsBnNETInit.ResetAppPath()
     ALVEDOR.Common.bnNETBasis.clsBnNETInit.ResetLoginInfo()
-    Assert.True(_privoLia.Init(_appPath, "FIRMA" & vbTab & "ADMIN", False, False, "", False))
+    Assert.True(_privoLia.Init(AppPath, "FIRMA" & vbTab & "ADMIN", False, False, "", False))
     _tmr.Start()
   End Sub
 
@@ -219,7 +213,7 @@ Public Class Jobs14Tests
     Dim sAdr As String = Anlegen("Infoboard KG")
     BasicsTests.Ausführen("INSERT INTO Rechnung (RechNr, AdrKuerz, ZahlungStatus, BruttoWert, ZahlBetr, RestBetrag, ErstDat) VALUES (?, ?, 0, 50, 0, 50, ?)", _kuerzel & "I", sAdr, Today)
     Using oGrd As New clsBnNETGrdSrv
-      oGrd.init(_appPath, "FIRMA" & vbTab & "ADMIN", False, "")
+      oGrd.init(AppPath, "FIRMA" & vbTab & "ADMIN", False, "")
       Dim sAlt As String = oGrd.Lesen("AdrInfoBoard")
       oGrd.Schreiben("AdrInfoBoard", bnNETXMLSrv.enumFeldtyp.EigeneFelder, "1")
       Try
@@ -381,7 +375,7 @@ Public Class Jobs14Tests
   Public Sub O_OptionenSchreibenGrunddaten()
     Oeffnen(Anlegen("Optionen KG"))
     Using oGrd As New clsBnNETGrdSrv
-      oGrd.init(_appPath, "FIRMA" & vbTab & "ADMIN", False, "")
+      oGrd.init(AppPath, "FIRMA" & vbTab & "ADMIN", False, "")
       Dim sAlt As String = oGrd.Lesen("AdrInfoBoard")
       Try
         _dialogName = "frmOptions"
@@ -408,7 +402,7 @@ Public Class Jobs14Tests
     Try
       ALVEDOR.Common.bnNETBasis.clsBnNETInit.ResetAppPath()
       ALVEDOR.Common.bnNETBasis.clsBnNETInit.ResetLoginInfo()
-      Assert.True(_privoLia.Init(_appPath, "FIRMA" & vbTab & sBenutzer, False, False, "", False))
+      Assert.True(_privoLia.Init(AppPath, "FIRMA" & vbTab & sBenutzer, False, False, "", False))
       Oeffnen(sAdr)
       Dim aFrei() As Boolean = Nothing
       _dialogName = "frmOptions"
@@ -514,7 +508,7 @@ Public Class Jobs14Tests
     Dim nLog As Integer = ModulLogZeilen()
     Menue("mnuToolsTomTom")
     Using oGrd As New clsBnNETGrdSrv
-      oGrd.init(_appPath, "FIRMA" & vbTab & "ADMIN", False, "")
+      oGrd.init(AppPath, "FIRMA" & vbTab & "ADMIN", False, "")
       Dim sAlt As String = oGrd.Lesen("GLOBAL_FIRMA")
       oGrd.Schreiben("GLOBAL_FIRMA", bnNETXMLSrv.enumFeldtyp.adrNrGes, sFirma & ";X")
       Try

@@ -180,12 +180,8 @@ Public Class BnNETBasisTests
 
     <Fact>
     Public Sub KorrBenutzer_liefert_die_Personalnummer_zum_Kuerzel()
-        Dim dir As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-        Do Until Directory.Exists(Path.Combine(dir.FullName, "bnwin"))
-            dir = dir.Parent
-        Loop
         clsBnNETInit.ResetAppPath()
-        clsBnNETInit.AppPath = Path.Combine(dir.FullName, "bnwin") & Path.DirectorySeparatorChar
+        clsBnNETInit.AppPath = AppPath
         Dim oDB As New ALVEDOR.Basics.bnNETDbConn.clsConnDB
         Using oCon As New ALVEDOR.Basics.bnNETDBConnect.DBConnect
             oCon.Init(clsBnNETInit.AppPath, clsBnNETInit.LoginInfo, False)

@@ -8,14 +8,10 @@ Friend Class clsTextEditor
 
     Public Event TextBearbeitet(ByVal sText As String, ByVal bSave As Boolean)
 
-    Private sAppPath As String = ""
-    Private sLoginInfo As String = ""
-    Private bEigeneGrundDaten As Boolean
-
+    ''' <summary>
+    ''' The editor needs nothing of the session; the call is taken as the callers make it.
+    ''' </summary>
     Friend Sub Init(ByVal AppPath As String, ByVal LoginInfo As String, ByVal EigeneGrundDaten As Boolean)
-        sAppPath = AppPath
-        sLoginInfo = LoginInfo
-        bEigeneGrundDaten = EigeneGrundDaten
     End Sub
 
     ''' <summary>

@@ -45,7 +45,6 @@ namespace ADODB
         public string ConnectionString { get; set; }
         public CursorLocationEnum CursorLocation { get; set; }
         public Properties Properties { get; } = new Properties();
-        public int State { get { return _connectionString == null ? 0 : 1; } }
 
         public void Open()
         {

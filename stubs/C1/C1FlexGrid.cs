@@ -78,7 +78,6 @@ namespace C1.Win.C1FlexGrid
         public Control Editor { get { return editor; } }
         public int MouseRow { get { return mouseRow; } }
         public int MouseCol { get { return mouseCol; } }
-        public int TopRow { get { return topRow; } set { topRow = Math.Max(Rows.Fixed, Math.Min(value, Rows.Count - 1)); LayoutChanged(); } }
         public int LeftCol { get { return leftCol; } }
         public int RightCol { get { int c = leftCol, x = FixedWidth(); while (c < Cols.Count - 1 && x + Cols[c].WidthDisplay < DataWidth) x += Cols[c++].WidthDisplay; return c; } }
         public int BottomRow { get { int r = topRow, y = FixedHeight(); while (r < Rows.Count - 1 && y + Rows[r].HeightDisplay < DataHeight) y += Rows[r++].HeightDisplay; return r; } }

@@ -93,7 +93,7 @@ namespace Microsoft.Exchange.WebServices.Data
             return Mailbox().Sync(syncState, maxChangesReturned);
         }
 
-        public FindItemsResults<Item> FindItems(WellKnownFolderName parentFolderName, SearchFilter searchFilter, ViewBase view)
+        public FindItemsResults<Item> FindItems(WellKnownFolderName parentFolderName, SearchFilter searchFilter, ItemView view)
         {
             var results = new FindItemsResults<Item>();
             foreach (var stored in Mailbox().All().Where(i => searchFilter == null || searchFilter.Matches(i)).Take(view.PageSize))
@@ -238,17 +238,12 @@ namespace Microsoft.Exchange.WebServices.Data
         public BodyType? RequestedBodyType { get; set; }
     }
 
-    public abstract class ViewBase
-    {
-        internal abstract int PageSize { get; }
-    }
-
-    public class ItemView : ViewBase
+    public class ItemView
     {
         private readonly int _pageSize;
         public ItemView(int pageSize) { _pageSize = pageSize; }
         public PropertySet PropertySet { get; set; }
-        internal override int PageSize => _pageSize;
+        internal int PageSize => _pageSize;
     }
 
     public abstract class SearchFilter

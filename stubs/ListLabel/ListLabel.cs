@@ -13,12 +13,12 @@ using System.Text;
 
 namespace combit.ListLabel24
 {
-    public enum LlProject { List = 1, Label = 2, Card = 3 }
-    public enum LlPrintMode { Normal = 0, Export = 1, Preview = 2 }
-    public enum LlBoxType { None = 0, Normal = 1, BridgeMeter = 2 }
+    public enum LlProject { List = 1, Label = 2 }
+    public enum LlPrintMode { Export = 1, Preview = 2 }
+    public enum LlBoxType { None = 0, BridgeMeter = 2 }
     public enum LlPrinterConfiguration { Save = 1, Restore = 2 }
     public enum LlExtensionType { Export = 1 }
-    [Flags] public enum LlFieldType { Text = 1, Numeric = 2, Date = 4 }
+    public enum LlFieldType { }
     public enum LlOption { HelpAvailable = 201, OnlyOneTable = 202, NewExpressions = 203, SortVariables = 204, Supervisor = 205, SupportPageBreak = 206 }
     public enum LlOptionString { }
     public enum LlPrintOption { StartPage = 1, FirstPage = 5, LastPage = 6, Copies = 14, CopiesSupported = 15 }

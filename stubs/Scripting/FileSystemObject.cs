@@ -1,11 +1,9 @@
 // Stand-in for the Windows Scripting Runtime's FileSystemObject (Scripting, scrrun.dll over COM, not to be
-// had): GetSpecialFolder gives the folder of this machine, without a trailing separator as scrrun does.
-using System;
-using System.IO;
+// had): GetSpecialFolder gives this machine's temporary folder (the one folder asked for), without a trailing separator as scrrun does.
 
 namespace Scripting
 {
-    public enum SpecialFolderConst { WindowsFolder = 0, SystemFolder = 1, TemporaryFolder = 2 }
+    public enum SpecialFolderConst { TemporaryFolder = 2 }
 
     public class Folder
     {
@@ -17,12 +15,7 @@ namespace Scripting
     {
         public Folder GetSpecialFolder(SpecialFolderConst folder)
         {
-            switch (folder)
-            {
-                case SpecialFolderConst.WindowsFolder: return new Folder(Environment.GetFolderPath(Environment.SpecialFolder.Windows));
-                case SpecialFolderConst.SystemFolder: return new Folder(Environment.SystemDirectory);
-                default: return new Folder(System.IO.Path.GetTempPath());
-            }
+            return new Folder(System.IO.Path.GetTempPath());
         }
     }
 }

@@ -27,7 +27,6 @@ Namespace Controls.bnNETForm
             Help = 0
             bnHelp = 0
             Options = 1
-            Info = 2
         End Enum
 
         Public Enum enuStatusProgress
@@ -184,13 +183,11 @@ Namespace Controls.bnNETForm
             RaiseEvent bnButtonClicked(enuButton.Options)
         End Sub
 
-        ' The owner names its assembly and author; the form shows them.
+        ' The owner names its assembly and author; the program-info dialog shows them.
         Private Sub btnInfo_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnInfo.Click
             Dim oArgs As New AssemblyInfoEventArgs With {.AusführendeAssembly = [GetType]().Assembly}
             RaiseEvent bnAssemblyInfoAnzeigen(Me, oArgs)
-            Dim oName As System.Reflection.AssemblyName = oArgs.AusführendeAssembly.GetName()
-            MessageBox.Show(oName.Name & vbNewLine & "Version " & oName.Version.ToString() & vbNewLine & oArgs.Autor,
-                            Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Call New ALVEDOR.Common.bnNETBasis.clsBnNETAssemblyInfo().ShowAssemblyInfo(oArgs.AusführendeAssembly, oArgs.Autor)
         End Sub
 
         ''' <summary>

@@ -20,24 +20,10 @@ Public Class clsSollRAZermitteln : Implements IDisposable
     Private _mOInit As clsBnNETInit
 
     ''' <summary>
-    ''' Blocks of the day last processed by CheckeWoTag, kept for the holiday pause calculation.
-    ''' </summary>
-    Private _sRsGlobalVon1 As String = ""
-    Private _sRsGlobalVon2 As String = ""
-    Private _sRsGlobalVon3 As String = ""
-    Private _sRsGlobalBis1 As String = ""
-    Private _sRsGlobalBis2 As String = ""
-    Private _sRsGlobalBis3 As String = ""
-
-    ''' <summary>
-    ''' Requested start and end time for TagesStundenBerechnung; the start is reset to 0 once
-    ''' used.
+    ''' Requested start time for TagesStundenBerechnung; it is reset to 0 once used.
     ''' </summary>
     Private _globalStartStd As Integer = 0
     Private _globalStartMin As Integer = 0
-    Private _globalEndeStd As Integer = 0
-    Private _globalEndeMin As Integer = 0
-    Private _globalEndeSek As Integer = 0
 
     ''' <summary>
     ''' Returns the target hours, and the same number in rueckgabeStunden. -1 means the employee
@@ -225,14 +211,9 @@ Public Class clsSollRAZermitteln : Implements IDisposable
 
         siRueckgabeDiff = 0
         Dim dtFuerTestDatum As Date = vonZeit
-        ' The start time limits the first day inside TagesStundenBerechnung. The end values
-        ' are only read there for the 23:59:33 marker.
+        ' The start time limits the first day inside TagesStundenBerechnung.
         _globalStartStd = vonZeit.Hour
         _globalStartMin = vonZeit.Minute
-
-        _globalEndeStd = bisZeit.Hour
-        _globalEndeMin = bisZeit.Minute
-        _globalEndeSek = bisZeit.Second
 
         ' The counter keeps vonZeit's time of day, so the last date only counts when bisZeit's
         ' time is not earlier. For example, a range from Monday 08:00 to Wednesday 07:00
@@ -244,9 +225,9 @@ Public Class clsSollRAZermitteln : Implements IDisposable
             ' The requested start only limits the first day.
             _globalStartStd = 0
             _globalStartMin = 0
-            ' The holiday check must come after CheckeWoTag. It reduces that day's total and
-            ' takes its pause blocks from the fields CheckeWoTag has just filled.
-            Call CheckeObWoTagIstFeiertag(dtFuerTestDatum, siTagesStunden)
+            ' The holiday check must come after CheckeWoTag. It reduces that day's total, on the
+            ' first day only from the requested start on.
+            Call CheckeObWoTagIstFeiertag(dtFuerTestDatum, siTagesStunden, If(dtFuerTestDatum = vonZeit, vonZeit.Hour * 60 + vonZeit.Minute, 0))
 
             dtFuerTestDatum = dtFuerTestDatum.AddDays(1)
             siRueckgabeDiff = siRueckgabeDiff + siTagesStunden
@@ -344,7 +325,7 @@ Public Class clsSollRAZermitteln : Implements IDisposable
                     dtTempBisZeit = vonZeit
                     Call BisTmpdatumZusammenstellen(dtTempBisZeit, sRSbis1, sRSbis2, sRSbis3)
                     Call ZeitraumNurEinTag(vonZeit, dtTempBisZeit, siTagesStundenVonZeitTeil)
-                    ' Skips the whole-day calculation and the holiday check for this day.
+                    ' Skips the whole-day calculation; ZeitraumNurEinTag takes off a holiday.
                     GoTo WeiterMitGanzemTag
                 End If
             End If
@@ -366,8 +347,8 @@ Public Class clsSollRAZermitteln : Implements IDisposable
             End If
 
             Call CheckeWoTag(oTageszaehler, siTagesStundenVonZeitTeil)
-            ' Same order as in diff_rechnen. The partial first and last days jump past this
-            ' pair, so no holiday reduction is ever applied to them.
+            ' Same order as in diff_rechnen. The partial first and last days get their holiday
+            ' reduction in ZeitraumNurEinTag.
             Call CheckeObWoTagIstFeiertag(dtRechenStartZeit, siTagesStundenVonZeitTeil)
 
 WeiterMitGanzemTag:
@@ -502,7 +483,7 @@ WeiterMitGanzemTag:
 
     ''' <summary>
     ''' Hours between von and bis on the weekday of vonZeit. Depending on the case, the range is
-    ''' clipped to the schedule; breaks are then subtracted.
+    ''' clipped to the schedule; breaks and a holiday are then subtracted.
     ''' </summary>
     Private Sub ZeitraumNurEinTag(vonZeit As Date, bisZeit As Date, ByRef siRueckgabeDiff As Single)
 
@@ -753,14 +734,19 @@ WeiterRechnen:
             ' to 23:59 is 899 minutes, plus 1 gives 900, which is 15 hours before the pause.
             temp = temp + 1
         End If
-        ' A stop before the start still yields a positive duration.
+        ' A stop before the start (a range outside the schedule's blocks) gives 0 hours.
         If temp < 0 Then
-            temp = temp * (-1)
+            siRueckgabeDiff = 0
+            Exit Sub
         End If
 
 
         ' Umrechnen der Differenz von Minuten in Stunden
         siRueckgabeDiff = CSng(Math.Round((temp - siPauseMinuten) / 60, 2))
+
+        ' A holiday takes off its part of the counted range.
+        Dim iStartMinute As Integer = dtRechenStartZeit.Hour * 60 + dtRechenStartZeit.Minute
+        Call CheckeObWoTagIstFeiertag(vonZeit, siRueckgabeDiff, iStartMinute, iStartMinute + temp)
 
     End Sub
 
@@ -896,8 +882,8 @@ WeiterRechnen:
         End If
 
         ' Hol die Stufe, auf der der aktuelle "von" Wert steht
-        If sVonZeit < sRSbis3 And sRSbis3 <> "00:00" Then startTeil2 = 3
-        If sVonZeit < sRSbis2 And sRSbis2 <> "00:00" Then startTeil2 = 2
+        If sVonZeit <= sRSbis3 And sRSbis3 <> "00:00" Then startTeil2 = 3
+        If sVonZeit <= sRSbis2 And sRSbis2 <> "00:00" Then startTeil2 = 2
         If sVonZeit <= sRSbis1 And sRSbis1 <> "00:00" Then startTeil2 = 1
 
         ' Hol die Stufe, bei der der aktuelle "bis" Wert steht
@@ -969,17 +955,6 @@ WeiterRechnen:
                 Call StartEndeZeitFeststellen(oWeekDay, sZeitVon1, sZeitVon2, sZeitVon3, sZeitBis1, sZeitBis2, sZeitBis3)
                 Call TagesStundenBerechnung(siTagessumme, sZeitVon1, sZeitBis1, sZeitVon2, sZeitBis2, sZeitVon3, sZeitBis3)
         End Select
-
-        ' These fields keep the blocks of the weekday last handled here.
-        ' CheckeObWoTagIstFeiertag reads them through GgfPausenZuAbZaehlen, so CheckeWoTag
-        ' must run for the same day before the holiday check.
-        _sRsGlobalVon1 = sZeitVon1
-        _sRsGlobalVon2 = sZeitVon2
-        _sRsGlobalVon3 = sZeitVon3
-
-        _sRsGlobalBis1 = sZeitBis1
-        _sRsGlobalBis2 = sZeitBis2
-        _sRsGlobalBis3 = sZeitBis3
 
     End Sub
 
@@ -1079,7 +1054,6 @@ WeiterRechnen:
         Dim siMinVon As Integer = Val(sMinVon)
         Dim siStdBis As Integer = Val(sStdBis)
         Dim siMinBis As Integer = Val(sMinBis)
-        Dim tempVonStd = siStdVon
 
         ' A requested start time replaces the start of block 1, so the first day is counted
         ' from that time. diff_rechnen resets the fields after the first day, which keeps the
@@ -1127,9 +1101,10 @@ WeiterRechnen:
             siMinVon = Val(sMinVon)
             siStdBis = Val(sStdBis)
             siMinBis = Val(sMinBis)
+            Call StartSchneidetBlock(siStdVon, siMinVon)
 
             ' Berechnung für den zweiten Zeitabschnitt
-            siTagessumme = siTagessumme + CSng((siStdBis * 60 + siMinBis - (siStdVon * 60 + siMinVon)) / 60)
+            siTagessumme = siTagessumme + Math.Max(0!, CSng((siStdBis * 60 + siMinBis - (siStdVon * 60 + siMinVon)) / 60))
         End If
 
         If sRSvon3 = "" Or sRSbis3 = "" Then Exit Sub
@@ -1150,23 +1125,10 @@ WeiterRechnen:
         siMinVon = Val(sMinVon)
         siStdBis = Val(sStdBis)
         siMinBis = Val(sMinBis)
+        Call StartSchneidetBlock(siStdVon, siMinVon)
 
         ' Berechnung für den dritten Zeitabschnitt
-        siTagessumme = siTagessumme + CSng((siStdBis * 60 + siMinBis - (siStdVon * 60 + siMinVon)) / 60)
-
-
-        ' When the requested start hour lies after the hour block 1 starts, the sum is
-        ' replaced by one span from the requested start to the block-3 end, or to 24:00 if the
-        ' range end carries the 23:59:33 marker. Gaps between blocks are then not deducted.
-        ' This point is only reached when block 3 is used.
-        If _globalStartStd > tempVonStd Then
-            If _globalEndeStd = 23 And _globalEndeMin = 59 And _globalEndeSek = 33 Then
-                siStdBis = 24
-                siMinBis = 0
-
-            End If
-            siTagessumme = (siStdBis * 60 + siMinBis - (_globalStartStd * 60 + _globalStartMin)) / 60
-        End If
+        siTagessumme = siTagessumme + Math.Max(0!, CSng((siStdBis * 60 + siMinBis - (siStdVon * 60 + siMinVon)) / 60))
 
         _globalStartStd = 0
         _globalStartMin = 0
@@ -1176,10 +1138,22 @@ WeiterRechnen:
     End Sub
 
     ''' <summary>
-    ''' Reduces a day's hours by the time of a FeierTage row. Days without hours skip the
-    ''' lookup.
+    ''' A requested start later than the start of block 2 or 3 cuts that block; the breaks before
+    ''' it stay deducted.
     ''' </summary>
-    Private Sub CheckeObWoTagIstFeiertag(startZeit As Date, ByRef siTagessumme As Single)
+    Private Sub StartSchneidetBlock(ByRef siStdVon As Integer, ByRef siMinVon As Integer)
+        If _globalStartStd * 60 + _globalStartMin > siStdVon * 60 + siMinVon Then
+            siStdVon = _globalStartStd
+            siMinVon = _globalStartMin
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Reduces a day's hours by the part of a FeierTage row that lies in the day's blocks and
+    ''' in the counted range (minutes from midnight, default the whole day). Days without hours
+    ''' skip the lookup.
+    ''' </summary>
+    Private Sub CheckeObWoTagIstFeiertag(startZeit As Date, ByRef siTagessumme As Single, Optional iAbMinute As Integer = 0, Optional iBisMinute As Integer = 1440)
 
         If CDec(siTagessumme) = 0 Then
             Exit Sub
@@ -1208,11 +1182,12 @@ WeiterRechnen:
             Dim dtArbeitsFeldVonUhrzeit As Date = _rsFeierTage.Field("vonUhrzeit")
             Dim dtArbeitsFeldBisUhrzeit As Date = _rsFeierTage.Field("bisUhrzeit")
 
-            ' diff berechnung
-            siTeilFtStdAnzahl = DateDiff(DateInterval.Minute, dtArbeitsFeldVonUhrzeit, dtArbeitsFeldBisUhrzeit)
+            ' diff berechnung, in minutes from the day's midnight
+            Dim iFtVon As Integer = dtArbeitsFeldVonUhrzeit.Hour * 60 + dtArbeitsFeldVonUhrzeit.Minute
+            Dim iFtBis As Integer = iFtVon + DateDiff(DateInterval.Minute, dtArbeitsFeldVonUhrzeit, dtArbeitsFeldBisUhrzeit)
 
             ' Jetzt die Pausen abziehen
-            Call GgfPausenZuAbZaehlen(siTeilFtStdAnzahl, dtArbeitsFeldVonUhrzeit, dtArbeitsFeldBisUhrzeit)
+            Call GgfPausenZuAbZaehlen(siTeilFtStdAnzahl, startZeit, Math.Max(iFtVon, iAbMinute), Math.Min(iFtBis, iBisMinute))
 
             ' umrechnen in Stunden
             siTeilFtStdAnzahl = siTeilFtStdAnzahl / 60
@@ -1227,20 +1202,20 @@ WeiterRechnen:
 
     End Sub
     ''' <summary>
-    ''' Breaks come from the day blocks last stored by CheckeWoTag, not from this date's own
-    ''' lookup.
+    ''' The minutes from iVon to iBis (from midnight) that lie in the blocks of dtTag's weekday;
+    ''' breaks and the time outside the blocks are left out.
     ''' </summary>
-    Private Sub GgfPausenZuAbZaehlen(ByRef siTeilFtStdAnzahl As Single, dtArbeitsFeldVonUhrzeit As Date, dtArbeitsFeldBisUhrzeit As Date)
+    Private Sub GgfPausenZuAbZaehlen(ByRef siTeilFtStdAnzahl As Single, dtTag As Date, iVon As Integer, iBis As Integer)
 
-        ' Ermittelte Soll-Zeit umbuchen
-        Dim siGsp As Single = siTeilFtStdAnzahl
+        Dim sVon(2), sBis(2) As String
+        Call StartEndeZeitFeststellen(dtTag.DayOfWeek, sVon(0), sVon(1), sVon(2), sBis(0), sBis(1), sBis(2))
 
-        ' Ermittle die Pausen
-        Dim siPausenZeit As Single = 0
-
-        Call PauseZeitenFeststellen(siPausenZeit, dtArbeitsFeldVonUhrzeit, dtArbeitsFeldBisUhrzeit, _sRsGlobalVon1, _sRsGlobalVon2, _sRsGlobalVon3, _sRsGlobalBis1, _sRsGlobalBis2, _sRsGlobalBis3)
-
-        siTeilFtStdAnzahl = siGsp - siPausenZeit
+        siTeilFtStdAnzahl = 0
+        For i As Integer = 0 To 2
+            Dim iBlockVon As Integer = Math.Max(iVon, Val(Left(sVon(i), 2)) * 60 + Val(Mid(sVon(i), 4, 2)))
+            Dim iBlockBis As Integer = Math.Min(iBis, Val(Left(sBis(i), 2)) * 60 + Val(Mid(sBis(i), 4, 2)))
+            If iBlockBis > iBlockVon Then siTeilFtStdAnzahl += iBlockBis - iBlockVon
+        Next
     End Sub
 
 
@@ -1341,8 +1316,8 @@ WeiterRechnen:
 
     ''' <summary>
     ''' Returns "OK" with the first block's start and the end of the last used block for
-    ''' vonTag's weekday, and "" on any failure. Only fkRegelarbeitszeit is used here, without
-    ''' the PersonalBewertung history.
+    ''' vonTag's weekday, and "" on any failure. The schedule is taken as in ermittleRAZ: from the
+    ''' PersonalBewertung history valid at vonTag, else fkRegelarbeitszeit.
     ''' </summary>
     Public Function ErmittleRaZanfangUndEnde(vonTag As Date, iMonteur As Integer, ByRef rueckgabeAnfangUhrzeit As String, ByRef rueckgabeEndeUhrzeit As String) As String
 
@@ -1372,6 +1347,8 @@ WeiterRechnen:
         End If
 
         iRAZid = Val(_rsPers.Field("fkRegelarbeitszeit"))
+        Dim iTabRaz As Integer = 0
+        If holeAktuRazID(iMonteur, vonTag, iTabRaz) = "OK" Then iRAZid = iTabRaz
 
         If iRAZid < 1 Then
             Return ""

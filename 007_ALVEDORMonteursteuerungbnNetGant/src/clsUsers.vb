@@ -895,7 +895,8 @@ Public Class clsUsers
     End Function
 
     ''' <summary>
-    ''' Sets PersNr and PersArt on the row whose ID equals TerminItemKey. The overlap prompt
+    ''' Sets PersNr and PersArt on the row whose ID equals TerminItemKey; the overlap check and
+    ''' the time account (Art 1) take that row's appointment (fkTerminID). The overlap prompt
     ''' here ignores bohneMSGBoxenService and makes no rights check; private appointments only hide
     ''' title and times. Art must be numeric, since CDbl is applied to it.
     ''' </summary>
@@ -912,48 +913,6 @@ Public Class clsUsers
         Dim sDBPath As String
         Dim DBProvider As ALVEDOR.Basics.bnNETDBConnect.DBConnect
 
-        If Not ohneMSGBoxen Then
-            Dim objTermine As New clsTermine
-            Dim objTermin As New clsTermin
-            ' CInt throws for a non-numeric key, while the SQL below uses Val, which turns a
-            ' non-numeric key into 0.
-            objTermin.TerminID = CInt(TerminItemKey)
-            objTermine.Init(modDefaultDim.AppPath, modDefaultDim.LoginInfo, ALVEDOR.Common.bnNETBasis.clsBnNETInit.EigeneGrundDaten, modDefaultDim.DemoVersion)
-            objTermine.Find(objTermin)
-            If objTermine.Count > 0 Then
-                If objTermine(0).TerminBis > Today Then
-                    Dim objUeberschneidungen As New clsTermine
-                    objUeberschneidungen.Init(modDefaultDim.AppPath, modDefaultDim.LoginInfo, ALVEDOR.Common.bnNETBasis.clsBnNETInit.EigeneGrundDaten, modDefaultDim.DemoVersion)
-                    objUeberschneidungen.FindUeberschneidungen(objTermine(0).TerminVon.AddMinutes(1), objTermine(0).TerminBis.AddMinutes(-1), objTermin.TerminID)
-                    If objUeberschneidungen.Count > 0 Then
-                        Dim iTermin As Integer
-                        For iTermin = 0 To objUeberschneidungen.Count - 1
-                            Dim iUser As Integer
-                            For iUser = 0 To objUeberschneidungen(iTermin).oUsers.Count - 1
-                                If PersNr = objUeberschneidungen(iTermin).oUsers(iUser).PersNr Then
-                                    If Not objUeberschneidungen(iTermin).Privat Then
-                                        If MsgBox("Beim Monteur " & objUeberschneidungen(iTermin).oUsers(iUser).PersName & " mit der Personalnummer " & objUeberschneidungen(iTermin).oUsers(iUser).PersNr & " kommt es in diesem Zeitraum zu einer Terminüberschneidung mit dem Termin: " & objUeberschneidungen(iTermin).Kurzbezeichnung & " Von: " & objUeberschneidungen(iTermin).TerminVon & " Bis: " & objUeberschneidungen(iTermin).TerminBis & vbCrLf & "Wollen Sie den Termin für diesen Teilnehmer trotzdem speichern?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
-                                            SaveAnzeige = False
-                                            Exit Function
-                                        End If
-                                    Else
-                                        If MsgBox("Beim Monteur " & objUeberschneidungen(iTermin).oUsers(iUser).PersName & " mit der Personalnummer " & objUeberschneidungen(iTermin).oUsers(iUser).PersNr & " kommt es in diesem Zeitraum zu einer Terminüberschneidung" & vbCrLf & "Wollen Sie den Termin für diesen Teilnehmer trotzdem speichern?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
-                                            SaveAnzeige = False
-                                            Exit Function
-                                        End If
-                                    End If
-                                End If
-                            Next
-                        Next
-                    End If
-                End If
-            End If
-            ohneMSGBoxen = False
-        End If
-
-        ' Art 1 adds to the appointment's time account before the row is edited, as in the other
-        ' save paths.
-        If CDbl(Art) = 1 Then RAZ(CInt(TerminItemKey), PersNr)
         objPersons = New clsUsers
         objPerson = New clsUser
         dbRSUser = New ALVEDOR.Basics.bnNETDbConn.clsConnRS
@@ -971,6 +930,52 @@ Public Class clsUsers
         End Try
         dbRSUser.Database = dbDBUser
         dbRSUser.SQL(sSQL, "save", lDBError)
+        ' TerminItemKey is the participant row's ID; the overlap check and the time account take
+        ' the row's own appointment.
+        Dim iTerminID As Integer = CInt(dbRSUser.Field("fkTerminID"))
+
+        If Not ohneMSGBoxen Then
+            Dim objTermine As New clsTermine
+            Dim objTermin As New clsTermin
+            objTermin.TerminID = iTerminID
+            objTermine.Init(modDefaultDim.AppPath, modDefaultDim.LoginInfo, ALVEDOR.Common.bnNETBasis.clsBnNETInit.EigeneGrundDaten, modDefaultDim.DemoVersion)
+            objTermine.Find(objTermin)
+            If objTermine.Count > 0 Then
+                If objTermine(0).TerminBis > Today Then
+                    Dim objUeberschneidungen As New clsTermine
+                    objUeberschneidungen.Init(modDefaultDim.AppPath, modDefaultDim.LoginInfo, ALVEDOR.Common.bnNETBasis.clsBnNETInit.EigeneGrundDaten, modDefaultDim.DemoVersion)
+                    objUeberschneidungen.FindUeberschneidungen(objTermine(0).TerminVon.AddMinutes(1), objTermine(0).TerminBis.AddMinutes(-1), objTermin.TerminID)
+                    If objUeberschneidungen.Count > 0 Then
+                        Dim iTermin As Integer
+                        For iTermin = 0 To objUeberschneidungen.Count - 1
+                            Dim iUser As Integer
+                            For iUser = 0 To objUeberschneidungen(iTermin).oUsers.Count - 1
+                                If PersNr = objUeberschneidungen(iTermin).oUsers(iUser).PersNr Then
+                                    If Not objUeberschneidungen(iTermin).Privat Then
+                                        If MsgBox("Beim Monteur " & objUeberschneidungen(iTermin).oUsers(iUser).PersName & " mit der Personalnummer " & objUeberschneidungen(iTermin).oUsers(iUser).PersNr & " kommt es in diesem Zeitraum zu einer Terminüberschneidung mit dem Termin: " & objUeberschneidungen(iTermin).Kurzbezeichnung & " Von: " & objUeberschneidungen(iTermin).TerminVon & " Bis: " & objUeberschneidungen(iTermin).TerminBis & vbCrLf & "Wollen Sie den Termin für diesen Teilnehmer trotzdem speichern?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
+                                            SaveAnzeige = False
+                                            dbDBUser.Dispose()
+                                            Exit Function
+                                        End If
+                                    Else
+                                        If MsgBox("Beim Monteur " & objUeberschneidungen(iTermin).oUsers(iUser).PersName & " mit der Personalnummer " & objUeberschneidungen(iTermin).oUsers(iUser).PersNr & " kommt es in diesem Zeitraum zu einer Terminüberschneidung" & vbCrLf & "Wollen Sie den Termin für diesen Teilnehmer trotzdem speichern?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
+                                            SaveAnzeige = False
+                                            dbDBUser.Dispose()
+                                            Exit Function
+                                        End If
+                                    End If
+                                End If
+                            Next
+                        Next
+                    End If
+                End If
+            End If
+            ohneMSGBoxen = False
+        End If
+
+        ' Art 1 adds to the appointment's time account before the row is edited, as in the other
+        ' save paths.
+        If CDbl(Art) = 1 Then RAZ(iTerminID, PersNr)
         modSaveType = "6"
         If modSaveType = "6" Then
             dbRSUser.Edit()
@@ -1155,10 +1160,8 @@ Public Class clsUsers
             ObjSollRazZerm.ermittleRAZ(dbRSFind.Field("TerminVon"), dbRSFind.Field("TerminBis"), PersNR, fRaz, sGeloeschteIDs, lUseFoEx)
             'Raz speichern
             dbRSFind.Edit()
-            ' Integer plus Single gives a Single: a stored 3 plus fRaz 1.5 gives 4.5, and what is
-            ' kept depends on the column type. CInt first rounds the stored value with banker's
-            ' rounding, e.g. 2.5 becomes 2.
-            dbRSFind.Field("RAZ") = CInt(dbRSFind.Field("RAZ")) + fRaz
+            ' The stored value is added unrounded: a stored 3.5 plus fRaz 3.5 gives 7.
+            dbRSFind.Field("RAZ") = CSng(dbRSFind.Field("RAZ")) + fRaz
             dbRSFind.Update()
         End If
 

@@ -558,7 +558,7 @@ Public Class clsTermin
                             Dim Stringname As String = ""
 
                             s3login.Init(AppPath, LoginInfo, ALVEDOR.Common.bnNETBasis.clsBnNETInit.EigeneGrundDaten)
-                            s3login.ermittleRAZ(rs.Field("TerminVon"), rs.Field("TerminBis"), intPersNr, strIstZeit, Stringname)
+                            s3login.ermittleRAZ(rs.Field("TerminVon"), rs.Field("TerminBis"), intPersNr, strIstZeit, Stringname, "")
 
                             ' Inside the getter, IstZeit names the return value, not the property,
                             ' so this adds without recursion. It starts at 0 on each read. For
@@ -654,7 +654,7 @@ Public Class clsTermin
                             Dim Stringname As String = ""
 
                             s3login.Init(AppPath, LoginInfo, ALVEDOR.Common.bnNETBasis.clsBnNETInit.EigeneGrundDaten)
-                            s3login.ermittleRAZ(rs.Field("TerminVon"), rs.Field("TerminBis"), intPersNr, strIstZeit, Stringname)
+                            s3login.ermittleRAZ(rs.Field("TerminVon"), rs.Field("TerminBis"), intPersNr, strIstZeit, Stringname, "")
 
                             ' As in IstZeit, the name refers to the return value, which starts at
                             ' 0 on each read.

@@ -175,18 +175,36 @@ Public Class GanttTests
         Assert.Equal(6.0!, x.SollZeit, 2)
     End Sub
 
-    <Fact>
-    Public Sub IstZeit_AusRegelarbeitszeit()
+    ''' <summary>Fitter PERS works Mondays 07:00-12:00 and 12:30-16:00.</summary>
+    Private Sub Monteur()
         Sql("INSERT INTO RegelArbeitsZeit (ID, MonVon1, MonBis1, MonVon2, MonBis2, MonVon3, MonBis3) VALUES (@p0, '07:00', '12:00', '12:30', '16:00', '00:00', '00:00')", PERS)
         Sql("INSERT INTO Personal (PersonalNr, Name, fkRegelarbeitszeit) VALUES (@p0, 'GanttTest Monteur', @p0)", PERS)
+    End Sub
+
+    <Fact>
+    Public Sub IstZeit_AusRegelarbeitszeit()
+        Monteur()
         Dim x = Anlegen("Ist", TAG.AddHours(9), TAG.AddHours(15), CStr(PERS))
-        Dim y = Anlegen("Ist2", TAG.AddDays(7).AddHours(7), TAG.AddDays(7).AddHours(12), CStr(PERS))
+        Dim y = Anlegen("Ist2", #3/2/2020 7:00 AM#, #3/2/2020 12:00 PM#, CStr(PERS))
         Sql("UPDATE MontStrgTermine SET TypNr = 'GT-P1' WHERE TerminID IN (@p0, @p1)", x.TerminID, y.TerminID)
         Sql("UPDATE MontStrgPers SET PersArt = 1 WHERE fkTerminID IN (@p0, @p1)", x.TerminID, y.TerminID)
         x.TypNr = "GT-P1"
-        ' Each appointment of the order counts its whole scheduled day from its own start:
-        ' 09:00-12:00 and 12:30-16:00 on the first, 07:00-12:00 and 12:30-16:00 on the second.
-        Assert.Equal(6.5! + 8.5!, x.IstZeit, 2)
+        ' Each appointment of the order counts its own period: 09:00-15:00 less the break, and
+        ' 07:00-12:00 of the one that lies in the past.
+        Assert.Equal(5.5! + 5.0!, x.IstZeit, 2)
+        Assert.Equal(5.0!, x.IstZeitAktuell, 2)
+    End Sub
+
+    <Fact>
+    Public Sub Teilnehmer_SaveAnzeigeAlsMonteur_RAZDesEigenenTermins()
+        Monteur()
+        Dim x = Anlegen("RAZ", TAG.AddHours(8), TAG.AddHours(11).AddMinutes(30), CStr(PERS))
+        Assert.True(oUsers.addNew(New clsUser With {.fkTerminID = x.TerminID, .PersNr = CStr(PERS), .PersArt = 0}))
+        oUsers.ohneMSGBoxen = True
+        Assert.True(oUsers.SaveAnzeige(CStr(Wert("SELECT MIN(ID) FROM MontStrgPers WHERE fkTerminID = @p0", x.TerminID)), CStr(PERS), "1"))
+        Assert.True(oUsers.SaveAnzeige(CStr(Wert("SELECT MAX(ID) FROM MontStrgPers WHERE fkTerminID = @p0", x.TerminID)), CStr(PERS), "1"))
+        ' 3.5 h for each participant row, added unrounded to the rows' own appointment.
+        Assert.Equal(7.0, CDbl(Wert("SELECT RAZ FROM MontStrgTermine WHERE TerminID = @p0", x.TerminID)), 2)
     End Sub
 
     <Fact>

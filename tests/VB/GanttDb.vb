@@ -5,7 +5,8 @@ Imports MySqlConnector
 ''' <summary>
 ''' Session and rows for the tests of 002 and 007: AppPath is the repository's bnwin folder (its
 ''' bnContrl.ini names the database; the other VB tests use it too); rows are written with parameters
-''' straight into that database. Warten serves the tests that work the address management's windows.
+''' straight into that database. Warten and PrivoLiaStarten serve the tests that work the address
+''' management's windows.
 ''' </summary>
 Friend Module GanttDb
 
@@ -28,6 +29,13 @@ Friend Module GanttDb
         clsBnNETInit.AppPath = AppPath
         clsBnNETInit.LoginInfo = LOGIN
         clsBnNETInit.EigeneGrundDaten = False
+    End Sub
+
+    ''' <summary>Starts the address management as its host does, on a reset session.</summary>
+    Friend Sub PrivoLiaStarten(ByVal oPrivoLia As ALVEDOR.Adressverwaltung.privoLia.clsPrivoLia, Optional ByVal sBenutzer As String = "ADMIN")
+        clsBnNETInit.ResetAppPath()
+        clsBnNETInit.ResetLoginInfo()
+        Xunit.Assert.True(oPrivoLia.Init(AppPath, "FIRMA" & vbTab & sBenutzer, False, False, "", False))
     End Sub
 
     Private Function Verbindung() As MySqlConnection

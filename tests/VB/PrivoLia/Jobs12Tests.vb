@@ -29,9 +29,7 @@ Public Class Jobs12Tests
   Public Sub New()
     Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
     _srv.Init(AppPath, "1" & vbTab & "test", False, True)
-    ALVEDOR.Common.bnNETBasis.clsBnNETInit.ResetAppPath()
-    ALVEDOR.Common.bnNETBasis.clsBnNETInit.ResetLoginInfo()
-    Assert.True(_privoLia.Init(AppPath, "FIRMA" & vbTab & "ADMIN", False, False, "", False))
+    PrivoLiaStarten(_privoLia)
     _tmrMeldungen.Start()
   End Sub
 
@@ -291,9 +289,7 @@ Public Class Jobs12Tests
     BasicsTests.Ausführen("INSERT INTO benRechte (Anmeldekuerzel, Programmteil, Recht) VALUES (?, 160, 30)", sBenutzer)
     BasicsTests.Ausführen("INSERT INTO benWildcards (Anmeldekuerzel, Art, Wildcard) VALUES (?, 'Adresse', ?)", sBenutzer, _kuerzel & "A*")
     Try
-      ALVEDOR.Common.bnNETBasis.clsBnNETInit.ResetAppPath()
-      ALVEDOR.Common.bnNETBasis.clsBnNETInit.ResetLoginInfo()
-      Assert.True(_privoLia.Init(AppPath, "FIRMA" & vbTab & sBenutzer, False, False, "", False))
+      PrivoLiaStarten(_privoLia, sBenutzer)
       Oeffnen()
       Assert.Equal(1, Suchen(_kuerzel, True))
       Assert.Equal(sErlaubt, Zelle(1, "AdrNrGes"))

@@ -32,9 +32,7 @@ Public Class Jobs13Tests
 
   ' Opens the main window on the test address.
   Private Function Oeffnen(Optional ByVal sBenutzer As String = "ADMIN") As frmPrivoLia
-    ALVEDOR.Common.bnNETBasis.clsBnNETInit.ResetAppPath()
-    ALVEDOR.Common.bnNETBasis.clsBnNETInit.ResetLoginInfo()
-    Assert.True(_host.Init(AppPath, "FIRMA" & vbTab & sBenutzer, False, False, "", False))
+    PrivoLiaStarten(_host, sBenutzer)
     _host.AdressVerwaltung(False, _adr(0).AdrNrGes)
     _frm = CType(Warten(Function() Application.OpenForms("frmPrivoLia")), frmPrivoLia)
     Warten(Function() If(_frm.bNoEvents OrElse _frm.oClsAdress.nActiveAddressIndex < 0, Nothing, _frm))
@@ -229,9 +227,7 @@ Public Class Jobs13Tests
   <Fact>
   Public Sub F2_KonditionenDesHostsMitNichtSkontofaehigenKostenarten()
     KostenartenAnlegen()
-    ALVEDOR.Common.bnNETBasis.clsBnNETInit.ResetAppPath()
-    ALVEDOR.Common.bnNETBasis.clsBnNETInit.ResetLoginInfo()
-    Assert.True(_host.Init(AppPath, "FIRMA" & vbTab & "ADMIN", False, False, "", False))
+    PrivoLiaStarten(_host)
     Call New Konditionen(_srv).Update(New Kondition With {.KonditionsNr = 3, .SkontoArt = -1})
     Dim nGeaendert As Integer = -1
     Dim oNachAbc As Object = Nothing

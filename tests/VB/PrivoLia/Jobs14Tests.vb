@@ -29,9 +29,7 @@ Public Class Jobs14Tests
   Public Sub New()
     Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
     _srv.Init(AppPath, "1" & vbTab & "test", False, True)
-    ALVEDOR.Common.bnNETBasis.clsBnNETInit.ResetAppPath()
-    ALVEDOR.Common.bnNETBasis.clsBnNETInit.ResetLoginInfo()
-    Assert.True(_privoLia.Init(AppPath, "FIRMA" & vbTab & "ADMIN", False, False, "", False))
+    PrivoLiaStarten(_privoLia)
     _tmr.Start()
   End Sub
 
@@ -345,12 +343,12 @@ Public Class Jobs14Tests
     Assert.True(oNeu.Save(oNeu(0), Adressen.enuAddressSave.Medium, True))
     Oeffnen(oNeu(0).AdrNrGes)
     Clipboard.SetText("-")
-    Exportieren(frmExportTo.ClipBoardEMail, "optList")
+    Exportieren(frmExport.enuExportTo.ClipBoardEMail, "optList")
     Assert.Contains("post@" & _kuerzel.ToLower & ".example", Clipboard.GetText.ToLower)
   End Sub
 
   ' Exports the addresses chosen by sAuswahl through the export dialog to eZiel.
-  Private Sub Exportieren(ByVal eZiel As frmExportTo, ByVal sAuswahl As String)
+  Private Sub Exportieren(ByVal eZiel As frmExport.enuExportTo, ByVal sAuswahl As String)
     _dialogName = "frmExport"
     _dialog = Sub(f)
                 Ctl(Of ComboBox)("cboExportTo", f).SelectedIndex = CInt(eZiel) - 1
@@ -359,16 +357,6 @@ Public Class Jobs14Tests
               End Sub
     Ctl(Of Button)("btnExport").PerformClick()
   End Sub
-
-  Private Enum frmExportTo
-    Printer
-    Word
-    CSV
-    Outlook
-    VCard
-    SMS
-    ClipBoardEMail
-  End Enum
 
   ' O: the options dialog writes the info-board switch into the base data.
   <Fact>
@@ -400,9 +388,7 @@ Public Class Jobs14Tests
     Dim sAdr As String = Anlegen("Rechte KG")
     BasicsTests.Ausführen("INSERT INTO benRechte (Anmeldekuerzel, Programmteil, Recht) VALUES (?, 160, 30)", sBenutzer)
     Try
-      ALVEDOR.Common.bnNETBasis.clsBnNETInit.ResetAppPath()
-      ALVEDOR.Common.bnNETBasis.clsBnNETInit.ResetLoginInfo()
-      Assert.True(_privoLia.Init(AppPath, "FIRMA" & vbTab & sBenutzer, False, False, "", False))
+      PrivoLiaStarten(_privoLia, sBenutzer)
       Oeffnen(sAdr)
       Dim aFrei() As Boolean = Nothing
       _dialogName = "frmOptions"
@@ -563,7 +549,7 @@ Public Class Jobs14Tests
     Dim sAdr As String = AnlegenMitOrt("SMS KG", "Funkweg 2")
     Oeffnen(sAdr)
     Dim nLog As Integer = ModulLogZeilen()
-    Exportieren(frmExportTo.SMS, "optActiveAddress")
+    Exportieren(frmExport.enuExportTo.SMS, "optActiveAddress")
     Assert.Contains("SendSMS(SMS KG" & vbLf & "Funkweg 2" & vbLf & "79998 Ort" & _kuerzel, Modulaufrufe(nLog))
   End Sub
 

@@ -1,6 +1,6 @@
 // Stand-in for Microsoft.Exchange.WebServices.Data (EWS Managed API and the Exchange server behind it):
 // the types and members braleNex calls. Each mailbox's calendar is kept as files in a local folder
-// (appSetting "EwsMailboxFolder", relative to the program folder; see MailboxStore.cs), so a sync's result can be read there.
+// (appSetting "EwsMailboxFolder", relative to the program folder, default "Mailboxes"; see MailboxStore.cs), so a sync's result can be read there.
 using System;
 using System.Collections.Generic;
 using System.Collections.ObjectModel;

@@ -1,5 +1,5 @@
 // Stand-in for the Exchange server's mailbox store behind Microsoft.Exchange.WebServices.Data: each
-// mailbox is a folder <EwsMailboxFolder>/<smtp address>/ (it must exist), its calendar items are XML
+// mailbox is a folder <EwsMailboxFolder, default Mailboxes>/<smtp address>/ (it must exist), its calendar items are XML
 // files in Calendar/, deleted ones move to "Deleted Items"/"Recoverable Items". SyncFolderItems
 // compares the calendar with the item versions its sync state has already reported.
 using System;
@@ -90,7 +90,7 @@ namespace Microsoft.Exchange.WebServices.Data
     internal class MailboxStore
     {
         private static string Root => Path.Combine(AppDomain.CurrentDomain.BaseDirectory,
-            ConfigurationManager.AppSettings["EwsMailboxFolder"] ?? throw new ServiceResponseException("appSetting EwsMailboxFolder (folder of the mailboxes) is not set."));
+            ConfigurationManager.AppSettings["EwsMailboxFolder"] ?? "Mailboxes");
 
         private readonly string _calendar;
 

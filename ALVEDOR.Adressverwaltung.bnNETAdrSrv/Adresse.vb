@@ -303,6 +303,12 @@ Public Class Adresse
     ''' Column name and value of every column of the address row.
     ''' </summary>
     Friend Function Spalten() As Object()
+        ' The note's plain text follows its RTF (exports and prints read Hinweis).
+        If HinweisRtf.StartsWith("{\rtf") Then
+            Using oRtf As New System.Windows.Forms.RichTextBox With {.Rtf = HinweisRtf}
+                Hinweis = oRtf.Text
+            End Using
+        End If
         Return New Object() {"AdrNrA", AdrNrA, "AdrNrN", AdrNrN, "AdressArt", AdressArt, "Name", Name,
             "Vorname", Vorname, "Zusatz", Zusatz, "Strasse", Strasse, "StrassePstf", StrassePstf,
             "Ort", Ort(0).OrtId, "OrtPstf", OrtPstf(0).OrtId, "SperrVermerk", SperrVermerk,

@@ -249,6 +249,12 @@ Public Class Adressen
     ''' </summary>
     Private Function Speichern(ByVal oAdresse As Adresse, ByVal bInListe As Boolean, ByVal bKontakte As Boolean) As Boolean
         oAdresse.oAdrSrv = oAdrSrv
+        ' The demo version stores no new address once the catalog holds five.
+        If oAdrSrv.bDemo Then
+            Using oRS = oAdrSrv.Oeffnen("SELECT COUNT(*) AS Anzahl, COUNT(CASE WHEN AdrNrGes = ? THEN 1 END) AS Vorhanden FROM adrAdressen", oAdresse.AdrNrGes)
+                If CInt(oRS.Field("Vorhanden")) = 0 AndAlso CInt(oRS.Field("Anzahl")) >= 5 Then Return False
+            End Using
+        End If
         Dim oKontakte As Kontakte = oAdresse.Kontakte
         If oAdresse.AdrNrN < 0 Then
             Using oRS = oAdrSrv.Oeffnen("SELECT MAX(AdrNrN) AS Nr FROM adrAdressen WHERE AdrNrA = ?", oAdresse.AdrNrA)

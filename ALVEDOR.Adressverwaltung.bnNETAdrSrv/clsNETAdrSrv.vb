@@ -7,10 +7,11 @@ Public Class clsNETAdrSrv
 
     Private oDB As clsConnDB
     Private nRecordsetNr As Integer
+    Friend bDemo As Boolean
 
     ''' <summary>
-    ''' Opens the address database named in the AppPath folder's bnContrl.ini. The demo flag
-    ''' changes nothing here: the address management limits demo addresses itself.
+    ''' Opens the address database named in the AppPath folder's bnContrl.ini. With the demo flag
+    ''' no new address is stored once the catalog holds five (Adressen.Speichern).
     ''' </summary>
     Public Sub Init(ByVal sAppPath As String, ByVal sLoginInfo As String, Optional ByVal bEigeneGrundDaten As Boolean = False, Optional ByVal bDemo As Boolean = False)
         Dim sPfad As String
@@ -19,6 +20,7 @@ Public Class clsNETAdrSrv
             sPfad = oConnect.GetDBPfad(DBArten.Adressen)
         End Using
         dbCloseDatabase()
+        Me.bDemo = bDemo
         Dim nErr As Short
         oDB = New clsConnDB
         oDB.OpenDatabase(sPfad, nErr)
@@ -50,12 +52,13 @@ Public Class clsNETAdrSrv
 
     ''' <summary>
     ''' Writes one row of a table: the row whose key column holds oKey is edited, else a row is
-    ''' added (the key column is then left to the database when oKey is a number). The pairs are
-    ''' column name, value. Gives the key of the row written.
+    ''' added (the key column is then left to the database when oKey is a number); a negative
+    ''' number always adds one, as the empty selection -1 is a row. The pairs are column name,
+    ''' value. Gives the key of the row written.
     ''' </summary>
     Friend Function Schreiben(ByVal sTabelle As String, ByVal sKey As String, ByVal oKey As Object, ByVal ParamArray aPaare() As Object) As Object
         Using oRS = Oeffnen("SELECT * FROM " & sTabelle & " WHERE " & sKey & " = ?", oKey)
-            If oRS.EOF Then
+            If oRS.EOF OrElse (TypeOf oKey Is Integer AndAlso CInt(oKey) < 0) Then
                 oRS.AddNew()
                 If TypeOf oKey Is String Then oRS.Field(sKey) = oKey
             Else

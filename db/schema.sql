@@ -117,6 +117,8 @@ CREATE TABLE IF NOT EXISTS adrAnreden (
 CREATE TABLE IF NOT EXISTS adrBriefAnreden (
   BriefAnredeID INT AUTO_INCREMENT PRIMARY KEY, BriefAnrede VARCHAR(255), Status INT DEFAULT 0);
 CREATE TABLE IF NOT EXISTS adrSelekts (SelektID INT AUTO_INCREMENT PRIMARY KEY, Selekt VARCHAR(100), SelektIndex INT);
+-- The empty selection that an address without selection 1 or 2 refers to (ID -1), as 005's joins (modSQL) expect one.
+INSERT IGNORE INTO adrSelekts (SelektID, Selekt, SelektIndex) VALUES (-1, '', 0);
 CREATE TABLE IF NOT EXISTS adrBanken (BankID INT AUTO_INCREMENT PRIMARY KEY, Bank VARCHAR(100), BIC VARCHAR(20), BLZ VARCHAR(20));
 CREATE TABLE IF NOT EXISTS adrVerteiler (VerteilerID INT AUTO_INCREMENT PRIMARY KEY, Verteiler VARCHAR(100));
 CREATE TABLE IF NOT EXISTS adrAdressVerteiler (ID INT AUTO_INCREMENT PRIMARY KEY, AdrNrGes VARCHAR(20), VerteilerId INT);

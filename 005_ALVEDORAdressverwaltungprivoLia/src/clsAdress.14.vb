@@ -439,9 +439,9 @@ Partial Friend Class clsAdress
 
     ''' <summary>
     ''' Deletes the contact in the grid's current row after a confirmation that defaults to No.
-    ''' The database delete only runs for an existing address (bNew False) and an Index inside
-    ''' Kontakte. If that delete fails, False is returned and the grid and combos stay
-    ''' unchanged. Answering No also returns True.
+    ''' The database delete only runs for an existing address (bNew False) and a contact the
+    ''' row's ID finds in Kontakte. If that delete fails, False is returned and the grid and
+    ''' combos stay unchanged. Answering No also returns True.
     ''' </summary>
     Friend Function KontaktDel() As Boolean
 
@@ -453,8 +453,8 @@ Partial Friend Class clsAdress
             sLastAction = "KontaktIndex ermitteln"
             Dim nKontaktIndex As Integer
             With oFrmPrivoLia.C1fgKontakte
-                ' The Index column, not the grid row number, gives the position in Kontakte
-                ' and in the main contact combos. Grid row n normally holds Index n-1.
+                ' The Index column, not the grid row number, gives the position in the main
+                ' contact combos. Grid row n normally holds Index n-1.
                 nKontaktIndex = .GetData(.Row, .Cols("Index").Index)
             End With
 
@@ -467,11 +467,14 @@ Partial Friend Class clsAdress
                 If Not Me.bNew Then
 
                     Dim oKontakte As Kontakte = oAdressen(Me.nActiveAddressIndex).Kontakte
+                    ' The row's ID finds the contact in Kontakte: rows added after the empty entry
+                    ' row carry an Index one above their position there. An unsaved row finds none.
+                    Dim nKontaktPos As Integer = oKontakte.IndexFromId(CInt(oFrmPrivoLia.C1fgKontakte.GetData(oFrmPrivoLia.C1fgKontakte.Row, oFrmPrivoLia.C1fgKontakte.Cols("ID").Index)))
 
-                    If Not nKontaktIndex > oKontakte.Count - 1 Then
+                    If nKontaktPos > -1 Then
 
                         sLastAction = "Kontakt aus Datenbank löschen"
-                        If Not oKontakte.Delete(nKontaktIndex) Then Return False
+                        If Not oKontakte.Delete(nKontaktPos) Then Return False
 
                     End If
 

@@ -153,17 +153,24 @@ Friend Class frmAnsprechpartner
         If KontaktArt = -1 Or KontaktArtTyp = -1 Then Return Nothing
 
         Dim strC As String = "txt"
-        ' The control name is built from the enum names, e.g. Telefon and Privat give
-        ' "txtTelefonPrivat". A name with no matching control in the group box gives Nothing, and
-        ' KontakteShow skips that entry.
-        strC &= KontaktArt.ToString.Substring(0, 1).ToUpper & KontaktArt.ToString.Substring(1).ToLower
-        strC &= KontaktArtTyp.ToString.Substring(0, 1).ToUpper & KontaktArtTyp.ToString.Substring(1).ToLower
+        ' The control name is built from the form's names of kind and use, e.g. Telefon and Privat
+        ' give "txtTelefonPrivat". A name with no matching control in the group box gives Nothing,
+        ' and KontakteShow skips that entry.
+        strC &= KontaktArtText(KontaktArt, KontaktArtTyp).Replace(" ", "")
 
         If KontaktArtTyp = Kontakt.enuKontaktArtTyp.Privat Then
             Return Me.gbPrivat.Controls.Item(strC)
         Else
             Return Me.gbKontakteGeschäftlich.Controls.Item(strC)
         End If
+    End Function
+
+    ''' <summary>
+    ''' Kind and use as the form's text boxes name them, e.g. "Mail Geschäftlich"; the enums give
+    ''' one value several names (Telefon/LTelefon, Geschäftlich/Dienstlich, ...).
+    ''' </summary>
+    Friend Shared Function KontaktArtText(ByVal KontaktArt As Kontakt.enuKontaktArt, ByVal KontaktArtTyp As Kontakt.enuKontaktArtTyp) As String
+        Return {"Telefon", "Fax", "Mail", "Internet", "Mobil", "Info"}(KontaktArt) & If(KontaktArtTyp = Kontakt.enuKontaktArtTyp.Privat, " Privat", " Geschäftlich")
     End Function
 
     Private Sub FieldsReset()
@@ -327,7 +334,7 @@ Friend Class frmAnsprechpartner
                 ' The suffix is cut off the 50-character limit before the name is shortened. For
                 ' example, " - Telefon Privat" is 17 characters, so at most 33 characters of the
                 ' name are kept and the result never exceeds 50.
-                .Name = Microsoft.VisualBasic.Left(Me._Ansprechpartner.NameToString, 50 - Len(" - " & KontaktArt.ToString & " " & KontaktArtTyp.ToString)) & " - " & KontaktArt.ToString & " " & KontaktArtTyp.ToString
+                .Name = Microsoft.VisualBasic.Left(Me._Ansprechpartner.NameToString, 50 - Len(" - " & KontaktArtText(KontaktArt, KontaktArtTyp))) & " - " & KontaktArtText(KontaktArt, KontaktArtTyp)
                 .Kontakt = Kontakt
                 .KontaktArt = KontaktArt
                 .KontaktArtTyp = KontaktArtTyp

@@ -301,7 +301,7 @@ Partial Friend Class frmPrivoLia
       ' The row's "Index" column locates the contact in the active address's Kontakte collection.
       ' The model and the grid row are both updated so they match.
       nIndex = CInt(C1fgKontakte.GetData(C1fgKontakte.Row, C1fgKontakte.Cols("Index").Index))
-      sName = oApNeu.NameToString & " - " & eKontaktArt.ToString & " " & eKontaktArtTyp.ToString
+      sName = oApNeu.NameToString & " - " & frmAnsprechpartner.KontaktArtText(eKontaktArt, eKontaktArtTyp)
       oClsAdress.oAdressen.Item(oClsAdress.nActiveAddressIndex).Kontakte.UpdateAnsprechpartner(nIndex, oApNeu.AnsprechpartnerID, eKontaktArtTyp, sName)
       With C1fgKontakte
         .SetData(.Row, .Cols("AnsprechpartnerId").Index, oApNeu.AnsprechpartnerID)

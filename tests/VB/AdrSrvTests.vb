@@ -10,7 +10,7 @@ Public Class AdrSrvTests
 
   Public Sub New()
     Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
-    _srv.Init(AppPath, "1" & vbTab & "test", False, True)
+    _srv.Init(AppPath, "1" & vbTab & "test", False, False)
   End Sub
 
   ' An address as the import makes it: contacts with placeholder IDs, main contact 1 naming one.

@@ -28,7 +28,7 @@ Public Class Jobs12Tests
 
   Public Sub New()
     Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
-    _srv.Init(AppPath, "1" & vbTab & "test", False, True)
+    _srv.Init(AppPath, "1" & vbTab & "test", False, False)
     PrivoLiaStarten(_privoLia)
     _tmrMeldungen.Start()
   End Sub

@@ -18,7 +18,7 @@ Public Class Jobs13Tests
 
   Public Sub New()
     Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
-    _srv.Init(AppPath, "1" & vbTab & "test", False, True)
+    _srv.Init(AppPath, "1" & vbTab & "test", False, False)
     _adr.NewAdresse()
     _adr(0).AdrNrA = "J" & Guid.NewGuid().ToString("N").Substring(0, 7).ToUpper
     _adr(0).Name = "Dreizehn GmbH"
@@ -96,6 +96,29 @@ Public Class Jobs13Tests
     Assert.Equal(1, oK.Count)
   End Sub
 
+
+  ' D1 (mended: rows added after the empty entry row carry an Index one above their place in
+  ' Kontakte, and the delete took the Index): of three contacts added with the pop-up "Neu" and
+  ' saved, deleting the mail contact deletes that one.
+  <Fact>
+  Public Sub D1_NeueKontakteNachLeerzeileLoeschen()
+    Dim frm = Oeffnen()
+    With frm.C1fgKontakte
+      For Each sKontakt In {"0711 5", "info@dreizehn.de", "www.dreizehn.de"}
+        frm.mnuPopUpKontakteNew.PerformClick()
+        .FinishEditing()
+        .SetData(.Rows.Count - 1, .Cols("Kontakt").Index, sKontakt)
+      Next
+      frm.oClsAdress.AddressChanged = True
+      Assert.True(frm.oClsAdress.AddressSave())
+      Antworten(Sub(dlg) dlg.DialogResult = DialogResult.Yes)
+      .Row = .Rows.Count - 2
+      frm.oClsAdress.KontaktDel()
+    End With
+    Dim oK As New Kontakte(_srv)
+    oK.Find(_adr(0).AdrNrGes)
+    Assert.Equal({"0711 123", "0711 5", "www.dreizehn.de"}, Enumerable.Range(0, oK.Count).Select(Function(i) oK(i).Kontakt))
+  End Sub
 
   <Fact>
   Public Sub F3_RabattgruppeAusRabTabWirdNachlass()
@@ -209,6 +232,38 @@ Public Class Jobs13Tests
     oK.Find(_adr(0).AdrNrGes)
     Assert.Equal(oAp(0).AnsprechpartnerID, Enumerable.Range(0, oK.Count).Select(Function(i) oK(i)).First(Function(k) k.Kontakt = "0711 123").AnsprechpartnerID)
     oAp.Delete(oAp(0).AnsprechpartnerID)
+  End Sub
+
+  ' E (mended: the form looked up its text boxes by enum names that Mono gives otherwise): a
+  ' contact person's business phone, business mail and private mobile show in their fields when
+  ' reopened, and changing the phone keeps the other two; the names follow the form.
+  <Fact>
+  Public Sub E_AnsprechpartnerKontakteZeigenUndAendern()
+    Dim frm = Oeffnen()
+    frm.tabDetails.SelectedTab = frm.tabDetailsPgAnsprechpartner
+    Antworten(Sub(dlg)
+                Feld(Of TextBox)(dlg, "txtName").Text = "Eva"
+                Feld(Of TextBox)(dlg, "txtTelefonGeschäftlich").Text = "0711 1"
+                Feld(Of TextBox)(dlg, "txtMailGeschäftlich").Text = "eva@dreizehn.de"
+                Feld(Of TextBox)(dlg, "txtMobilPrivat").Text = "0171 2"
+                Feld(Of Button)(dlg, "btnSave").PerformClick()
+                Feld(Of Button)(dlg, "btnClose").PerformClick()
+              End Sub)
+    Klicken(Warten(Function() frm.flpAnsprechpartner.Controls.Cast(Of Control).FirstOrDefault))
+    Dim aGezeigt As String() = Nothing
+    Antworten(Sub(dlg)
+                aGezeigt = {Feld(Of TextBox)(dlg, "txtTelefonGeschäftlich").Text, Feld(Of TextBox)(dlg, "txtMailGeschäftlich").Text, Feld(Of TextBox)(dlg, "txtMobilPrivat").Text}
+                Feld(Of TextBox)(dlg, "txtTelefonGeschäftlich").Text = "0711 9"
+                Feld(Of Button)(dlg, "btnSave").PerformClick()
+                Feld(Of Button)(dlg, "btnClose").PerformClick()
+              End Sub)
+    Klicken(frm.flpAnsprechpartner.Controls(0))
+    Assert.Equal({"0711 1", "eva@dreizehn.de", "0171 2"}, aGezeigt)
+    Dim oAp As New Ansprechpartnern(_srv)
+    oAp.Find(_adr(0).AdrNrGes)
+    Dim oK As Kontakte = oAp(0).Kontakte
+    Assert.Equal({"Eva - Mail Geschäftlich=eva@dreizehn.de", "Eva - Mobil Privat=0171 2", "Eva - Telefon Geschäftlich=0711 9"},
+                 Enumerable.Range(0, oK.Count).Select(Function(i) oK(i).Name & "=" & oK(i).Kontakt).OrderBy(Function(t) t, StringComparer.Ordinal))
   End Sub
 
   ' Cost types of the calculation data (the special-factor server's table), numbered from 1, and a

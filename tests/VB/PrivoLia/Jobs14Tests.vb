@@ -28,7 +28,7 @@ Public Class Jobs14Tests
 
   Public Sub New()
     Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
-    _srv.Init(AppPath, "1" & vbTab & "test", False, True)
+    _srv.Init(AppPath, "1" & vbTab & "test", False, False)
     PrivoLiaStarten(_privoLia)
     _tmr.Start()
   End Sub
@@ -289,6 +289,23 @@ Public Class Jobs14Tests
     Assert.Equal(0, oAdr(0).AdressArt)
   End Sub
 
+  ' K1 (mended: the address server ignored the demo flag): the demo version's clipboard import
+  ' stores no address once the catalog holds five.
+  <Fact>
+  Public Sub K1_DemoImportAbFuenfAdressen()
+    Dim oAlle As New Adressen(_srv)
+    oAlle.FindLike("%", Adressen.enuAddressRange.All)
+    Dim sAdr As String = Anlegen("Demo KG")
+    For i As Integer = oAlle.Count + 1 To 4
+      Anlegen("Demo KG")
+    Next
+    Oeffnen(sAdr)
+    Clipboard.SetText("Herr" & vbTab & "Sven" & vbTab & _kuerzel & "Sechs" & vbTab & "Weg 6" & vbTab & "79106" & vbTab & "Freiburg" & vbTab & "0761 6" & vbCrLf)
+    Ereignis("mnuToolsImportKlickTelFromClipboard_Click")
+    Assert.Contains("0 von 1 Adressen", String.Join("|", _meldungen))
+    Assert.False(New Adressen(_srv).Find(_kuerzel & "SECHS1", Adressen.enuAddressRange.AdrNrGes))
+  End Sub
+
   ' L1 (mended: the criteria selection with no criteria set built SQL without WHERE): the print
   ' list goes to the List & Label stand-in with the chosen addresses; "by criteria" with every
   ' criterion empty runs without an error.
@@ -325,6 +342,26 @@ Public Class Jobs14Tests
     File.Delete(sAusgabe)
     BasicsTests.Ausführen("DELETE FROM adrOrte WHERE OrtID = ?", oOrte(0).OrtId)
     BasicsTests.Ausführen("DELETE FROM adrSelekts WHERE SelektID = ?", oSelekts(0).SelektId)
+  End Sub
+
+  ' L1 (mended: the criteria query joins both selections, so an address without them was never
+  ' found): an address with a place and no selection is printed by its place.
+  <Fact>
+  Public Sub L1_KriterienAdresseOhneSelektion()
+    Dim sAusgabe As String = Path.GetTempFileName()
+    Environment.SetEnvironmentVariable("LISTLABEL_OUTPUT", sAusgabe)
+    Dim sAdr As String = AnlegenMitOrt("Ohne Selektion KG", "Weg 1")
+    Oeffnen(sAdr)
+    _dialogName = "frmExport"
+    _dialog = Sub(f)
+                Ctl(Of RadioButton)("optCriteria", f).Checked = True
+                Ctl(Of ComboBox)("cboOrt", f).Text = "Ort" & _kuerzel
+                Ctl(Of Button)("btnStart", f).PerformClick()
+              End Sub
+    Ctl(Of Button)("btnPrint").PerformClick()
+    Assert.Empty(_meldungen)
+    Assert.Contains("Adress_Kuerzel=" & sAdr & ";", File.ReadAllText(sAusgabe))
+    File.Delete(sAusgabe)
   End Sub
 
   ' L8: the main mail addresses of the list go to the clipboard.
@@ -435,8 +472,9 @@ Public Class Jobs14Tests
     Assert.Contains("DoInvisibleSearch(Anlagenadresse, Ort" & _kuerzel & " D-79998, Elogasse 1)", Modulaufrufe(nLog))
   End Sub
 
-  ' M1 (mended: under Mono a note from the editor did not count as a change): the note written in
-  ' the text-module editor is shown and the address counts as changed.
+  ' M1 (mended: under Mono a note from the editor did not count as a change; the note's plain text,
+  ' which exports and prints read, was not stored): the note written in the text-module editor is
+  ' shown, the address counts as changed, and saving stores the note as text too.
   <Fact>
   Public Sub M1_HinweisAusEditor()
     Dim sAdr As String = Anlegen("Hinweis KG")
@@ -445,6 +483,10 @@ Public Class Jobs14Tests
     Ctl(Of Button)("btnEditHinweis").PerformClick()
     Assert.Contains("Hund im Hof", Ctl(Of RichTextBox)("rtfHinweis").Text)
     Assert.True(Ctl(Of Button)("btnSave").Enabled)
+    Ctl(Of Button)("btnSave").PerformClick()
+    Dim oAdr As New Adressen(_srv)
+    oAdr.Find(sAdr, Adressen.enuAddressRange.AdrNrGes)
+    Assert.Equal("Hund im Hof", oAdr(0).Hinweis.Trim)
   End Sub
 
   ' M2, M3: the info text from the editor is stored at once; the short letter opens the editor on

@@ -298,11 +298,13 @@ Partial Friend Class frmPrivoLia
       ' A cancelled selection leaves the contact unchanged.
       If oApNeu Is Nothing Then Exit Sub
 
-      ' The row's "Index" column locates the contact in the active address's Kontakte collection.
+      ' The row's ID locates the contact in the active address's Kontakte collection (rows added
+      ' after the empty entry row carry an Index one above their position there); an unsaved row
+      ' finds none, and saving stores its assignment from the grid row.
       ' The model and the grid row are both updated so they match.
-      nIndex = CInt(C1fgKontakte.GetData(C1fgKontakte.Row, C1fgKontakte.Cols("Index").Index))
+      nIndex = oClsAdress.oAdressen.Item(oClsAdress.nActiveAddressIndex).Kontakte.IndexFromId(CInt(C1fgKontakte.GetData(C1fgKontakte.Row, C1fgKontakte.Cols("ID").Index)))
       sName = oApNeu.NameToString & " - " & frmAnsprechpartner.KontaktArtText(eKontaktArt, eKontaktArtTyp)
-      oClsAdress.oAdressen.Item(oClsAdress.nActiveAddressIndex).Kontakte.UpdateAnsprechpartner(nIndex, oApNeu.AnsprechpartnerID, eKontaktArtTyp, sName)
+      If nIndex > -1 Then oClsAdress.oAdressen.Item(oClsAdress.nActiveAddressIndex).Kontakte.UpdateAnsprechpartner(nIndex, oApNeu.AnsprechpartnerID, eKontaktArtTyp, sName)
       With C1fgKontakte
         .SetData(.Row, .Cols("AnsprechpartnerId").Index, oApNeu.AnsprechpartnerID)
         .SetData(.Row, .Cols("Name").Index, sName)

@@ -75,6 +75,19 @@ Public Class Jobs13Tests
     Return CType(f.Controls.Find(sName, True)(0), T)
   End Function
 
+  ' Adds contacts with the pop-up "Neu" (after the empty entry row) and saves the address.
+  Private Shared Sub NeueKontakteSpeichern(ByVal frm As frmPrivoLia, ByVal ParamArray aKontakte As String())
+    With frm.C1fgKontakte
+      For Each sKontakt In aKontakte
+        frm.mnuPopUpKontakteNew.PerformClick()
+        .FinishEditing()
+        .SetData(.Rows.Count - 1, .Cols("Kontakt").Index, sKontakt)
+      Next
+    End With
+    frm.oClsAdress.AddressChanged = True
+    Assert.True(frm.oClsAdress.AddressSave())
+  End Sub
+
   <Fact>
   Public Sub D1_KontaktImGridAnlegenUndLoeschen()
     Dim frm = Oeffnen()
@@ -103,14 +116,8 @@ Public Class Jobs13Tests
   <Fact>
   Public Sub D1_NeueKontakteNachLeerzeileLoeschen()
     Dim frm = Oeffnen()
+    NeueKontakteSpeichern(frm, "0711 5", "info@dreizehn.de", "www.dreizehn.de")
     With frm.C1fgKontakte
-      For Each sKontakt In {"0711 5", "info@dreizehn.de", "www.dreizehn.de"}
-        frm.mnuPopUpKontakteNew.PerformClick()
-        .FinishEditing()
-        .SetData(.Rows.Count - 1, .Cols("Kontakt").Index, sKontakt)
-      Next
-      frm.oClsAdress.AddressChanged = True
-      Assert.True(frm.oClsAdress.AddressSave())
       Antworten(Sub(dlg) dlg.DialogResult = DialogResult.Yes)
       .Row = .Rows.Count - 2
       frm.oClsAdress.KontaktDel()
@@ -232,6 +239,35 @@ Public Class Jobs13Tests
     oK.Find(_adr(0).AdrNrGes)
     Assert.Equal(oAp(0).AnsprechpartnerID, Enumerable.Range(0, oK.Count).Select(Function(i) oK(i)).First(Function(k) k.Kontakt = "0711 123").AnsprechpartnerID)
     oAp.Delete(oAp(0).AnsprechpartnerID)
+  End Sub
+
+  ' E (mended: the assignment took the row's Index, one above the contact's place in Kontakte for
+  ' rows added after the empty entry row): of two contacts added with the pop-up "Neu" and saved,
+  ' the mail assigned to Roth belongs to Roth alone, also after saving again.
+  <Fact>
+  Public Sub E_NeuenKontaktNachLeerzeileZuweisen()
+    Dim oAp As New Ansprechpartner(_srv) With {.AdrNrGes = _adr(0).AdrNrGes, .Nachname = "Roth"}
+    oAp.Anrede(0).AnredeID = -1
+    Dim nApId As Integer = New Ansprechpartnern(_srv).Add(oAp)
+    Dim frm = Oeffnen()
+    Dim fRoth = Function()
+                  Dim oK As New Kontakte(_srv)
+                  oK.Find(_adr(0).AdrNrGes)
+                  Return Enumerable.Range(0, oK.Count).Where(Function(i) oK(i).AnsprechpartnerID = nApId).Select(Function(i) oK(i).Kontakt).ToArray
+                End Function
+    NeueKontakteSpeichern(frm, "0711 4455-0", "bau@rothbau.de")
+    With frm.C1fgKontakte
+      Antworten(Sub(dlg)
+                  Feld(Of C1FlexGrid)(dlg, "C1fgAnsprechpartner").Row = 1
+                  Feld(Of Button)(dlg, "btnOk").PerformClick()
+                End Sub)
+      .Row = .Rows.Count - 1
+      frm.mnuPopUpKontakteEinemAnsprechpartnerZuweisen.PerformClick()
+    End With
+    Assert.Equal({"bau@rothbau.de"}, fRoth())
+    frm.oClsAdress.AddressChanged = True
+    Assert.True(frm.oClsAdress.AddressSave())
+    Assert.Equal({"bau@rothbau.de"}, fRoth())
   End Sub
 
   ' E (mended: the form looked up its text boxes by enum names that Mono gives otherwise): a

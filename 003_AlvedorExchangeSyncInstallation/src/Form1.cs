@@ -90,17 +90,17 @@ namespace Alvedor.ExchangeSync.Installation
 			// Past plus future months may not exceed 23. Example: past 10 with future 17 sets
 			// future to 13. Setting the other control's Text fires its handler too, which then
 			// finds the sum within range.
-			if ((Convert.ToInt32(NudSyncMonthsFuture.Text)) + Convert.ToInt32(NudSyncMonthsPast.Text) > 23)
+			if ((Convert.ToInt32(NudSyncMonthsFuture.Value)) + Convert.ToInt32(NudSyncMonthsPast.Value) > 23)
 			{
-				NudSyncMonthsFuture.Text = (23 - Convert.ToInt32(NudSyncMonthsPast.Text)).ToString();
+				NudSyncMonthsFuture.Text = (23 - Convert.ToInt32(NudSyncMonthsPast.Value)).ToString();
 			}
 		}
 
 		private void NudSyncMonthsFuture_ValueChanged(object sender, EventArgs e)
 		{
-			if (Convert.ToInt32(NudSyncMonthsFuture.Text) + Convert.ToInt32(NudSyncMonthsPast.Text) > 23)
+			if (Convert.ToInt32(NudSyncMonthsFuture.Value) + Convert.ToInt32(NudSyncMonthsPast.Value) > 23)
 			{
-				NudSyncMonthsPast.Text = (23 - Convert.ToInt32(NudSyncMonthsFuture.Text)).ToString();
+				NudSyncMonthsPast.Text = (23 - Convert.ToInt32(NudSyncMonthsFuture.Value)).ToString();
 			}
 		}
 

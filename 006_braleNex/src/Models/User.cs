@@ -85,7 +85,7 @@ namespace braleNex.Models
                     && String.Equals(this.Anmeldename, other.Anmeldename)
                     && this.Personalnummer == other.Personalnummer
                     && String.Equals(this.ExcDomain, other.ExcDomain)
-                    && this.EwsUrl.Equals(other.EwsUrl)
+                    && Object.Equals(this.EwsUrl, other.EwsUrl)
                     && String.Equals(this.ExcUsername, other.ExcUsername)
                     && String.Equals(this.ExcMailAddress, other.ExcMailAddress)
                     && String.Equals(this.ExcPassword, other.ExcPassword)
@@ -130,7 +130,7 @@ namespace braleNex.Models
         {
             Anmeldename = "";
             Personalnummer = -1;
-            // Null until configured; Equals cannot be called before EwsUrl is set.
+            // Null until configured.
             EwsUrl = null;
             ExcDomain = "";
             ExcUsername = "";

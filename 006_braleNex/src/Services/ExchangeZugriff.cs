@@ -191,7 +191,10 @@ namespace braleNex.Services
                 // it. If the search finds nothing, the method returns null rather than the saved
                 // appointment.
                 appointment = GetAppointmentByExtendedProperty(new Guid(GetExtendedPropertyId(appointment)), appointment.Service);
-                Logging.ExchangeLogger.Debug("Der Termin mit der extended Property Id " + GetExtendedPropertyId(appointment) + " wurde am " + appointment.LastModifiedTime.ToString() + " durch die alvedor Synchronisation erstellt.");
+                if (appointment != null)
+                {
+                    Logging.ExchangeLogger.Debug("Der Termin mit der extended Property Id " + GetExtendedPropertyId(appointment) + " wurde am " + appointment.LastModifiedTime.ToString() + " durch die alvedor Synchronisation erstellt.");
+                }
             }
             else
             {
@@ -495,9 +498,13 @@ namespace braleNex.Services
         {
             foreach (ExchangeTermin e in appointmentsToDelete)
             {
-                // If no item has this GUID, the result is null and Delete throws. Items after that
-                // one in the list are then neither deleted nor marked as deleted.
+                // If no item has this GUID, the result is null and the entry is skipped without
+                // being marked as deleted. Items after that one in the list are still processed.
                 Appointment a = GetAppointmentByExtendedProperty(e.ExtendedId, e.User);
+                if (a == null)
+                {
+                    continue;
+                }
                 Logging.ExchangeLogger.Debug("Delete appointment " + e.Betreff + " in " + e.User.Anmeldename + "'s calendar");
                 // The entry is marked as deleted in storage only after the server delete returns,
                 // so a failed delete leaves the record unchanged.
@@ -866,7 +873,7 @@ namespace braleNex.Services
                 var attendees = users.OrderBy(u => u.Name);
                 foreach (User user in attendees)
                 {
-                    if (user.Anmeldename.Equals(alvedorTermin.User.Anmeldename))
+                    if (string.Equals(user.Anmeldename, alvedorTermin.User.Anmeldename))
                     {
                         // skip creator of appointment
                     }

@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 using System.Linq;
 using System.Text;
 using braleNex.Models;
@@ -78,11 +79,10 @@ namespace braleNex.Services
             }
 
             // A date on or before 1900-01-01 counts as unset and is not filtered on. The date is
-            // rendered with the current culture's ToString, so a match depends on the database
-            // reading that format.
+            // rendered in a culture-independent ISO 8601 format including milliseconds.
             if (syncTermine.SyncDate > new DateTime(1900, 1, 1))
             {
-                var tmpQuery = $" SyncDate = '{syncTermine.SyncDate.ToString()}' and";
+                var tmpQuery = $" SyncDate = '{syncTermine.SyncDate.ToString("yyyy-MM-ddTHH:mm:ss.fff", CultureInfo.InvariantCulture)}' and";
                 selectSTS.Append(tmpQuery);
             }
 

@@ -3,6 +3,7 @@ using System.Diagnostics;
 using System.IO;
 using System.IO.Compression;
 using System.Linq;
+using System.Windows.Forms;
 using System.Xml.Linq;
 using Alvedor.ExchangeSync.Installation;
 using Xunit;
@@ -53,6 +54,18 @@ namespace Tests.CSharp
             var config = Path.Combine(dir, Init.ConfigFileName);
             Assert.Equal("<M&1>", AppSetting(config, "Mandant"));
             Assert.Equal("/srv/a&b \"x\"/\\", AppSetting(config, "AppPath"));
+        }
+
+        [Fact]
+        public void MonthsStepUp_KeepsPastAndFutureWithin23()
+        {
+            using (var form = new Form1())
+            {
+                var past = (NumericUpDown)form.Controls.Find("NudSyncMonthsPast", true).Single();
+                var future = (NumericUpDown)form.Controls.Find("NudSyncMonthsFuture", true).Single();
+                past.UpButton();
+                Assert.Equal("16", future.Text);
+            }
         }
 
         [Fact]

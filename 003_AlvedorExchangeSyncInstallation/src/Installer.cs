@@ -83,7 +83,7 @@ namespace Alvedor.ExchangeSync.Installation
            
         }
 
-        public void CreateConfigFile(string servicePath, string appPath, string mandant, int syncMonateVergangenheit, int syncMontateZukunft, int pause, bool alleTermineVorloeschen)
+        public void CreateConfigFile(string servicePath, string appPath, string mandant, int syncMonateVergangenheit, int syncMonateZukunft, int pause, bool alleTermineVorloeschen)
         {
             var terminVorloeschenAlle = "0";
             if (alleTermineVorloeschen) terminVorloeschenAlle = "1";
@@ -102,7 +102,7 @@ namespace Alvedor.ExchangeSync.Installation
     <add key=""Mandant"" value=""{SecurityElement.Escape(mandant)}""/>
     <add key=""AppPath"" value=""{SecurityElement.Escape(appPath)}""/>
     <add key=""SyncMonateVergangenheit"" value=""{syncMonateVergangenheit}""/>
-    <add key=""SyncMonateZukunft"" value=""{syncMontateZukunft}""/>
+    <add key=""SyncMonateZukunft"" value=""{syncMonateZukunft}""/>
     <add key=""ZeitZwischenSyncdurchlaeufen(Sekunden)"" value=""{pause}""/>
     <add key=""AlleTermineVorloeschen"" value=""{terminVorloeschenAlle}""/>
   </appSettings>

@@ -150,10 +150,10 @@ namespace braleNex
 
         static float GetZukunftFromConfig()
         {
-            float syncMonateZuunkuft;
+            float syncMonateZukunft;
             try
             {
-                syncMonateZuunkuft = Convert.ToSingle(ConfigurationManager.AppSettings["SyncMonateZukunft"]);
+                syncMonateZukunft = Convert.ToSingle(ConfigurationManager.AppSettings["SyncMonateZukunft"]);
             }
             catch (FormatException ex)
             {
@@ -172,14 +172,13 @@ namespace braleNex
                 throw ex;
             }
 
-            return syncMonateZuunkuft;
+            return syncMonateZukunft;
         }
 
         public static int SyncMonateVergangenheit()
         {
 
             float syncMonateVergangenheit;
-            int syncTageVergangenheit;
             try
             {
                 syncMonateVergangenheit = GetVergangenheitFromConfig();
@@ -198,15 +197,13 @@ namespace braleNex
             {
                  throw ex;
             }
-            syncTageVergangenheit = Convert.ToInt32(syncMonateVergangenheit);
-            return -syncTageVergangenheit;
+            return -Convert.ToInt32(syncMonateVergangenheit);
         }
 
         public static int SyncMonateZukunft()
         {
             float syncMonateVergangenheit;
             float syncMonateZukunft;
-            int syncTageZukunft;
             try
             {
                 syncMonateVergangenheit = GetVergangenheitFromConfig();
@@ -225,8 +222,7 @@ namespace braleNex
             {
                 throw ex;
             }
-            syncTageZukunft = Convert.ToInt32(syncMonateZukunft);
-            return syncTageZukunft;
+            return Convert.ToInt32(syncMonateZukunft);
         }
 
         public static bool IgnoreMultipleTerminDBs()

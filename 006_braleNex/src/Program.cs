@@ -101,11 +101,11 @@ namespace braleNex
                                 {
                                     var exchangeZugriff = new ExchangeZugriff();
                                     bool moreAppointmentsHaveToBeDeleted = true;
-                                    string lastDeletedExchangeTerminID = "";
+                                    string syncState = "";
 
                                     while (moreAppointmentsHaveToBeDeleted)
                                     {
-                                        (lastDeletedExchangeTerminID, moreAppointmentsHaveToBeDeleted) = exchangeZugriff.DeleteAllAppointments(benutzer, lastDeletedExchangeTerminID);
+                                        (syncState, moreAppointmentsHaveToBeDeleted) = exchangeZugriff.DeleteAllAppointments(benutzer, syncState);
 
                                         if (_semaphoreToRequestStop.Wait(500))
                                         {
@@ -127,11 +127,11 @@ namespace braleNex
                                 {
                                     var exchangeZugriff = new ExchangeZugriff();
                                     bool moreAppointmentsHaveToBeDeleted = true;
-                                    string lastDeletedExchangeTerminID = "";
+                                    string syncState = "";
 
                                     while (moreAppointmentsHaveToBeDeleted)
                                     {
-                                        (lastDeletedExchangeTerminID, moreAppointmentsHaveToBeDeleted) = exchangeZugriff.DeleteAppointmentsSyncedWithOldService(benutzer, lastDeletedExchangeTerminID);
+                                        (syncState, moreAppointmentsHaveToBeDeleted) = exchangeZugriff.DeleteAppointmentsSyncedWithOldService(benutzer, syncState);
 
                                         if (_semaphoreToRequestStop.Wait(500))
                                         {
@@ -150,11 +150,11 @@ namespace braleNex
                                 {
                                     var exchangeZugriff = new ExchangeZugriff();
                                     bool moreAppointmentsHaveToBeDeleted = true;
-                                    string lastDeletedExchangeTerminID = "";
+                                    string syncState = "";
 
                                     while (moreAppointmentsHaveToBeDeleted)
                                     {
-                                        (lastDeletedExchangeTerminID, moreAppointmentsHaveToBeDeleted) = exchangeZugriff.DeleteAppointmentsSyncedWithNewService(benutzer, lastDeletedExchangeTerminID);
+                                        (syncState, moreAppointmentsHaveToBeDeleted) = exchangeZugriff.DeleteAppointmentsSyncedWithNewService(benutzer, syncState);
 
                                         if (_semaphoreToRequestStop.Wait(500))
                                         {

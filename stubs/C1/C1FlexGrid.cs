@@ -200,8 +200,8 @@ namespace C1.Win.C1FlexGrid
             object keep = row >= Rows.Fixed && row < Rows.Count ? Rows[row] : null;
             Comparison<Row> cmp = (a, b) => sign * Compare(a.data.ContainsKey(c) ? a.data[c] : null, b.data.ContainsKey(c) ? b.data[c] : null);
             // stable: ties keep their order
-            var order2 = new List<Row>(rows);
-            rows.Sort((a, b) => { int r = cmp(a, b); return r != 0 ? r : order2.IndexOf(a).CompareTo(order2.IndexOf(b)); });
+            var originalOrder = new List<Row>(rows);
+            rows.Sort((a, b) => { int r = cmp(a, b); return r != 0 ? r : originalOrder.IndexOf(a).CompareTo(originalOrder.IndexOf(b)); });
             Rows.list.RemoveRange(Rows.Fixed, rows.Count); Rows.list.AddRange(rows);
             if (keep != null) row = selRow = Rows.IndexOf((Row)keep);
             OnGridChanged(GridChangedTypeEnum.RowMoved);

@@ -9,7 +9,7 @@ namespace braleNex.Services
 {
     public class SyncManager
     {
-        public (List<AlvedorTermin> getSyncAppointments, bool reseeding) TestIfSyncIsNeeded(List<AlvedorTermin> appointments)
+        public (List<AlvedorTermin> toSync, bool moreWaiting) TestIfSyncIsNeeded(List<AlvedorTermin> appointments)
         {
             List<AlvedorTermin> toUpdate = new List<AlvedorTermin>();
             SyncTermineZugriff syncTermineZugriff = new SyncTermineZugriff();
@@ -451,7 +451,7 @@ namespace braleNex.Services
             using (ALVEDOR.Basics.bnNETDbConn.clsConnDB dbConnAlvedor = alvedorDb.CreateDbConnection(ALVEDOR.Basics.bnNETDBConnect.DBArten.SQL_NATIVE_CLIENT))
             using (ALVEDOR.Basics.bnNETDbConn.clsConnRS rsAlvedor = new ALVEDOR.Basics.bnNETDbConn.clsConnRS())
             {
-                short outParams = 0;
+                short err = 0;
                 rsAlvedor.Database = dbConnAlvedor;
                 // Single quotes are doubled because the login name is placed directly into the SQL
                 // string.
@@ -472,7 +472,7 @@ where
        Benutzer = '{anmeldename}' and
        deleted = 'false' and
        table1.fkTerminID IS NULL;";
-                rsAlvedor.SQL(query, Guid.NewGuid().ToString(), ref outParams, 0);
+                rsAlvedor.SQL(query, Guid.NewGuid().ToString(), ref err, 0);
 
                 if (rsAlvedor.RecordCount > 0)
                 {

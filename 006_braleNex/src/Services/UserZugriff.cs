@@ -120,7 +120,7 @@ namespace braleNex.Services
         /// <param name="user">Suchkriterien</param>
         public List<User> Find(User user)
         {
-            var returne = new List<User>();
+            var users = new List<User>();
 
             var dbZugriff = new AlvedorDatenbankzugriff("ADMIN");
             var selectBenutzer = new StringBuilder("SELECT Id, Anmeldekuerzel, Vorname, Nachname, syncEmailAdresse, syncBenutzername, syncPasswort, syncDomain, syncUrl, useSync, ExchangeSyncState from logBenutzer where");
@@ -306,9 +306,9 @@ namespace braleNex.Services
                     // Duplicate login names are dropped, using an ordinal, case-sensitive
                     // comparison, and the first row wins. Users with an empty login name are
                     // always added.
-                    if (!returne.Any(x => x.Anmeldename.Equals(tmpUser.Anmeldename)) || string.IsNullOrEmpty(tmpUser.Anmeldename))
+                    if (!users.Any(x => x.Anmeldename.Equals(tmpUser.Anmeldename)) || string.IsNullOrEmpty(tmpUser.Anmeldename))
                     {
-                        returne.Add(tmpUser);
+                        users.Add(tmpUser);
                         braleNex.Logging.AlvedorLogger.Debug($"Benutzer {tmpUser.Anmeldename} wird der Liste an Benutzern hinzugefuegt");
                     }
                     else
@@ -322,7 +322,7 @@ namespace braleNex.Services
 
             // The main connection is disposed here; the others close at the end of their using blocks.
             dbZugriff.DisposeDbConnection(dBConnection);
-            return returne;
+            return users;
         }
 
         /// <summary>

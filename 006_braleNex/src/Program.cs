@@ -40,7 +40,7 @@ namespace braleNex
                         var updateJob = new AlvedorServiceUpdateJob(serviceName);
                         var jobFactory = new AlvedorJobFactory(updateJob);                        
                         var jobManager = new AlvedorJobManager(jobFactory);
-                        var assemblyVersion = jobManager.StartJobs().GetAwaiter().GetResult();
+                        jobManager.StartJobs().GetAwaiter().GetResult();
                     });
                     s.WhenStopped(tc => tc.Stop());
                 });

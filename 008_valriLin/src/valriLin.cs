@@ -56,7 +56,6 @@ namespace valriLin
 
                 using (FileStream test = System.IO.File.Open(file, FileMode.Open))
                 {
-                    bool canRead = test.CanRead;
                     writePermission = test.CanWrite;
                 }
 

@@ -313,7 +313,6 @@ namespace C1.Win.C1FlexGrid
         internal void LayoutChanged()
         {
             if (initializing || !redraw) return;
-            int rows = Math.Max(0, Rows.Count - Rows.Fixed), cols = Math.Max(0, Cols.Count - Cols.Fixed);
             int h = FixedHeight(), w = FixedWidth();
             for (int r = Rows.Fixed; r < Rows.Count; r++) h += Rows[r].HeightDisplay;
             for (int c = Cols.Fixed; c < Cols.Count; c++) w += Cols[c].WidthDisplay;
@@ -418,8 +417,8 @@ namespace C1.Win.C1FlexGrid
                 ControlPaint.DrawCheckBox(g, rc.X + (rc.Width - sz) / 2, rc.Y + (rc.Height - sz) / 2, sz, sz, true.Equals(v) ? ButtonState.Checked : ButtonState.Normal);
                 return;
             }
-            Image img = null; Row row_ = Rows[r];
-            row_.images?.TryGetValue(Cols[c], out img);
+            Image img = null;
+            Rows[r].images?.TryGetValue(Cols[c], out img);
             bool showText = true;
             if (img == null && Cols[c].ImageMap != null && v != null && Cols[c].ImageMap.Contains(v))
             { img = Cols[c].ImageMap[v] as Image; showText = Cols[c].ImageAndText; }

@@ -65,8 +65,7 @@ namespace braleNex.Services
         public AlvedorDatenbankzugriff(string user)
         {
             _user = user;
-            string m = GetMandantUser(user);
-            _init = new clsBnNETInit(Init.AppPath,m, false);
+            _init = new clsBnNETInit(Init.AppPath, GetMandantUser(user), false);
         }
 
         public string GetMandantUser(string user)

@@ -1103,9 +1103,7 @@ namespace braleNex.Services
                 oUsers.addNew(oUser);
             }
 
-            DateTime editDateTime = GetLastEditDateTime(alvedorTerminId); ;
-
-            return editDateTime;
+            return GetLastEditDateTime(alvedorTerminId);
         }
 
         public bool IsTerminAtMobilerMonteur(int terminId, User user)

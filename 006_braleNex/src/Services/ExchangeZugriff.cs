@@ -258,8 +258,7 @@ namespace braleNex.Services
             Logging.ExchangeLogger.Debug("Termine, die durch die neue Synchronisation erstellt wurden werden gelöscht. Benutzer: " + user.Anmeldename);
             int terminToDeleteCount = 0;
             ExchangeService service = CreateExchangeService(user);
-            ExtendedPropertyDefinition extendedPropertyDefinitionAlvedorTerminId = new ExtendedPropertyDefinition(Init.ExtendedPropertySetId, Init.ExtendedPropertyDefinitionName, MapiPropertyType.String);
-            var propertySet = new PropertySet(BasePropertySet.FirstClassProperties, new[] { extendedPropertyDefinitionAlvedorTerminId });
+            var propertySet = new PropertySet(BasePropertySet.FirstClassProperties, new[] { GetExtendedPropertyDefinition() });
             propertySet.Add(ItemSchema.DateTimeCreated);
             propertySet.Add(ItemSchema.LastModifiedTime); //LastModifiedTime not supported for Appointment, use LastModifiedTime for Item
             propertySet.RequestedBodyType = BodyType.Text;
@@ -294,8 +293,7 @@ namespace braleNex.Services
             Logging.ExchangeLogger.Trace("ExchangeZugriff.DeleteAllAppointments(" + user.Anmeldename + ", " + syncState + ")");
             int terminToDeleteCount = 0;
             ExchangeService service = CreateExchangeService(user);
-            ExtendedPropertyDefinition extendedPropertyDefinitionAlvedorTerminId = new ExtendedPropertyDefinition(Init.ExtendedPropertySetId, Init.ExtendedPropertyDefinitionName, MapiPropertyType.String);
-            var propertySet = new PropertySet(BasePropertySet.FirstClassProperties, new[] { extendedPropertyDefinitionAlvedorTerminId });
+            var propertySet = new PropertySet(BasePropertySet.FirstClassProperties, new[] { GetExtendedPropertyDefinition() });
             propertySet.Add(ItemSchema.DateTimeCreated);
             propertySet.Add(ItemSchema.LastModifiedTime); //LastModifiedTime not supported for Appointment, use LastModifiedTime for Item
             propertySet.RequestedBodyType = BodyType.Text;
@@ -540,8 +538,7 @@ namespace braleNex.Services
 
         public ExtendedPropertyDefinition GetExtendedPropertyDefinition()
         {
-            Guid guid = Init.ExtendedPropertySetId;
-            return new ExtendedPropertyDefinition(guid, Init.ExtendedPropertyDefinitionName, MapiPropertyType.String);
+            return new ExtendedPropertyDefinition(Init.ExtendedPropertySetId, Init.ExtendedPropertyDefinitionName, MapiPropertyType.String);
         }
 
         public ExtendedPropertyDefinition GetExtendedPropertyDefinitionAlvedorTerminId()

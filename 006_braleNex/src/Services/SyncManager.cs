@@ -195,8 +195,7 @@ namespace braleNex.Services
                         // the sync row.
                         System.Threading.Thread.Sleep(2000);
                         attendeeAppointment = exchangeZugriff.BindAppointment(attendeeExchangeService, items.Items.First().Id.UniqueId);
-                        SyncTermine attendeeSyncTermin = new SyncTermine();
-                        attendeeSyncTermin = syncTermineZugriff.UpdateSyncTermine(appointmentUser, exchangeZugriff, attendeeSyncTermin, attendeeAppointment, alvedorTermin);
+                        syncTermineZugriff.UpdateSyncTermine(appointmentUser, exchangeZugriff, new SyncTermine(), attendeeAppointment, alvedorTermin);
 
                         SyncTermine organizerSyncTermin = new SyncTermine()
                         {
@@ -437,8 +436,7 @@ namespace braleNex.Services
             appointment = exchangeZugriff.AddGuidToAppointment(appointment);
             appointment = exchangeZugriff.AddAlvedorTerminIdToAppointment(appointment, calendar._id);
             appointment = exchangeZugriff.UpdateAppointment(appointment);
-            SyncTermine syncTermin2 = new SyncTermine();
-            syncTermin2 = syncTermineZugriff.UpdateSyncTermine(user, exchangeZugriff, syncTermin2, appointment, calendar);
+            syncTermineZugriff.UpdateSyncTermine(user, exchangeZugriff, new SyncTermine(), appointment, calendar);
         }
 
         public List<ExchangeTermin> FindAppointmentsToDeleteInExchange(User user)

@@ -25,8 +25,7 @@ namespace braleNex.Updater
         public async Task<int> StartJobs()
         {
             ISchedulerFactory schedulerFactory = new StdSchedulerFactory();
-            ISchedulerFactory di = schedulerFactory;
-            this._scheduler = await di.GetScheduler().ConfigureAwait(continueOnCapturedContext: false);
+            this._scheduler = await schedulerFactory.GetScheduler().ConfigureAwait(continueOnCapturedContext: false);
             this._scheduler.JobFactory = _factory;
             IJobDetail updateJob = JobBuilder.Create<AlvedorServiceUpdateJob>().Build();
             // First check runs one minute after start, so the service is up before it updates

@@ -7,11 +7,11 @@ Imports ALVEDOR.Basics.bnNETXMLSrv
 Imports C1.Win.C1FlexGrid
 Imports Xunit
 
-' Jobs of issue 12 (find, show, save, delete, copy addresses; takeover) in the running address
+' Finding, showing, saving, deleting and copying addresses and the takeover in the running address
 ' management: clsPrivoLia opens the main window as its host does (Xvfb display, shared MariaDB
 ' server, bnwin/ as AppPath); the tests work its controls and answer its message boxes.
 <Collection("bnNETBasis")>
-Public Class Jobs12Tests
+Public Class AdressenTests
   Implements IDisposable
 
   Private ReadOnly _srv As New clsNETAdrSrv
@@ -140,10 +140,10 @@ Public Class Jobs12Tests
     _uebernommen = sAdrNrGes
   End Sub
 
-  ' A1: the code search finds "MUELLER" typed as "MÜLLER"; the full-text search finds an address
-  ' stored a moment ago by two of its words.
+  ' The code search finds "MUELLER" typed as "MÜLLER"; the full-text search finds an address stored
+  ' a moment ago by two of its words.
   <Fact>
-  Public Sub A1_SchnellsucheKuerzelUndVolltext()
+  Public Sub SchnellsucheKuerzelUndVolltext()
     Dim sAdrNrGes As String = Anlegen("MUELLER", "Müller Bau GmbH", "Jörg")
     Oeffnen()
     Assert.Equal(1, Suchen(_kuerzel & "MÜLLER", True))
@@ -152,9 +152,9 @@ Public Class Jobs12Tests
     Assert.Equal("Müller Bau GmbH", Ctl(Of TextBox)("txtName").Text)
   End Sub
 
-  ' P: OK raises AdrÜbernahme with the shown address and stamps its last access.
+  ' OK raises AdrÜbernahme with the shown address and stamps its last access.
   <Fact>
-  Public Sub P_UebernahmeMitOk()
+  Public Sub UebernahmeMitOk()
     Dim sAdrNrGes As String = Anlegen("P", "Übernahme KG")
     Oeffnen(sAdrNrGes, True)
     Assert.True(Ctl(Of Button)("btnOk").Visible)
@@ -184,10 +184,10 @@ Public Class Jobs12Tests
     Assert.False(New Adressen(_srv).Find(_kuerzel & "SECHS1", Adressen.enuAddressRange.AdrNrGes))
   End Sub
 
-  ' C2/C8: a changed address is offered for saving before the next search; Yes stores it and
-  ' keeps when it was captured.
+  ' A changed address is offered for saving before the next search; Yes stores it and keeps when it
+  ' was captured.
   <Fact>
-  Public Sub C2_AenderungVorSucheGespeichert()
+  Public Sub AenderungVorSucheGespeichert()
     Dim sAdrNrGes As String = Anlegen("C", "Alt GmbH")
     Dim oAdr As New Adressen(_srv)
     oAdr.Find(sAdrNrGes, Adressen.enuAddressRange.AdrNrGes)
@@ -204,10 +204,10 @@ Public Class Jobs12Tests
     Assert.Equal(#2/1/2024 10:30:00 AM#, CDate(oAdr(0).DatumErfasst))
   End Sub
 
-  ' C6: delete after the question removes the address from the database and the list; the
-  ' emptied window still closes for the host (SchliesseProgramm, AdrClosed).
+  ' Delete after the question removes the address from the database and the list; the emptied window
+  ' still closes for the host (SchliesseProgramm, AdrClosed).
   <Fact>
-  Public Sub C6_AdresseLoeschen()
+  Public Sub AdresseLoeschen()
     Dim sAdrNrGes As String = Anlegen("L", "Weg GmbH")
     Oeffnen(sAdrNrGes)
     Ctl(Of Button)("btnDel").PerformClick()
@@ -219,9 +219,9 @@ Public Class Jobs12Tests
     Assert.Equal(1, _meldungen.Count)
   End Sub
 
-  ' C7: a copy that is not to be linked waits in the form as a new address with the original's data.
+  ' A copy that is not to be linked waits in the form as a new address with the original's data.
   <Fact>
-  Public Sub C7_AdresseKopieren()
+  Public Sub AdresseKopieren()
     Dim sAdrNrGes As String = Anlegen("K", "Vorlage AG", "Eva")
     Oeffnen(sAdrNrGes)
     _antwort = DialogResult.No
@@ -232,9 +232,9 @@ Public Class Jobs12Tests
     Assert.Equal("", Ctl(Of TextBox)("txtAdrNrN").Text)
   End Sub
 
-  ' A4: "next" shows the address that follows in code order and adds it to the list.
+  ' "next" shows the address that follows in code order and adds it to the list.
   <Fact>
-  Public Sub A4_BlaetternZurNaechstenAdresse()
+  Public Sub BlaetternZurNaechstenAdresse()
     Dim sErste As String = Anlegen("A", "Erste")
     Dim sZweite As String = Anlegen("B", "Zweite")
     Oeffnen(sErste)
@@ -243,10 +243,10 @@ Public Class Jobs12Tests
     Assert.Equal(sZweite, Zelle(Grid.Row, "AdrNrGes"))
   End Sub
 
-  ' A2: the special search finds addresses by the fields filled in as an example (the search
-  ' form offers "no department" before the company's departments, so there is one).
+  ' The special search finds addresses by the fields filled in as an example (the search form offers
+  ' "no department" before the company's departments, so there is one).
   <Fact>
-  Public Sub A2_Spezialsuche()
+  Public Sub Spezialsuche()
     Dim sAdrNrGes As String = Anlegen("S", "Spezial " & _kuerzel)
     Dim nAbteilung As Integer = 900000 + New Random().Next(99999)
     BasicsTests.Ausführen("INSERT INTO Abteilungen (AbteilungsNr, Bezeichnung) VALUES (?, ?)", nAbteilung, _kuerzel)
@@ -260,9 +260,9 @@ Public Class Jobs12Tests
     Assert.Equal(sAdrNrGes, Zelle(1, "AdrNrGes"))
   End Sub
 
-  ' C3: a customer number another customer has is refused when the question is answered No.
+  ' A customer number another customer has is refused when the question is answered No.
   <Fact>
-  Public Sub C3_DoppelteDebitorennummer()
+  Public Sub DoppelteDebitorennummer()
     Dim nNr As Integer = New Random().Next(100000000, 999999999)
     Dim oAdr As New Adressen(_srv)
     For Each sZusatz In {"X", "Y"}
@@ -280,9 +280,9 @@ Public Class Jobs12Tests
     Assert.Equal(0, oAdr(0).DebitKreditNr)
   End Sub
 
-  ' A3: a user with an address wildcard sees only the addresses that fit it, and no browse buttons.
+  ' A user with an address wildcard sees only the addresses that fit it, and no browse buttons.
   <Fact>
-  Public Sub A3_EinschraenkungDurchBenutzer()
+  Public Sub EinschraenkungDurchBenutzer()
     Dim sBenutzer As String = "U" & _kuerzel
     Dim sErlaubt As String = Anlegen("A", "Erlaubt")
     Anlegen("B", "Verborgen")
@@ -300,10 +300,10 @@ Public Class Jobs12Tests
     End Try
   End Sub
 
-  ' P: AdressUebernahme shows the window modally and returns the address taken over with OK, not
-  ' by event.
+  ' AdressUebernahme shows the window modally and returns the address taken over with OK, not by
+  ' event.
   <Fact>
-  Public Sub P_AdressUebernahmeGibtAdresse()
+  Public Sub AdressUebernahmeGibtAdresse()
     Dim sAdrNrGes As String = Anlegen("M", "Modal GmbH")
     _okKlicken = True
     Dim oAdresse As Adresse = _privoLia.AdressUebernahme(sAdrNrGes)
@@ -311,10 +311,9 @@ Public Class Jobs12Tests
     Assert.Equal("", _uebernommen)
   End Sub
 
-  ' P: AdressUebernahmeNeuanlage opens the host's address as a new one; once stored, OK
-  ' returns it.
+  ' AdressUebernahmeNeuanlage opens the host's address as a new one; once stored, OK returns it.
   <Fact>
-  Public Sub P_UebernahmeNeuanlageGibtGespeicherteAdresse()
+  Public Sub UebernahmeNeuanlageGibtGespeicherteAdresse()
     _anlegenKlicken = True
     _okKlicken = True
     Dim oAdresse As Adresse = _privoLia.AdressUebernahmeNeuanlage(New Adresse With {.AdrNrA = _kuerzel & "U", .Name = "Neu vom Host"})
@@ -322,10 +321,10 @@ Public Class Jobs12Tests
     Assert.True(New Adressen(_srv).Find(_kuerzel & "U1", Adressen.enuAddressRange.AdrNrGes))
   End Sub
 
-  ' C4: with the duplicate check switched on in the options, a new address with the place,
-  ' street and name of a stored one is named as a duplicate; No leaves it unstored.
+  ' With the duplicate check switched on in the options, a new address with the place, street and
+  ' name of a stored one is named as a duplicate; No leaves it unstored.
   <Fact>
-  Public Sub C4_DoublettenpruefungBeiNeuanlage()
+  Public Sub DoublettenpruefungBeiNeuanlage()
     Dim oGrd As New clsBnNETGrdSrv
     oGrd.init(AppPath, "1" & vbTab & "test", False, "")
     Dim sDoubChk As String = oGrd.Lesen("ADRESSDoubChk")
@@ -350,9 +349,9 @@ Public Class Jobs12Tests
     Assert.False(New Adressen(_srv).Find(_kuerzel & "B1", Adressen.enuAddressRange.AdrNrGes))
   End Sub
 
-  ' P: an address locked with mark 2 cannot be taken over (OK stays disabled).
+  ' An address locked with mark 2 cannot be taken over (OK stays disabled).
   <Fact>
-  Public Sub P_GesperrteAdresseNichtUebernommen()
+  Public Sub GesperrteAdresseNichtUebernommen()
     Dim oAdr As New Adressen(_srv)
     oAdr.Find(Anlegen("G", "Gesperrt"), Adressen.enuAddressRange.AdrNrGes)
     oAdr(0).SperrVermerk = 2
@@ -363,18 +362,18 @@ Public Class Jobs12Tests
     Assert.Equal("", _uebernommen)
   End Sub
 
-  ' C1: the host's adressVerwaltungNeuanlage opens the window with its address as a new one.
+  ' The host's adressVerwaltungNeuanlage opens the window with its address as a new one.
   <Fact>
-  Public Sub C1_NeuanlageDurchHost()
+  Public Sub NeuanlageDurchHost()
     Assert.True(_privoLia.adressVerwaltungNeuanlage(False, New Adresse With {.AdrNrA = _kuerzel & "N", .Name = "Vom Host"}))
     _form = Warten(Function() Application.OpenForms("frmPrivoLia"))
     Warten(Function() If(Ctl(Of TextBox)("txtName").Text = "Vom Host", _form, Nothing))
     Assert.Equal("&Anlegen", Ctl(Of Button)("btnSave").Text)
   End Sub
 
-  ' A5: a column switched off in the list's column menu stays off when the window opens again.
+  ' A column switched off in the list's column menu stays off when the window opens again.
   <Fact>
-  Public Sub A5_SpaltenauswahlBleibt()
+  Public Sub SpaltenauswahlBleibt()
     Oeffnen()
     CType(Feld("mnuPopUpAddressZusatz"), ToolStripMenuItem).PerformClick()
     Assert.False(Grid.Cols("Zusatz").Visible)
@@ -387,10 +386,10 @@ Public Class Jobs12Tests
     End Try
   End Sub
 
-  ' B1: an address whose unpaid invoices pass its credit limit shows the limit in red; the info
-  ' board, switched on in the base data, shows the address's open items.
+  ' An address whose unpaid invoices pass its credit limit shows the limit in red; the info board,
+  ' switched on in the base data, shows the address's open items.
   <Fact>
-  Public Sub B1_KreditlimitUndInfoboard()
+  Public Sub KreditlimitUndInfoboard()
     Dim oAdr As New Adressen(_srv)
     oAdr.Find(Anlegen("R", "Schuldner"), Adressen.enuAddressRange.AdrNrGes)
     oAdr(0).KreditLimit = 1000

@@ -5,10 +5,11 @@ Imports ALVEDOR.Adressverwaltung.privoLia
 Imports C1.Win.C1FlexGrid
 Imports Xunit
 
-' Jobs of issue 13 in the running address management: clsPrivoLia opens the main window on an
-' address the address server stored (Xvfb display, shared MariaDB server, bnwin/ as AppPath);
-' each test works through the window's controls and clsAdress and reads the tables back.
-Public Class Jobs13Tests
+' Contacts, contact persons, conditions, bank, master data and links in the running address
+' management: clsPrivoLia opens the main window on an address the address server stored (Xvfb
+' display, shared MariaDB server, bnwin/ as AppPath); each test works through the window's
+' controls and clsAdress and reads the tables back.
+Public Class AdressDetailsTests
   Implements IDisposable
 
   Private ReadOnly _srv As New clsNETAdrSrv
@@ -89,7 +90,7 @@ Public Class Jobs13Tests
   End Sub
 
   <Fact>
-  Public Sub D1_KontaktImGridAnlegenUndLoeschen()
+  Public Sub KontaktImGridAnlegenUndLoeschen()
     Dim frm = Oeffnen()
     With frm.C1fgKontakte
       .SetData(2, .Cols("KontaktArt").Index, CInt(Kontakt.enuKontaktArt.Telefon))
@@ -110,11 +111,10 @@ Public Class Jobs13Tests
   End Sub
 
 
-  ' D1 (mended: rows added after the empty entry row carry an Index one above their place in
-  ' Kontakte, and the delete took the Index): of three contacts added with the pop-up "Neu" and
-  ' saved, deleting the mail contact deletes that one.
+  ' Rows added after the empty entry row carry an Index one above their place in Kontakte: of
+  ' three contacts added with the pop-up "Neu" and saved, deleting the mail contact deletes that one.
   <Fact>
-  Public Sub D1_NeueKontakteNachLeerzeileLoeschen()
+  Public Sub NeueKontakteNachLeerzeileLoeschen()
     Dim frm = Oeffnen()
     NeueKontakteSpeichern(frm, "0711 5", "info@dreizehn.de", "www.dreizehn.de")
     With frm.C1fgKontakte
@@ -128,7 +128,7 @@ Public Class Jobs13Tests
   End Sub
 
   <Fact>
-  Public Sub F3_RabattgruppeAusRabTabWirdNachlass()
+  Public Sub RabattgruppeAusRabTabWirdNachlass()
     KostenartenAnlegen()
     Dim frm = Oeffnen()
     frm.tabDetails.SelectedTab = frm.tabDetailsPgZahlungsVereinbarungen
@@ -153,7 +153,7 @@ Public Class Jobs13Tests
   End Sub
 
   <Fact>
-  Public Sub D2_D3_KontaktartWaehlenUndBemerkungBearbeiten()
+  Public Sub KontaktartWaehlenUndBemerkungBearbeiten()
     Dim frm = Oeffnen()
     Knopf(frm.C1fgKontakte, 2, "KontaktArt")
     Dim oArt = CType(Application.OpenForms("frmKontaktArt"), frmKontaktArt)
@@ -173,7 +173,7 @@ Public Class Jobs13Tests
   End Sub
 
   <Fact>
-  Public Sub D4_HauptkontaktWirdGespeichert()
+  Public Sub HauptkontaktWirdGespeichert()
     Dim frm = Oeffnen()
     frm.C1cboKontakt1.SelectedIndex = 0
     Assert.Equal("0711 123", frm.txtKontakt1.Text)
@@ -185,7 +185,7 @@ Public Class Jobs13Tests
   End Sub
 
   <Fact>
-  Public Sub D5_AnrufGehtAnDieTelefonie()
+  Public Sub AnrufGehtAnDieTelefonie()
     Dim frm = Oeffnen()
     Dim sLog As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "log", "Module.log")
     Dim nVorher As Long = If(File.Exists(sLog), New FileInfo(sLog).Length, 0)
@@ -196,7 +196,7 @@ Public Class Jobs13Tests
   ' Mail and web contacts go to the shell start; with no mail program or browser here the code's
   ' own report is written to the program's log.
   <Fact>
-  Public Sub D5_MailUndWebOhneProgrammWerdenProtokolliert()
+  Public Sub MailUndWebOhneProgrammWerdenProtokolliert()
     Dim frm = Oeffnen()
     Dim sLog As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "log", "privoLia.log")
     Dim nVorher As Long = If(File.Exists(sLog), New FileInfo(sLog).Length, 0)
@@ -210,7 +210,7 @@ Public Class Jobs13Tests
   End Sub
 
   <Fact>
-  Public Sub D6_E_AnsprechpartnerAnlegenUndKontaktZuweisen()
+  Public Sub AnsprechpartnerAnlegenUndKontaktZuweisen()
     Dim frm = Oeffnen()
     frm.tabDetails.SelectedTab = frm.tabDetailsPgAnsprechpartner
     Dim oKachel = Warten(Function() frm.flpAnsprechpartner.Controls.Cast(Of Control).FirstOrDefault)
@@ -241,11 +241,11 @@ Public Class Jobs13Tests
     oAp.Delete(oAp(0).AnsprechpartnerID)
   End Sub
 
-  ' E (mended: the assignment took the row's Index, one above the contact's place in Kontakte for
-  ' rows added after the empty entry row): of two contacts added with the pop-up "Neu" and saved,
-  ' the mail assigned to Roth belongs to Roth alone, also after saving again.
+  ' Rows added after the empty entry row carry an Index one above their place in Kontakte: of two
+  ' contacts added with the pop-up "Neu" and saved, the mail assigned to Roth belongs to Roth alone,
+  ' also after saving again.
   <Fact>
-  Public Sub E_NeuenKontaktNachLeerzeileZuweisen()
+  Public Sub NeuenKontaktNachLeerzeileZuweisen()
     Dim oAp As New Ansprechpartner(_srv) With {.AdrNrGes = _adr(0).AdrNrGes, .Nachname = "Roth"}
     oAp.Anrede(0).AnredeID = -1
     Dim nApId As Integer = New Ansprechpartnern(_srv).Add(oAp)
@@ -270,11 +270,10 @@ Public Class Jobs13Tests
     Assert.Equal({"bau@rothbau.de"}, fRoth())
   End Sub
 
-  ' E (mended: the form looked up its text boxes by enum names that Mono gives otherwise): a
-  ' contact person's business phone, business mail and private mobile show in their fields when
+  ' A contact person's business phone, business mail and private mobile show in their fields when
   ' reopened, and changing the phone keeps the other two; the names follow the form.
   <Fact>
-  Public Sub E_AnsprechpartnerKontakteZeigenUndAendern()
+  Public Sub AnsprechpartnerKontakteZeigenUndAendern()
     Dim frm = Oeffnen()
     frm.tabDetails.SelectedTab = frm.tabDetailsPgAnsprechpartner
     Antworten(Sub(dlg)
@@ -316,7 +315,7 @@ Public Class Jobs13Tests
   End Sub
 
   <Fact>
-  Public Sub F2_KonditionenDesHostsMitNichtSkontofaehigenKostenarten()
+  Public Sub KonditionenDesHostsMitNichtSkontofaehigenKostenarten()
     KostenartenAnlegen()
     PrivoLiaStarten(_host)
     Call New Konditionen(_srv).Update(New Kondition With {.KonditionsNr = 3, .SkontoArt = -1})
@@ -354,7 +353,7 @@ Public Class Jobs13Tests
   End Sub
 
   <Fact>
-  Public Sub F4_SonderpreisMitArtikelUndGueltigkeit()
+  Public Sub SonderpreisMitArtikelUndGueltigkeit()
     Dim frm = Oeffnen()
     frm.tabDetails.SelectedTab = frm.tabDetailsPgZahlungsVereinbarungen
     frm.tabZahlungsKonditionen.SelectedTab = frm.tabZahlungsKonditionenPgSonderPreise
@@ -380,7 +379,7 @@ Public Class Jobs13Tests
   End Sub
 
   <Fact>
-  Public Sub F5_SonderfaktorenDerAdresseMitAlleSetzen()
+  Public Sub SonderfaktorenDerAdresseMitAlleSetzen()
     KostenartenAnlegen()
     Dim frm = Oeffnen()
     frm.tabDetails.SelectedTab = frm.tabDetailsPgZahlungsVereinbarungen
@@ -414,7 +413,7 @@ Public Class Jobs13Tests
   ' Right 250 read only: the payment-terms editor offers neither save nor delete and locks its
   ' inputs; the special factors can be neither edited nor saved.
   <Fact>
-  Public Sub F_Recht250NurLesen()
+  Public Sub Recht250NurLesen()
     Dim sBenutzer As String = "U" & _adr(0).AdrNrA
     BasicsTests.Ausführen("INSERT INTO benRechte (Anmeldekuerzel, Programmteil, Recht) VALUES (?, 160, 30), (?, 250, 10)", sBenutzer, sBenutzer)
     Try
@@ -443,7 +442,7 @@ Public Class Jobs13Tests
   End Sub
 
   <Fact>
-  Public Sub G_IbanPruefenUndBankAusBankleitzahl()
+  Public Sub IbanPruefenUndBankAusBankleitzahl()
     Dim frm = Oeffnen()
     Antworten(Sub(m) m.DialogResult = DialogResult.OK)
     Assert.False(frm.oClsAdress.CheckIBAN("DE00370400440532013000"))
@@ -466,7 +465,7 @@ Public Class Jobs13Tests
   End Sub
 
   <Fact>
-  Public Sub I1_I3_VerknuepfungAnlegenAnzeigenLoeschen()
+  Public Sub VerknuepfungAnlegenAnzeigenLoeschen()
     Dim oZweite As New Adressen(_srv)
     oZweite.NewAdresse()
     oZweite(0).AdrNrA = _adr(0).AdrNrA & "R"
@@ -496,7 +495,7 @@ Public Class Jobs13Tests
   End Sub
 
   <Fact>
-  Public Sub I5_VerteilerAnlegenUndZuordnen()
+  Public Sub VerteilerAnlegenUndZuordnen()
     Dim frm = Oeffnen()
     Dim sName As String = "Verteiler " & _adr(0).AdrNrA
     frm.tabDetails.SelectedTab = frm.tabDetailsPgVerknüpfungen
@@ -521,7 +520,7 @@ Public Class Jobs13Tests
   End Sub
 
   <Fact>
-  Public Sub H_NeueAnredeZurAuswahlUndAnredenEditor()
+  Public Sub NeueAnredeZurAuswahlUndAnredenEditor()
     Dim frm = Oeffnen()
     Dim sAnrede As String = "Anrede " & _adr(0).AdrNrA
     Antworten(Sub(dlg)

@@ -8,12 +8,12 @@ Imports ALVEDOR.Basics.bnNETGrdSrv
 Imports C1.Win.C1FlexGrid
 Imports Xunit
 
-' Jobs of issue 14 (journal tabs, other modules, preferred days, import, export and print,
-' options) in the running address management: clsPrivoLia opens the main window as its host does
+' Journal tabs, other modules, preferred days, import, export and print, and options in the
+' running address management: clsPrivoLia opens the main window as its host does
 ' (Xvfb display, shared MariaDB server, bnwin/ as AppPath); the tests work its controls, and a
 ' timer works the dialogs it opens and answers its message boxes.
 <Collection("bnNETBasis")>
-Public Class Jobs14Tests
+Public Class JournaleImportExportTests
   Implements IDisposable
 
   Private ReadOnly _srv As New clsNETAdrSrv
@@ -135,10 +135,10 @@ Public Class Jobs14Tests
     End If
   End Sub
 
-  ' J1: the invoices tab lists the address's invoices with their payment status; a double click
-  ' opens the invoice journal on the chosen invoice.
+  ' The invoices tab lists the address's invoices with their payment status; a double click opens
+  ' the invoice journal on the chosen invoice.
   <Fact>
-  Public Sub J1_RechnungenUndRechnungsjournal()
+  Public Sub RechnungenUndRechnungsjournal()
     Dim sAdr As String = Anlegen("Rechnung KG")
     BasicsTests.Ausführen("INSERT INTO Rechnung (RechNr, ProjNr, Betreff, AdrKuerz, ZahlungStatus, Mahnstatus, BruttoWert, ZahlBetr, RestBetrag, ErstDat) VALUES (?, 'P1', 'Heizung', ?, 1, 0, 238, 100, 138, ?)",
         _kuerzel & "R", sAdr, Today)
@@ -153,9 +153,9 @@ Public Class Jobs14Tests
     Assert.Contains("SHOW(alle_vorgangsarten, " & sAdr & ", " & _kuerzel & "R)", Modulaufrufe(nLog))
   End Sub
 
-  ' J2: the quotes tab shows each quote with the status text of its project kind.
+  ' The quotes tab shows each quote with the status text of its project kind.
   <Fact>
-  Public Sub J2_AngeboteMitStatustext()
+  Public Sub AngeboteMitStatustext()
     Dim sAdr As String = Anlegen("Angebot KG")
     BasicsTests.Ausführen("INSERT INTO Angebot (AngebotsNr, ProjektNr, Betreff, AngArt, AngAdresse, AngStatus, AAngStatus, BAngStatus, ErstellungsDatum) VALUES (?, 'P1', 'Bad', 'P', ?, 1, 1, 1, ?)",
         _kuerzel & "A", sAdr, Today)
@@ -166,10 +166,10 @@ Public Class Jobs14Tests
     Assert.Equal("Auftrag erhalten", CStr(oGrid(1, "Status")))
   End Sub
 
-  ' J3: the orders tab sums a project's priced positions; its popup starts a new project for the
-  ' address in the project module.
+  ' The orders tab sums a project's priced positions; its popup starts a new project for the address
+  ' in the project module.
   <Fact>
-  Public Sub J3_AuftraegeSummeUndNeuesProjekt()
+  Public Sub AuftraegeSummeUndNeuesProjekt()
     Dim sAdr As String = Anlegen("Auftrag KG")
     BasicsTests.Ausführen("INSERT INTO Projekt (ProjNr, ProjBezeichnung, ProjAnlage, FestPreis, ProjAdr, RechAdr, AuftragStatus, AAuftragStatus, BAuftragStatus) VALUES (?, 'Heizung', ?, 0, ?, ?, 1, 1, 1)",
         _kuerzel & "P", Today, sAdr, sAdr)
@@ -187,10 +187,10 @@ Public Class Jobs14Tests
     End Try
   End Sub
 
-  ' J4, J5: in the demo version the maintenance installations are listed but open no module,
-  ' and the activities tab is gone.
+  ' In the demo version the maintenance installations are listed but open no module, and the
+  ' activities tab is gone.
   <Fact>
-  Public Sub J4_J5_WartungUndAktivitaetenOhneLizenz()
+  Public Sub WartungUndAktivitaetenOhneLizenz()
     Dim sAdr As String = Anlegen("Wartung KG")
     BasicsTests.Ausführen("INSERT INTO WartAnlagen (AnlagenNr, Bezeichnung, AnlagenAdr, EigentuemerAdr) VALUES (?, 'Therme', ?, ?)", _kuerzel & "W", sAdr, sAdr)
     Oeffnen(sAdr)
@@ -204,10 +204,10 @@ Public Class Jobs14Tests
     Assert.Equal("", Modulaufrufe(nLog))
   End Sub
 
-  ' J6 (mended: the board's switch was read under another name): with the info board switched on
-  ' in the base data, the shown address's open invoices appear on it.
+  ' With the info board switched on in the base data, the shown address's open invoices appear on
+  ' it.
   <Fact>
-  Public Sub J6_InfoboardZeigtOffeneRechnungen()
+  Public Sub InfoboardZeigtOffeneRechnungen()
     Dim sAdr As String = Anlegen("Infoboard KG")
     BasicsTests.Ausführen("INSERT INTO Rechnung (RechNr, AdrKuerz, ZahlungStatus, BruttoWert, ZahlBetr, RestBetrag, ErstDat) VALUES (?, ?, 0, 50, 0, 50, ?)", _kuerzel & "I", sAdr, Today)
     Using oGrd As New clsBnNETGrdSrv
@@ -223,11 +223,11 @@ Public Class Jobs14Tests
     End Using
   End Sub
 
-  ' J7-J13: the toolbar opens article statistics, history, reports, archive and appointments for
-  ' the shown address; the incoming-invoice book stays off without its licence, the open-items
-  ' list without a FiBu.
+  ' The toolbar opens article statistics, history, reports, archive and appointments for the shown
+  ' address; the incoming-invoice book stays off without its licence, the open-items list without a
+  ' FiBu.
   <Fact>
-  Public Sub J7_J13_ModulKnoepfe()
+  Public Sub ModulKnoepfe()
     Dim sAdr As String = Anlegen("Module KG")
     Oeffnen(sAdr)
     Dim nStart As Integer = ModulLogZeilen(), nLog As Integer = nStart
@@ -245,9 +245,9 @@ Public Class Jobs14Tests
     Assert.False(Ctl(Of Button)("btnOpListe").Visible)
   End Sub
 
-  ' J14: the preferred days are stored for the address and shown again with their validity range.
+  ' The preferred days are stored for the address and shown again with their validity range.
   <Fact>
-  Public Sub J14_WunschterminSpeichernUndLaden()
+  Public Sub WunschterminSpeichernUndLaden()
     Dim sAdr As String = _kuerzel & "1"
     _dialogName = "frmWunschtermin"
     _dialog = Sub(f)
@@ -270,11 +270,10 @@ Public Class Jobs14Tests
     Assert.Contains(Globalization.CultureInfo.CurrentCulture.Calendar.GetWeekOfYear(Today, Globalization.CalendarWeekRule.FirstFourDayWeek, DayOfWeek.Monday).ToString, sKW)
   End Sub
 
-  ' K1 (mended: the address server gave an imported address the debtor number -1, which the window
-  ' refuses to save): a KlickTel line from the clipboard becomes an address with code, place and
-  ' phone; made a customer in the window, it is saved.
+  ' A KlickTel line from the clipboard becomes an address with code, place and phone; made a
+  ' customer in the window, it is saved.
   <Fact>
-  Public Sub K1_ImportAusZwischenablage()
+  Public Sub ImportAusZwischenablage()
     Oeffnen(Anlegen("Import KG"))
     Clipboard.SetText("Herr" & vbTab & "Klaus" & vbTab & _kuerzel & "Klick" & vbTab & "Klickweg 4" & vbTab & "79106" & vbTab & "Freiburg" & vbTab & "0761 441" & vbCrLf)
     Ereignis("mnuToolsImportKlickTelFromClipboard_Click")
@@ -289,10 +288,9 @@ Public Class Jobs14Tests
     Assert.Equal(0, oAdr(0).AdressArt)
   End Sub
 
-  ' K1 (mended: the address server ignored the demo flag): the demo version's clipboard import
-  ' stores no address once the catalog holds five.
+  ' The demo version's clipboard import stores no address once the catalog holds five.
   <Fact>
-  Public Sub K1_DemoImportAbFuenfAdressen()
+  Public Sub DemoImportAbFuenfAdressen()
     Dim oAlle As New Adressen(_srv)
     oAlle.FindLike("%", Adressen.enuAddressRange.All)
     Dim sAdr As String = Anlegen("Demo KG")
@@ -306,11 +304,10 @@ Public Class Jobs14Tests
     Assert.False(New Adressen(_srv).Find(_kuerzel & "SECHS1", Adressen.enuAddressRange.AdrNrGes))
   End Sub
 
-  ' L1 (mended: the criteria selection with no criteria set built SQL without WHERE): the print
-  ' list goes to the List & Label stand-in with the chosen addresses; "by criteria" with every
-  ' criterion empty runs without an error.
+  ' The print list goes to the List & Label stand-in with the chosen addresses; "by criteria" with
+  ' every criterion empty runs without an error.
   <Fact>
-  Public Sub L1_DruckListeUndLeereKriterien()
+  Public Sub DruckListeUndLeereKriterien()
     Dim sAusgabe As String = Path.GetTempFileName()
     Environment.SetEnvironmentVariable("LISTLABEL_OUTPUT", sAusgabe)
     Dim oOrte As New Orte(_srv), oSelekts As New Selekts(_srv)
@@ -344,10 +341,9 @@ Public Class Jobs14Tests
     BasicsTests.Ausführen("DELETE FROM adrSelekts WHERE SelektID = ?", oSelekts(0).SelektId)
   End Sub
 
-  ' L1 (mended: the criteria query joins both selections, so an address without them was never
-  ' found): an address with a place and no selection is printed by its place.
+  ' An address with a place and no selection is printed by its place.
   <Fact>
-  Public Sub L1_KriterienAdresseOhneSelektion()
+  Public Sub KriterienAdresseOhneSelektion()
     Dim sAusgabe As String = Path.GetTempFileName()
     Environment.SetEnvironmentVariable("LISTLABEL_OUTPUT", sAusgabe)
     Dim sAdr As String = AnlegenMitOrt("Ohne Selektion KG", "Weg 1")
@@ -364,9 +360,9 @@ Public Class Jobs14Tests
     File.Delete(sAusgabe)
   End Sub
 
-  ' L8: the main mail addresses of the list go to the clipboard.
+  ' The main mail addresses of the list go to the clipboard.
   <Fact>
-  Public Sub L8_MailAdressenInZwischenablage()
+  Public Sub MailAdressenInZwischenablage()
     Dim oNeu As New Adressen(_srv)
     oNeu.NewAdresse()
     oNeu(0).AdrNrA = _kuerzel
@@ -395,9 +391,9 @@ Public Class Jobs14Tests
     Ctl(Of Button)("btnExport").PerformClick()
   End Sub
 
-  ' O: the options dialog writes the info-board switch into the base data.
+  ' The options dialog writes the info-board switch into the base data.
   <Fact>
-  Public Sub O_OptionenSchreibenGrunddaten()
+  Public Sub OptionenSchreibenGrunddaten()
     Oeffnen(Anlegen("Optionen KG"))
     Using oGrd As New clsBnNETGrdSrv
       oGrd.init(AppPath, "FIRMA" & vbTab & "ADMIN", False, "")
@@ -417,10 +413,10 @@ Public Class Jobs14Tests
     End Using
   End Sub
 
-  ' O: for a user with the address right but without the right to presets (365) the options
-  ' show their settings groups disabled; the info board stays free as the code leaves it.
+  ' For a user with the address right but without the right to presets (365) the options show their
+  ' settings groups disabled; the info board stays free as the code leaves it.
   <Fact>
-  Public Sub O_OptionenOhneVoreinstellungsrecht()
+  Public Sub OptionenOhneVoreinstellungsrecht()
     Dim sBenutzer As String = "U" & _kuerzel
     Dim sAdr As String = Anlegen("Rechte KG")
     BasicsTests.Ausführen("INSERT INTO benRechte (Anmeldekuerzel, Programmteil, Recht) VALUES (?, 160, 30)", sBenutzer)
@@ -459,10 +455,10 @@ Public Class Jobs14Tests
   End Function
   Private ReadOnly _orte As New List(Of Integer)
 
-  ' N3: with the ELO switch on, Ctrl+F12 searches the ELO archive (CreateObject finds the client by
-  ' its ProgId) for place and street of the shown address and jumps to the hit.
+  ' With the ELO switch on, Ctrl+F12 searches the ELO archive (CreateObject finds the client by its
+  ' ProgId) for place and street of the shown address and jumps to the hit.
   <Fact>
-  Public Sub N3_EloSuche()
+  Public Sub EloSuche()
     Oeffnen(AnlegenMitOrt("Elo KG", "Elogasse 1"))
     Dim oAdr As Object = _form.GetType.GetProperty("oClsAdress", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(_form)
     oAdr.GetType.GetField("bELO", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(oAdr, True)
@@ -472,11 +468,10 @@ Public Class Jobs14Tests
     Assert.Contains("DoInvisibleSearch(Anlagenadresse, Ort" & _kuerzel & " D-79998, Elogasse 1)", Modulaufrufe(nLog))
   End Sub
 
-  ' M1 (mended: under Mono a note from the editor did not count as a change; the note's plain text,
-  ' which exports and prints read, was not stored): the note written in the text-module editor is
-  ' shown, the address counts as changed, and saving stores the note as text too.
+  ' The note written in the text-module editor is shown, the address counts as changed, and saving
+  ' stores the note as text too.
   <Fact>
-  Public Sub M1_HinweisAusEditor()
+  Public Sub HinweisAusEditor()
     Dim sAdr As String = Anlegen("Hinweis KG")
     Oeffnen(sAdr)
     Editor("Hund im Hof")
@@ -489,10 +484,10 @@ Public Class Jobs14Tests
     Assert.Equal("Hund im Hof", oAdr(0).Hinweis.Trim)
   End Sub
 
-  ' M2, M3: the info text from the editor is stored at once; the short letter opens the editor on
-  ' the text module "Kurzbrief" of the address.
+  ' The info text from the editor is stored at once; the short letter opens the editor on the text
+  ' module "Kurzbrief" of the address.
   <Fact>
-  Public Sub M2_M3_InfotextUndKurzbrief()
+  Public Sub InfotextUndKurzbrief()
     Dim sAdr As String = Anlegen("Infotext KG")
     Oeffnen(sAdr)
     Editor("Schluessel beim Nachbarn")
@@ -506,10 +501,9 @@ Public Class Jobs14Tests
     Assert.Contains("ShowEditor(Adresse, " & sAdr & ", ADR:=" & sAdr & ";Kurzbrief)", Modulaufrufe(nLog))
   End Sub
 
-  ' M4 (mended: the progress counted from 0, so it ended one short): the full-text index is rebuilt
-  ' for the shown address, which the text search then finds.
+  ' The full-text index is rebuilt for the shown address, which the text search then finds.
   <Fact>
-  Public Sub M4_TextrechercheAufbauen()
+  Public Sub TextrechercheAufbauen()
     Dim sAdr As String = Anlegen("Volltext" & _kuerzel)
     BasicsTests.Ausführen("UPDATE adrAdressen SET TextRech = NULL WHERE AdrNrGes = ?", sAdr)
     Oeffnen(sAdr)
@@ -526,10 +520,10 @@ Public Class Jobs14Tests
     Assert.Equal(sAdr, oAdr(0).AdrNrGes)
   End Sub
 
-  ' N1, N2: TomTom gets the address to keep in the portal; the map gets it with the own company
-  ' from the base data.
+  ' TomTom gets the address to keep in the portal; the map gets it with the own company from the
+  ' base data.
   <Fact>
-  Public Sub N1_N2_TomTomUndKarte()
+  Public Sub TomTomUndKarte()
     Dim sFirma As String = Anlegen("Eigene Firma")
     Dim sAdr As String = Anlegen("Karte KG")
     Oeffnen(sAdr)
@@ -549,9 +543,9 @@ Public Class Jobs14Tests
     Assert.Contains("openMap(" & sAdr & "; " & sFirma & ")", Modulaufrufe(nLog))
   End Sub
 
-  ' N5: Help > Info shows 001's program-info dialog with the part's author.
+  ' Help > Info shows 001's program-info dialog with the part's author.
   <Fact>
-  Public Sub N5_ProgrammInfo()
+  Public Sub ProgrammInfo()
     Oeffnen(Anlegen("Info KG"))
     Dim sAutor As String = ""
     _dialogName = "frmAssembyInfo"
@@ -563,10 +557,10 @@ Public Class Jobs14Tests
     Assert.Equal("Erika Beispiel", sAutor)
   End Sub
 
-  ' O (mended: the contact-type cell had no button): in the options the button of a standard
-  ' contact opens the type choice, which writes the type and its name into the row.
+  ' In the options the button of a standard contact opens the type choice, which writes the type and
+  ' its name into the row.
   <Fact>
-  Public Sub O_StandardkontaktArtWaehlen()
+  Public Sub StandardkontaktArtWaehlen()
     Oeffnen(Anlegen("Kontaktart KG"))
     Dim aGewaehlt() As Object = Nothing
     _dialogName = "frmOptions"
@@ -585,9 +579,9 @@ Public Class Jobs14Tests
     Assert.Equal({CObj("1"), CObj("Fax")}, aGewaehlt)
   End Sub
 
-  ' L7: the export dialog sends the address card of the shown address as SMS.
+  ' The export dialog sends the address card of the shown address as SMS.
   <Fact>
-  Public Sub L7_SMS()
+  Public Sub SMS()
     Dim sAdr As String = AnlegenMitOrt("SMS KG", "Funkweg 2")
     Oeffnen(sAdr)
     Dim nLog As Integer = ModulLogZeilen()
@@ -595,10 +589,9 @@ Public Class Jobs14Tests
     Assert.Contains("SendSMS(SMS KG" & vbLf & "Funkweg 2" & vbLf & "79998 Ort" & _kuerzel, Modulaufrufe(nLog))
   End Sub
 
-  ' L9 (mended: under Mono the text box's own edit menu hid the address-code menu): the letter
-  ' address and the address code go to the clipboard.
+  ' The letter address and the address code go to the clipboard.
   <Fact>
-  Public Sub L9_BriefadresseUndKuerzelInZwischenablage()
+  Public Sub BriefadresseUndKuerzelInZwischenablage()
     Dim sAdr As String = AnlegenMitOrt("Brief KG", "Postweg 3")
     Oeffnen(sAdr)
     Menue("mnuEditClipboard")
@@ -608,10 +601,10 @@ Public Class Jobs14Tests
     Assert.Equal(sAdr, Clipboard.GetText)
   End Sub
 
-  ' L1: listing with "delete while listing" deletes the old unused address and keeps and names
-  ' the one with an invoice.
+  ' Listing with "delete while listing" deletes the old unused address and keeps and names the one
+  ' with an invoice.
   <Fact>
-  Public Sub L1_LoeschenBeimListen()
+  Public Sub LoeschenBeimListen()
     Environment.SetEnvironmentVariable("LISTLABEL_OUTPUT", Path.GetTempFileName())
     Dim sAlt As String = Anlegen("Alt KG"), sBenutzt As String = Anlegen("Benutzt KG")
     BasicsTests.Ausführen("UPDATE adrAdressen SET DatumErfasst = ? WHERE AdrNrGes IN (?, ?)", New Date(2019, 5, 5), sAlt, sBenutzt)
@@ -654,11 +647,10 @@ Public Class Jobs14Tests
     File.Delete(sAusgabe)
   End Sub
 
-  ' K2 (mended: the address server dropped the salutation, letter salutation, selection and bank
-  ' named by text): a file in the own semicolon format becomes an address with code, place,
-  ' contacts and those master data.
+  ' A file in the own semicolon format becomes an address with code, place, contacts and those
+  ' master data.
   <Fact>
-  Public Sub K2_ImportAusDatei()
+  Public Sub ImportAusDatei()
     Oeffnen(Anlegen("Datei KG"))
     Dim sDatei As String = Path.Combine(Path.GetTempPath(), _kuerzel & ".txt")
     File.WriteAllText(sDatei, "ADRESSKUERZEL;ANREDE;VORNAME;NAME" & vbCrLf & ";Herr;Kai;" & _kuerzel & "Datei;;Dateiweg 7;D;79100;Freiburg;0761 1;0761 2;kai@example.org;;;;" & _kuerzel & " Hallo;" & _kuerzel & ";;;;;" & _kuerzel & ";" & vbCrLf)
@@ -672,9 +664,9 @@ Public Class Jobs14Tests
     Assert.Equal({"Herr", _kuerzel & " Hallo", _kuerzel, _kuerzel}, {oAdr(0).Anrede(0).Anrede, oAdr(0).Briefanrede(0).BriefAnrede, oAdr(0).Selekt1(0).Selekt, oAdr(0).Bank(0).Bank})
   End Sub
 
-  ' K3: a vCard becomes an address with name, street, place and its mail as main contact 3.
+  ' A vCard becomes an address with name, street, place and its mail as main contact 3.
   <Fact>
-  Public Sub K3_ImportVCard()
+  Public Sub ImportVCard()
     Oeffnen(Anlegen("Karte KG"))
     Dim sDatei As String = Path.Combine(Path.GetTempPath(), _kuerzel & ".vcf")
     File.WriteAllText(sDatei, String.Join(vbCrLf, "BEGIN:VCARD", "VERSION:2.1", "N:" & _kuerzel & "Karte;Vera", "TEL;WORK;VOICE:0761 55",

@@ -85,7 +85,7 @@ CREATE TABLE IF NOT EXISTS Abteilungen (
   AbteilungsNr int NOT NULL PRIMARY KEY,
   Bezeichnung varchar(100)
 );
--- The address management takes the first department of its list (clsAdress.24.vb, frmPrivoLia.10.vb): one is there.
+-- The address management takes the first department of its list (clsAdress.FormSteuerungSpezialsuche.vb, frmPrivoLia.RegisterToolbarPopupMenues.vb): one is there.
 INSERT IGNORE INTO Abteilungen (AbteilungsNr, Bezeichnung) VALUES (0, 'Zentrale');
 
 -- Address server (ALVEDOR.Adressverwaltung.bnNETAdrSrv) and the address management's own queries (005 modSQL).

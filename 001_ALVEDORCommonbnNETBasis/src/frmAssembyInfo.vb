@@ -72,7 +72,7 @@ Friend Class frmAssembyInfo
 
         Const cYHelpSpace As Integer = 32
         Const cYBearbeitenSpace As Integer = 40
-        Const cNull As Integer = 2
+        Const cYRandUnten As Integer = 2
         Const cXBearbeitenSpace As Integer = 5
 
         Dim nLeft As Integer
@@ -80,7 +80,7 @@ Friend Class frmAssembyInfo
         ' Stacks the buttons upward from the bottom-right corner. With ClientSize 842x552 and
         ' width 115: left = 722, Close top = 510, Help 478, Copy 438, Systeminfo 398.
         nLeft = Me.ClientSize.Width - btnClose.Width - cXBearbeitenSpace
-        btnClose.Location = New Point(nLeft, Me.ClientSize.Height - cNull - cYBearbeitenSpace)
+        btnClose.Location = New Point(nLeft, Me.ClientSize.Height - cYRandUnten - cYBearbeitenSpace)
         btnHelp.Location = New Point(nLeft, btnClose.Top - cYHelpSpace)
         btnCopy.Location = New Point(nLeft, btnHelp.Top - cYBearbeitenSpace)
         btnSystemInformation.Location = New Point(nLeft, btnCopy.Top - cYBearbeitenSpace)

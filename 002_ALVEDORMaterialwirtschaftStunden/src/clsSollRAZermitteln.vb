@@ -810,8 +810,8 @@ WeiterRechnen:
 
         Dim resMid1 As Single = 0
         Dim resMid2 As Single = 0
-        Dim startTeil2 As Integer
-        Dim startTeil3 As Integer
+        Dim nVonBlock As Integer
+        Dim nBisBlock As Integer
         Dim tmpVon As Date
         Dim tmpBis As Date
         Dim sVonZeit As String
@@ -882,29 +882,29 @@ WeiterRechnen:
         End If
 
         ' Hol die Stufe, auf der der aktuelle "von" Wert steht
-        If sVonZeit <= sRSbis3 And sRSbis3 <> "00:00" Then startTeil2 = 3
-        If sVonZeit <= sRSbis2 And sRSbis2 <> "00:00" Then startTeil2 = 2
-        If sVonZeit <= sRSbis1 And sRSbis1 <> "00:00" Then startTeil2 = 1
+        If sVonZeit <= sRSbis3 And sRSbis3 <> "00:00" Then nVonBlock = 3
+        If sVonZeit <= sRSbis2 And sRSbis2 <> "00:00" Then nVonBlock = 2
+        If sVonZeit <= sRSbis1 And sRSbis1 <> "00:00" Then nVonBlock = 1
 
         ' Hol die Stufe, bei der der aktuelle "bis" Wert steht
-        If sBisZeit <= sRSvon3 And sRSbis2 <> "00:00" Then startTeil3 = 2
-        If sBisZeit <= sRSvon2 And sRSbis1 <> "00:00" Then startTeil3 = 1
-        If sBisZeit >= sRSvon3 And sRSbis3 <> "00:00" Then startTeil3 = 3
+        If sBisZeit <= sRSvon3 And sRSbis2 <> "00:00" Then nBisBlock = 2
+        If sBisZeit <= sRSvon2 And sRSbis1 <> "00:00" Then nBisBlock = 1
+        If sBisZeit >= sRSvon3 And sRSbis3 <> "00:00" Then nBisBlock = 3
 
         ' Wenn Start- und Endezeit im gleichen Zeitabschnitt liegen
         ' gibt es keine Pause
-        If startTeil2 = startTeil3 Then
+        If nVonBlock = nBisBlock Then
             siPauseMinuten = 0
 
         Else
 
 
             ' Füllen der Rückgabewerte mit ergebnissen
-            If startTeil2 = 1 And startTeil3 = 2 Then siPauseMinuten = resMid1
-            If startTeil2 = 1 And startTeil3 = 0 Then siPauseMinuten = resMid1
+            If nVonBlock = 1 And nBisBlock = 2 Then siPauseMinuten = resMid1
+            If nVonBlock = 1 And nBisBlock = 0 Then siPauseMinuten = resMid1
 
-            If startTeil2 = 2 And startTeil3 = 3 Then siPauseMinuten = resMid2
-            If startTeil2 = 1 And startTeil3 = 3 Then siPauseMinuten = resMid1 + resMid2
+            If nVonBlock = 2 And nBisBlock = 3 Then siPauseMinuten = resMid2
+            If nVonBlock = 1 And nBisBlock = 3 Then siPauseMinuten = resMid1 + resMid2
         End If
 
         If bKleinerVonMin = True Then

@@ -16,15 +16,15 @@ Friend Class CommandAnalyzer
 
     Dim stDat As Integer
     Dim Position, i As Integer
-    Dim serr As String
+    Dim sZeichen As String
 
     Position = InStr(1, UCase(sqlCommand), "#")
     If Position > 0 Then
       ' An Access literal #MM/dd/yyyy# becomes 'dd.MM.yyyy'. A time part after a space is kept,
       ' and literals under 8 characters or not valid dates stay as they are.
       For Position = 1 To Len(sqlCommand)
-        serr = Mid(sqlCommand, Position, 1)
-        Select Case serr
+        sZeichen = Mid(sqlCommand, Position, 1)
+        Select Case sZeichen
           Case "#"
             stDat = InStr(Position + 1, sqlCommand, "#")
             If stDat > 0 Then
@@ -62,24 +62,24 @@ Friend Class CommandAnalyzer
 
     Position = InStr(1, UCase(sqlCommand), "LIKE")
     If Position > 0 Then
-      Dim ph As String
+      Dim sHochkomma As String
 
       ' For each LIKE, the scan runs up to the second quote and turns * into % only beside a
       ' quote, so an inner * is kept.
       While Position <> 0
-        Dim i1 As Integer = 0
+        Dim nHochkommas As Integer = 0
 
         For Position = Position To Len(sqlCommand)
-          serr = Mid(sqlCommand, Position, 1)
-          Select Case serr
+          sZeichen = Mid(sqlCommand, Position, 1)
+          Select Case sZeichen
             Case "'"
-              i1 += 1
-              If i1 > 1 Then
+              nHochkommas += 1
+              If nHochkommas > 1 Then
                 Exit For
               End If
             Case "*"
-              ph = "'"
-              If ph = Mid(sqlCommand, Position - 1, 1) OrElse ph = Mid(sqlCommand + Space(1), Position + 1, 1) Then
+              sHochkomma = "'"
+              If sHochkomma = Mid(sqlCommand, Position - 1, 1) OrElse sHochkomma = Mid(sqlCommand + Space(1), Position + 1, 1) Then
 
                 Mid(sqlCommand, Position, 1) = "%"
               End If

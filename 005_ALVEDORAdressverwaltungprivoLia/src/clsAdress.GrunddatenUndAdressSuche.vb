@@ -365,7 +365,7 @@ Partial Friend Class clsAdress
     ''' </remarks>
 	Friend Function AddressGet(sAdrNrA As String) As Boolean
         ' Holds the current step so the error message can name where the failure happened.
-        Dim sRefactoringPath As String = ""
+        Dim sStep As String = ""
 		Try
 			With oFrmPrivoLia
                 'kein Ergebnis bei: Sternzeichen und Prozentzeichen abfangen
@@ -378,14 +378,14 @@ Partial Friend Class clsAdress
                     Return False
                 End If
 
-                sRefactoringPath = "Mauszeiger auf Sanduhr setzen"
+                sStep = "Mauszeiger auf Sanduhr setzen"
 				.Cursor = Cursors.WaitCursor
                 .bnStatusProgress = Start
 				.bnStatusProgressText = "Adressen werden gesucht ..."
 				.bnStatusProgressButtonCancelVisible = True
                 .bNoEvents = True
 
-                sRefactoringPath = "Felder zurücksetzen"
+                sStep = "Felder zurücksetzen"
                 If Not FieldsReset(True) Then
                     .Cursor = Cursors.Default
                     .bNoEvents = False
@@ -400,15 +400,15 @@ Partial Friend Class clsAdress
                 '=> keine Endlos-Ereignisse erzeugen durch wiederholtes Filtern durch das Setzen von txtSuche.Text
                 .txtSuche.Enabled = False
 
-                sRefactoringPath = "Register Infos anzeigen"
+                sStep = "Register Infos anzeigen"
                 .tabDetails.SelectedIndex = 0
                 .bNoEvents = False
                 .txtSuche.Enabled = True
 
-                sRefactoringPath = "Neues Adressobjekt erzeugen"
+                sStep = "Neues Adressobjekt erzeugen"
                 If oAdressen Is Nothing Then oAdressen = New Adressen(oAdrSrv)
 
-                sRefactoringPath = "Umlaute ersetzen"
+                sStep = "Umlaute ersetzen"
                 Dim sSearchOri As String = sAdrNrA
                 ' Each spelling variant is appended only if it differs from the input, and the
                 ' comparison is case-sensitive. So any lowercase input also gains an uppercased
@@ -431,7 +431,7 @@ Partial Friend Class clsAdress
 		Catch ex As Exception
             ErrorLog(ex,
                      "Fehler beim Ermitteln der Adresse!" & vbCrLf &
-                     "Bei: '" & sRefactoringPath & "'", enuLogType.Full, enuMessageType.MessageOnly, MessageBoxIcon.Warning, clsBnNETInit.LoginInfo, APP_NAME, sLogFile)
+                     "Bei: '" & sStep & "'", enuLogType.Full, enuMessageType.MessageOnly, MessageBoxIcon.Warning, clsBnNETInit.LoginInfo, APP_NAME, sLogFile)
 			Return False
         Finally
             ' This runs on every exit, including the early returns and a successful start. The
@@ -445,7 +445,7 @@ Partial Friend Class clsAdress
     ''' ermittelt Adressen aus der Datenbank
     ''' </summary>
     Friend Function AddressGet_FindAdrNrGesAndInTextRech(sSuchBegriff As String) As Boolean
-        Dim sRefactoringPath As String = ""
+        Dim sStep As String = ""
         Try
             With oFrmPrivoLia
                 'kein Ergebnis bei: Sternzeichen und Prozentzeichen abfangen
@@ -458,11 +458,11 @@ Partial Friend Class clsAdress
                     Return False
                 End If
 
-                sRefactoringPath = "Mauszeiger auf Sanduhr setzen"
+                sStep = "Mauszeiger auf Sanduhr setzen"
                 .Cursor = Cursors.WaitCursor
                 .bNoEvents = True
 
-                sRefactoringPath = "Felder zurücksetzen"
+                sStep = "Felder zurücksetzen"
                 If Not FieldsReset(True) Then
                     .Cursor = Cursors.Default
                     .bNoEvents = False
@@ -470,14 +470,14 @@ Partial Friend Class clsAdress
                 End If
                 .bNoEvents = True
 
-                sRefactoringPath = "Register Infos anzeigen"
+                sStep = "Register Infos anzeigen"
                 .tabDetails.SelectedIndex = 0
                 .bNoEvents = False
 
-                sRefactoringPath = "Neues Adressobjekt erzeugen"
+                sStep = "Neues Adressobjekt erzeugen"
                 If oAdressen Is Nothing Then oAdressen = New Adressen(oAdrSrv)
 
-                sRefactoringPath = "Umlaute ersetzen"
+                sStep = "Umlaute ersetzen"
                 Dim sSearchOri As String = sSuchBegriff
                 ' Same variant rule as AddressGet, but the terms are joined with spaces, not
                 ' commas. Example: "Strasse" becomes "Strasse STRAßE STRASSE".
@@ -496,7 +496,7 @@ Partial Friend Class clsAdress
         Catch ex As Exception
             ErrorLog(ex,
                      "Fehler beim Ermitteln der Adresse!" & vbCrLf &
-                     "Bei: '" & sRefactoringPath & "'", enuLogType.Full, enuMessageType.MessageOnly, MessageBoxIcon.Warning, clsBnNETInit.LoginInfo, APP_NAME, sLogFile)
+                     "Bei: '" & sStep & "'", enuLogType.Full, enuMessageType.MessageOnly, MessageBoxIcon.Warning, clsBnNETInit.LoginInfo, APP_NAME, sLogFile)
             Return False
         Finally
             oFrmPrivoLia.bNoEvents = False

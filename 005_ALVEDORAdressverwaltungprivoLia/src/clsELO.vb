@@ -11,20 +11,20 @@ Public Class clsELO
             Dim ELO_InvisibelSearch As Object
             Dim ELO_SearchID As Object
 
-            Dim ElOstr As String = ""
-            Dim ELObel As String = ""
+            Dim sEloOrt As String = ""
+            Dim sEloStrasse As String = ""
             Dim ELOMaskName As String = ""
 
-            ElOstr = sOrt
-            ELObel = sStrasse
+            sEloOrt = sOrt
+            sEloStrasse = sStrasse
             ELOMaskName = CType(ELO.LookupMaskName("Anlagenadresse"), String)
 
             With ELO
                 ''Parameter für die Suche
                 .PrepareObject(0, 0, ELOMaskName)
                 ' Field 0 gets the town and field 1 the street.
-                .setobjattrib(0, ElOstr)
-                .setobjattrib(1, ELObel)
+                .setobjattrib(0, sEloOrt)
+                .setobjattrib(1, sEloStrasse)
                 ELO_InvisibelSearch = .DoInvisibleSearch()
                 ELO_SearchID = .GetEntryId(&H10000000)
                 .gotoid(ELO_SearchID)

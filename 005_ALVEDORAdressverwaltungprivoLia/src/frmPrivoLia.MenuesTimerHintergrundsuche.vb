@@ -184,8 +184,8 @@ Partial Friend Class frmPrivoLia
         If Not tomTom.Init(ALVEDOR.Common.bnNETBasis.clsBnNETInit.AppPath, ALVEDOR.Common.bnNETBasis.clsBnNETInit.LoginInfo, ALVEDOR.Common.bnNETBasis.clsBnNETInit.EigeneGrundDaten) Then Exit Sub
         ' The default button is No. The second argument of showAdresse is the inverse of the
         ' answer.
-        Dim oldAdmess As System.Windows.Forms.DialogResult = MessageBox.Show("Soll die Adresse dauerhaft im Portal gespeichert werden?", APP_NAME, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
-        If oldAdmess = Windows.Forms.DialogResult.Yes Then
+        Dim nAntwort As System.Windows.Forms.DialogResult = MessageBox.Show("Soll die Adresse dauerhaft im Portal gespeichert werden?", APP_NAME, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
+        If nAntwort = Windows.Forms.DialogResult.Yes Then
             tomTom.showAdresse(oClsAdress.oAdressen.Item(oClsAdress.nActiveAddressIndex), False)
         Else
             tomTom.showAdresse(oClsAdress.oAdressen.Item(oClsAdress.nActiveAddressIndex), True)

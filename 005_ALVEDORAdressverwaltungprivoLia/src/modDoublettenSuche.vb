@@ -148,8 +148,8 @@ Module modDoublettenSuche
         ' 70 percent of the place-name length, rounded by CInt: "Neustadt" has 8 characters, 5.6
         ' becomes 6, and the pattern is "Neusta%". A Nothing place name makes Substring throw,
         ' which AdresseVorhanden reports as False.
-        Dim iName_6tel As Single = iOrtLenght / 10 * 7
-        iOrtLenght = CInt(iName_6tel)
+        Dim iOrt7tel As Single = iOrtLenght / 10 * 7
+        iOrtLenght = CInt(iOrt7tel)
 
         Dim sOrt7tel As String
         sOrt7tel = sOrt.Substring(0, iOrtLenght) & "%"

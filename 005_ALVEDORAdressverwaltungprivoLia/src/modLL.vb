@@ -128,16 +128,16 @@ Public Module modLL
         Dim nLen As Integer 'Länge des Hilfsstrings
 
         '----------------------
-        'Abfragen, ob im ContrlBN.ini ein Eintrag für die Duplexfähigkeit 
+        'Abfragen, ob im bnContrl.ini ein Eintrag für die Duplexfähigkeit 
         'des Druckers existiert; wenn nicht, dann als duplexfähig annehmen
         '----------------------
         Dim nDuplexDrucker As Integer 'ist der Drucker duplexfähig? 0 = nicht vorhanden, 1 = bedruckbar, aber Dialogboxeinstellung, 2 = ein-/ausschaltbar Dialogbox, 3 = standardmäßig (nicht veränderbar) bedruckbar
-        Dim s As String = "DruckVerwaltung" 'Sektion im ini Datei
-        Dim s2 As String = "SupportCopiesFromPrinter" 'key 
-        Dim s3 As String = "0" 'Vorgabe wert
-        Dim sHilf2 As New StringBuilder(256)
-        Dim s5 As String = ALVEDOR.Common.bnNETBasis.clsBnNETInit.AppPath & "bnContrl.ini" 'Dateiname der .ini Datei
-        nLen = GetPrivateProfileString(s, s2, s3, sHilf2, sHilf2.Capacity, s5) 'ini datei lesen
+        Dim sSektion As String = "DruckVerwaltung" 'Sektion im ini Datei
+        Dim sKey As String = "SupportCopiesFromPrinter" 'key 
+        Dim sVorgabe As String = "0" 'Vorgabe wert
+        Dim sWert As New StringBuilder(256)
+        Dim sIniDatei As String = ALVEDOR.Common.bnNETBasis.clsBnNETInit.AppPath & "bnContrl.ini" 'Dateiname der .ini Datei
+        nLen = GetPrivateProfileString(sSektion, sKey, sVorgabe, sWert, sWert.Capacity, sIniDatei) 'ini datei lesen
         ' GetPrivateProfileString returns the default "0" when the key or file is missing, so only
         ' an empty value in the ini ends here. That early exit returns False without showing the
         ' dialog.
@@ -146,7 +146,7 @@ Public Module modLL
             Exit Function
         Else
             ' A non-numeric ini value throws here; this function has no handler.
-            nDuplexDrucker = CInt(sHilf2.ToString.Substring(0, nLen))
+            nDuplexDrucker = CInt(sWert.ToString.Substring(0, nLen))
         End If
 
         '++++++++++++++++++

@@ -89,13 +89,13 @@ Public Class frmTerminverschieben
             Me.Visible = True
         End If
 
-        Dim PerNP As New clsNETAdrSrv()
-        Dim PersList As New Adressen(PerNP)
-        PerNP.Init(AppPath, LoginInfo, clsBnNETInit.EigeneGrundDaten, DemoVersion)
+        Dim oAdrSrv As New clsNETAdrSrv()
+        Dim PersList As New Adressen(oAdrSrv)
+        oAdrSrv.Init(AppPath, LoginInfo, clsBnNETInit.EigeneGrundDaten, DemoVersion)
         Dim sNotePerson As String = ""
 
         Dim lstAdresse As New Adressen()
-        lstAdresse.AdressServer = PerNP
+        lstAdresse.AdressServer = oAdrSrv
         lstAdresse.Find(TerminNEU.Adresse, Adressen.enuAddressRange.AdrNrGes)
         If lstAdresse.Count > 0 Then
             ' Builds one line "Name;Street;City;Phone;Mobile" followed by a "-" line. Only the

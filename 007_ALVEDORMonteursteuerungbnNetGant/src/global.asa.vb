@@ -334,8 +334,8 @@ Public Class clsTermin
             Dim Err As Short
             Dim strSQL As String
             Dim DBDim As New ALVEDOR.Basics.bnNETDBConnect.DBConnect
-            Dim strDblWerkstatt As Double
-            Dim strDblBaustelle As Double
+            Dim dblWerkstatt As Double
+            Dim dblBaustelle As Double
 
             ' An empty Typ returns -1 and skips the database completely.
             If Typ = "" Then
@@ -382,24 +382,24 @@ Public Class clsTermin
 
                             ' The first query sets the totals with "=", so it must stay first. The
                             ' three queries below add to them with "+=".
-                            strDblBaustelle = CDbl(rs.Field("ZeitenBaustelle"))
-                            strDblWerkstatt = CDbl(rs.Field("ZeitenWerkstatt"))
+                            dblBaustelle = CDbl(rs.Field("ZeitenBaustelle"))
+                            dblWerkstatt = CDbl(rs.Field("ZeitenWerkstatt"))
 
                             'Stunden
                             strSQL = "SELECT SUM([PosAztW] * [PosMenge]) AS ZeitenWerkstatt, SUM([PosAztB] * [PosMenge]) AS ZeitenBaustelle FROM [Position] WHERE [PosProj] = '" & strTypNr & "' AND [PosSAKZ] = 'P' AND [PosSASZ] <> 'A' AND [PosUNr] IS NULL AND [PosAztEH] = 'Stunden'"
                             rs.SQL(strSQL, "GetPersonal", Err, 0)
                             ' The unit 'Stunden' is already in hours, so only PosMenge multiplies
                             ' it. For example, 1.5 * 2 = 3 hours.
-                            strDblBaustelle += CDbl(rs.Field("ZeitenBaustelle"))
-                            strDblWerkstatt += CDbl(rs.Field("ZeitenWerkstatt"))
+                            dblBaustelle += CDbl(rs.Field("ZeitenBaustelle"))
+                            dblWerkstatt += CDbl(rs.Field("ZeitenWerkstatt"))
 
                             'Hundert
                             strSQL = "SELECT SUM([PosAztW] / 100 * [PosMenge]) AS ZeitenWerkstatt, SUM([PosAztB] / 100 * [PosMenge]) AS ZeitenBaustelle FROM [Position] WHERE [PosProj] = '" & strTypNr & "' AND [PosSAKZ] = 'P' AND [PosSASZ] <> 'A' AND [PosUNr] IS NULL AND [PosAztEH] = 'Arb.Einh'"
                             rs.SQL(strSQL, "GetPersonal", Err, 0)
                             ' 'Arb.Einh' is divided by 100 to give hours. For example, 150 / 100 *
                             ' 2 = 3 hours.
-                            strDblBaustelle += CDbl(rs.Field("ZeitenBaustelle"))
-                            strDblWerkstatt += CDbl(rs.Field("ZeitenWerkstatt"))
+                            dblBaustelle += CDbl(rs.Field("ZeitenBaustelle"))
+                            dblWerkstatt += CDbl(rs.Field("ZeitenWerkstatt"))
 
                             'Zuschläge
                             strSQL = "SELECT SUM([PosAztW] / 60 * [PosMenge]) AS ZeitenWerkstatt, SUM([PosAztB] / 60 * [PosMenge]) AS ZeitenBaustelle FROM [Position] WHERE [PosProj] = '" & strTypNr & "' AND [PosSAKZ] = 'Z' AND [PosAztEH] = 'Minuten'"
@@ -407,12 +407,12 @@ Public Class clsTermin
                             ' The surcharge rows (PosSAKZ 'Z') are filtered only by the unit
                             ' 'Minuten', not by PosSASZ or PosUNr. Surcharges in other units are
                             ' not added.
-                            strDblBaustelle += CDbl(rs.Field("ZeitenBaustelle"))
-                            strDblWerkstatt += CDbl(rs.Field("ZeitenWerkstatt"))
+                            dblBaustelle += CDbl(rs.Field("ZeitenBaustelle"))
+                            dblWerkstatt += CDbl(rs.Field("ZeitenWerkstatt"))
 
                             ' Werkstatt and Baustelle hours are summed separately and only added
                             ' together here. The result is also cached for the final return below.
-                            SollZeit = strDblBaustelle + strDblWerkstatt
+                            SollZeit = dblBaustelle + dblWerkstatt
                             mvar_blnSollZeit = SollZeit
 
                         End If
@@ -422,28 +422,28 @@ Public Class clsTermin
                             strSQL = "SELECT SUM([PosAztW] / 60 * [PosMenge]) AS ZeitenWerkstatt, SUM([PosAztB] / 60 * [PosMenge]) AS ZeitenBaustelle FROM [RegiePos] WHERE [PosProj] = '" & strTypNr & "' AND [PosSAKZ] = 'P' AND [PosSASZ] <> 'A' AND [PosUNr] IS NULL AND [PosAztEH] = 'Minuten'"
                             rs.SQL(strSQL, "GetPersonal", Err, 0)
 
-                            strDblBaustelle = CDbl(rs.Field("ZeitenBaustelle"))
-                            strDblWerkstatt = CDbl(rs.Field("ZeitenWerkstatt"))
+                            dblBaustelle = CDbl(rs.Field("ZeitenBaustelle"))
+                            dblWerkstatt = CDbl(rs.Field("ZeitenWerkstatt"))
 
                             'Stunden
                             strSQL = "SELECT SUM([PosAztW] * [PosMenge]) AS ZeitenWerkstatt, SUM([PosAztB] * [PosMenge]) AS ZeitenBaustelle FROM [RegiePos] WHERE [PosProj] = '" & strTypNr & "' AND [PosSAKZ] = 'P' AND [PosSASZ] <> 'A' AND [PosUNr] IS NULL AND [PosAztEH] = 'Stunden'"
                             rs.SQL(strSQL, "GetPersonal", Err, 0)
-                            strDblBaustelle += CDbl(rs.Field("ZeitenBaustelle"))
-                            strDblWerkstatt += CDbl(rs.Field("ZeitenWerkstatt"))
+                            dblBaustelle += CDbl(rs.Field("ZeitenBaustelle"))
+                            dblWerkstatt += CDbl(rs.Field("ZeitenWerkstatt"))
 
                             'Hundert
                             strSQL = "SELECT SUM([PosAztW] / 100 * [PosMenge]) AS ZeitenWerkstatt, SUM([PosAztB] / 100 * [PosMenge]) AS ZeitenBaustelle FROM [RegiePos] WHERE [PosProj] = '" & strTypNr & "' AND [PosSAKZ] = 'P' AND [PosSASZ] <> 'A' AND [PosUNr] IS NULL AND [PosAztEH] = 'Arb.Einh'"
                             rs.SQL(strSQL, "GetPersonal", Err, 0)
-                            strDblBaustelle += CDbl(rs.Field("ZeitenBaustelle"))
-                            strDblWerkstatt += CDbl(rs.Field("ZeitenWerkstatt"))
+                            dblBaustelle += CDbl(rs.Field("ZeitenBaustelle"))
+                            dblWerkstatt += CDbl(rs.Field("ZeitenWerkstatt"))
 
                             'Zuschläge
                             strSQL = "SELECT SUM([PosAztW] / 60 * [PosMenge]) AS ZeitenWerkstatt, SUM([PosAztB] / 60 * [PosMenge]) AS ZeitenBaustelle FROM [RegiePos] WHERE [PosProj] = '" & strTypNr & "' AND [PosSAKZ] = 'Z' AND [PosAztEH] = 'Minuten'"
                             rs.SQL(strSQL, "GetPersonal", Err, 0)
-                            strDblBaustelle += CDbl(rs.Field("ZeitenBaustelle"))
-                            strDblWerkstatt += CDbl(rs.Field("ZeitenWerkstatt"))
+                            dblBaustelle += CDbl(rs.Field("ZeitenBaustelle"))
+                            dblWerkstatt += CDbl(rs.Field("ZeitenWerkstatt"))
 
-                            SollZeit = strDblBaustelle + strDblWerkstatt
+                            SollZeit = dblBaustelle + dblWerkstatt
                             mvar_blnSollZeit = SollZeit
                         End If
                         ' This branch tests Typ, not Art. Maintenance contracts take the

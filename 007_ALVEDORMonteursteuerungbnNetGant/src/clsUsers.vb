@@ -1298,7 +1298,7 @@ Public Class clsUsers
                 dbDBRelation.Dispose()
                 Exit Function
             End If
-            'bug1989 Db locked
+            ' The database may be locked: closing is tried on its own.
             Try
                 dbDBRelation.CloseDatabase()
                 dbDBRelation = Nothing

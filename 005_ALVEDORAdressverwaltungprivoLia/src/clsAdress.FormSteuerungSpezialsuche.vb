@@ -360,7 +360,7 @@ Partial Friend Class clsAdress
             .btnDel.Visible = Not bVisible
 
             ' When an address restriction is set, the move buttons stay hidden in both modes.
-            If Not CStr(sAdressEinschränkung) = "" Then
+            If Not sAdressEinschränkung = "" Then
                 .btnMoveFirst.Visible = False
                 .btnMovePrevious.Visible = False
                 .btnMoveNext.Visible = False
@@ -468,11 +468,11 @@ Partial Friend Class clsAdress
 
         ' Or evaluates both sides, so oOrt must not be Nothing even when sStrasse is set. The
         ' same holds for oOrtPostfach once the first test fails.
-        If Not CStr(sStrasse) = "" Or Not CStr(oOrt.Ort) = "" Then
+        If Not sStrasse = "" Or Not oOrt.Ort = "" Then
             GetOrt.sStrasse = sStrasse
             GetOrt.oOrt = oOrt
         Else
-            If Not CStr(sPostfach) = "" Or Not CStr(oOrtPostfach.Ort) = "" Then
+            If Not sPostfach = "" Or Not oOrtPostfach.Ort = "" Then
                 GetOrt.sStrasse = sPostfach
                 GetOrt.oOrt = oOrtPostfach
             Else
@@ -514,16 +514,16 @@ Partial Friend Class clsAdress
 
         Try
             'WHERE-Klausel erstellen
-            If CStr(sVerteiler) = "" Then
+            If sVerteiler = "" Then
                 sAND = "AND"
 
                 'Orte
-                If Not CStr(sLand) = "" Or Not CStr(sPLZ) = "" Or Not CStr(sOrt) = "" Then
+                If Not sLand = "" Or Not sPLZ = "" Or Not sOrt = "" Then
                     sOrtIDs = ""
 
                     sOrtIDs = Me.SearchOrtIds(sLand, sPLZ, sOrt)
 
-                    If Not CStr(sOrtIDs) = "" Then
+                    If Not sOrtIDs = "" Then
                         sFIELD = IIf(sWhere = "", "WHERE ", sAND & " ").ToString
 
                         ' A comma means several ids, which produce an IN list. A single id
@@ -544,14 +544,14 @@ Partial Friend Class clsAdress
                 End If
 
                 'Selekt1
-                If Not CStr(sSelekt1) = "" Then
+                If Not sSelekt1 = "" Then
                     sSelekt1IDs = ""
 
                     ' The second argument picks the selection list: 1 for Selekt1 and 2 for
                     ' Selekt2.
                     sSelekt1IDs = SearchSelektIds(sSelekt1, 1, True)
 
-                    If Not CStr(sSelekt1IDs) = "" Then
+                    If Not sSelekt1IDs = "" Then
                         sFIELD = IIf(sWhere = "", "WHERE ", sAND & " ").ToString
 
                         If sSelekt1IDs.IndexOf(",") > -1 Then
@@ -567,12 +567,12 @@ Partial Friend Class clsAdress
                         Exit Function
                     End If
                 End If
-                If Not CStr(sSelekt2) = "" Then
+                If Not sSelekt2 = "" Then
                     sSelekt2IDs = ""
 
                     sSelekt2IDs = SearchSelektIds(sSelekt2, 2, True)
 
-                    If Not CStr(sSelekt2IDs) = "" Then
+                    If Not sSelekt2IDs = "" Then
                         sFIELD = IIf(sWhere = "", "WHERE ", sAND & " ").ToString
 
                         If sSelekt2IDs.IndexOf(",") > -1 Then
@@ -590,12 +590,12 @@ Partial Friend Class clsAdress
                 End If
             Else
                 'Orte
-                If Not CStr(sLand) = "" Or Not CStr(sPLZ) = "" Or Not CStr(sOrt) = "" Then
+                If Not sLand = "" Or Not sPLZ = "" Or Not sOrt = "" Then
                     sOrtIDs = ""
 
                     sOrtIDs = Me.SearchOrtIds(sLand, sPLZ, sOrt)
 
-                    If Not CStr(sOrtIDs) = "" Then
+                    If Not sOrtIDs = "" Then
                         If sOrtIDs.IndexOf(",") > -1 Then
                             sWhere = sWhere & "AND adr.Ort IN (" & sOrtIDs & ") "
                         Else
@@ -611,12 +611,12 @@ Partial Friend Class clsAdress
                 End If
 
                 'Selekt1
-                If Not CStr(sSelekt1) = "" Then
+                If Not sSelekt1 = "" Then
                     sSelekt1IDs = ""
 
                     sSelekt1IDs = SearchSelektIds(sSelekt1, 1, True)
 
-                    If Not CStr(sSelekt1IDs) = "" Then
+                    If Not sSelekt1IDs = "" Then
                         If sSelekt1IDs.IndexOf(",") > -1 Then
                             sWhere = sWhere & "AND adr.Selekt1 IN (" & sSelekt1IDs & ") "
                         Else
@@ -630,12 +630,12 @@ Partial Friend Class clsAdress
                         Exit Function
                     End If
                 End If
-                If Not CStr(sSelekt2) = "" Then
+                If Not sSelekt2 = "" Then
                     sSelekt2IDs = ""
 
                     sSelekt2IDs = SearchSelektIds(sSelekt2, 2, True)
 
-                    If Not CStr(sSelekt2IDs) = "" Then
+                    If Not sSelekt2IDs = "" Then
                         If sSelekt2IDs.IndexOf(",") > -1 Then
                             sWhere = sWhere & "AND adr.Selekt2 IN (" & sSelekt2IDs & ") "
                         Else
@@ -651,12 +651,12 @@ Partial Friend Class clsAdress
                 End If
 
                 'Verteiler
-                If Not CStr(sVerteiler) = "" Then
+                If Not sVerteiler = "" Then
                     sVerteilerIDs = ""
 
                     sVerteilerIDs = Me.SearchVerteilerIds(sVerteiler)
 
-                    If Not CStr(sVerteilerIDs) = "" Then
+                    If Not sVerteilerIDs = "" Then
                         If sVerteilerIDs.IndexOf(",") > -1 Then
                             sWhere = sWhere & "AND vert.VerteilerId IN (" & sVerteilerIDs & ") "
                         Else
@@ -705,7 +705,7 @@ Partial Friend Class clsAdress
             Exit Function
         End Try
 
-        If CStr(sVerteiler) = "" Then
+        If sVerteiler = "" Then
             'Adressen-Datendank abfragen
             If Not QueryAdressenWhere(sWhere, sOrderBy) Then
                 rsAdressen = Nothing
@@ -766,7 +766,7 @@ Partial Friend Class clsAdress
 
             ' Afterwards rsOrtId is left at EOF and is not released here.
             While Not rsOrtId.EOF
-                If Not CStr(sIDs) = "" Then
+                If Not sIDs = "" Then
                     sIDs = sIDs & "," & CStr(rsOrtId.Field("OrtId"))
                 Else
                     sIDs = CStr(rsOrtId.Field("OrtId"))

@@ -314,9 +314,9 @@ Partial Friend Class clsAdress
                                 ' nStandardKontakteCount - 1 is never assigned.
                                 .Kontakte(nKontaktZaehler).KontaktID = -4711 - nKontaktZaehler
 
-                                If nKontaktZaehler = nHauptKontakt1 Then .Kontakt1(0).KontaktID = -4711 - CInt(nHauptKontakt1)
-                                If nKontaktZaehler = nHauptKontakt2 Then .Kontakt2(0).KontaktID = -4711 - CInt(nHauptKontakt2)
-                                If nKontaktZaehler = nHauptKontakt3 Then .Kontakt3(0).KontaktID = -4711 - CInt(nHauptKontakt3)
+                                If nKontaktZaehler = nHauptKontakt1 Then .Kontakt1(0).KontaktID = -4711 - nHauptKontakt1
+                                If nKontaktZaehler = nHauptKontakt2 Then .Kontakt2(0).KontaktID = -4711 - nHauptKontakt2
+                                If nKontaktZaehler = nHauptKontakt3 Then .Kontakt3(0).KontaktID = -4711 - nHauptKontakt3
 
                                 ' Only telephone, fax and e-mail contacts receive imported values.
                                 ' Other contact types are created empty.

@@ -578,12 +578,12 @@ namespace braleNex.Services
                 // linked by personnel number (PersArt 1).
                 if (appointment.User.Personalnummer < 1)
                 {
-                    oUser.PersArt = 0;
+                    oUser.PersArt = (int)MonEnums.PersonalArt.Mandant;
                     oUser.PersNr = appointment.User.Anmeldename;
                 }
                 else
                 {
-                    oUser.PersArt = 1;
+                    oUser.PersArt = (int)MonEnums.PersonalArt.MonteurIntern;
                     oUser.PersNr = appointment.User.Personalnummer.ToString();
                 }
 
@@ -681,12 +681,12 @@ namespace braleNex.Services
                 // linked by personnel number (PersArt 1).
                 if (appointment.User.Personalnummer < 1)
                 {
-                    oUser.PersArt = 0;
+                    oUser.PersArt = (int)MonEnums.PersonalArt.Mandant;
                     oUser.PersNr = appointment.User.Anmeldename;
                 }
                 else
                 {
-                    oUser.PersArt = 1;
+                    oUser.PersArt = (int)MonEnums.PersonalArt.MonteurIntern;
                     oUser.PersNr = appointment.User.Personalnummer.ToString();
                 }
 
@@ -848,8 +848,8 @@ namespace braleNex.Services
                 {
                     // PersArt 0 rows are matched on login name and PersArt 1 rows on personnel
                     // number. If nothing matches, oUser stays a fresh empty object.
-                    if ((oUsers[i].PersArt == 0 && oUsers[i].PersNr.Equals(user.Anmeldename)) ||
-                        (oUsers[i].PersArt == 1 && oUsers[i].PersNr.Equals(user.Personalnummer.ToString())))
+                    if ((oUsers[i].PersArt == (int)MonEnums.PersonalArt.Mandant && oUsers[i].PersNr.Equals(user.Anmeldename)) ||
+                        (oUsers[i].PersArt == (int)MonEnums.PersonalArt.MonteurIntern && oUsers[i].PersNr.Equals(user.Personalnummer.ToString())))
                     {
                         oUser = oUsers[i];
                         break;
@@ -1018,13 +1018,13 @@ namespace braleNex.Services
                         // types are skipped.
                         switch (gantt[0].oUsers[i].PersArt)
                         {
-                            case 0:
+                            case (int)MonEnums.PersonalArt.Mandant:
                                 returnUser.Add(new User
                                 {
                                     Anmeldename = gantt[0].oUsers[i].PersNr
                                 });
                                 break;
-                            case 1:
+                            case (int)MonEnums.PersonalArt.MonteurIntern:
                                 returnUser.Add(new User
                                 {
                                     Personalnummer = Convert.ToInt32(gantt[0].oUsers[i].PersNr)

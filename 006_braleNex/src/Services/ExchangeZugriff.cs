@@ -103,7 +103,7 @@ namespace braleNex.Services
         {
             // Client ID, tenant ID and secret are replaced by fixed placeholders so that they
             // never reach the log. Only the user, the scopes and the endpoint are written out.
-            Logging.ExchangeLogger.Debug("CreateExchangeServiceWithClientCredentialFlow ({user}, {clientId}, {tenantId}, {clientSecret}, {scopes}, {azureEwsUrl})", user, "***senstive data blocked***", "***senstive data blocked***", "***senstive data blocked***", scopes, azureEwsUrl.ToString());
+            Logging.ExchangeLogger.Debug("CreateExchangeServiceWithClientCredentialFlow ({user}, {clientId}, {tenantId}, {clientSecret}, {scopes}, {azureEwsUrl})", user, TextConstants.SensitiveDataBlocked, TextConstants.SensitiveDataBlocked, TextConstants.SensitiveDataBlocked, scopes, azureEwsUrl.ToString());
             IConfidentialClientApplication cca = ConfidentialClientApplicationBuilder
                 .Create(clientId)
                 .WithClientSecret(clientSecret)

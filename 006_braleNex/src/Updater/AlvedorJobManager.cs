@@ -30,7 +30,7 @@ namespace braleNex.Updater
             IJobDetail updateJob = JobBuilder.Create<AlvedorServiceUpdateJob>().Build();
             // First check runs one minute after start, so the service is up before it updates
             // itself.
-            ITrigger triggerUpdateNow = TriggerBuilder.Create().StartAt(DateTimeOffset.Now.AddMinutes(1.0)).ForJob(updateJob)
+            ITrigger triggerUpdateNow = TriggerBuilder.Create().StartAt(DateTimeOffset.Now.AddMinutes(Waitingminutes)).ForJob(updateJob)
                 .Build();
             Random random = new Random();
             // The upper bounds are exclusive, so hour is 0 to 2 and minute is 0 to 58. For

@@ -337,7 +337,7 @@ Partial Class clsAdress
             ' Debtor/creditor rights below ReadWrite restrict only address types 0 and 1. This
             ' relies on the enum order of EnuUserRights. Every other case enables all fields and
             ' takes the button rights from nUserRights.
-            If nDebitorenKreditorenRechte < clsBnNETUserRights.EnuUserRights.ReadWrite And (oAdr.AdressArt = 0 Or oAdr.AdressArt = 1) Then
+            If nDebitorenKreditorenRechte < clsBnNETUserRights.EnuUserRights.ReadWrite And (oAdr.AdressArt = clsEnum.enuAdressArt.Kunde Or oAdr.AdressArt = clsEnum.enuAdressArt.Lieferant) Then
                 Select Case nDebitorenKreditorenRechte
                     Case clsBnNETUserRights.EnuUserRights.ReadOnly
                         .btnDel.bnRechtVorhanden = False

@@ -49,12 +49,12 @@ Partial Friend Class clsAdress
         oSelekt1(0).SelektId = nSelekt1Id
         oSelekt1(0).Selekt = oFrmPrivoLia.cboSelekt1.Text
         ' Index 1 and 2 tell the two selection lists apart.
-        oSelekt1(0).SelektIndex = 1
+        oSelekt1(0).SelektIndex = Selekts.enuSelektIndex.Selekt1
         oSelekt1 = Nothing
         Dim oSelekt2 As Selekts = oAdress.Selekt2
         oSelekt2(0).SelektId = nSelekt2Id
         oSelekt2(0).Selekt = oFrmPrivoLia.cboSelekt2.Text
-        oSelekt2(0).SelektIndex = 2
+        oSelekt2(0).SelektIndex = Selekts.enuSelektIndex.Selekt2
         oSelekt2 = Nothing
     End Sub
     Private Sub BankDataGet(ByRef oAdress As Adresse)

@@ -185,7 +185,7 @@ Partial Friend Class clsAdress
                                 If Me.nStandardKontakteCount > 0 Then
                                     For i = 0 To Me.nStandardKontakteCount - 1
                                         '#Prüfen, ob Kontakt für Arbeitstelefon vorhanden ist
-                                        If Me.tStandardKontakte(i).nKontaktArt = 0 Then  '#Arbeits-Telefonnummer
+                                        If Me.tStandardKontakte(i).nKontaktArt = Kontakt.enuKontaktArt.Telefon Then  '#Arbeits-Telefonnummer
                                             .Kontakte(i).Kontakt = sAry(1)
                                             bNeuerKontakt = False
                                             Exit For
@@ -199,7 +199,7 @@ Partial Friend Class clsAdress
                                     With .Kontakte(nKontakteCount)
                                         .Name = "Telefon"
                                         .Kontakt = sAry(1)
-                                        .KontaktArt = 0
+                                        .KontaktArt = Kontakt.enuKontaktArt.Telefon
                                         ' Without standard contacts, the work phone gets -4711 and
                                         ' is linked as Kontakt1. Fax gets -4712 and is linked as
                                         ' Kontakt2, and mail gets -4713 and is linked as Kontakt3.
@@ -219,7 +219,7 @@ Partial Friend Class clsAdress
                                 If Me.nStandardKontakteCount > 0 Then
                                     For i = 0 To Me.nStandardKontakteCount - 1
                                         '#Prüfen, ob Kontakt für Mobil vorhanden ist
-                                        If Me.tStandardKontakte(i).nKontaktArt = 4 Then  '#Mobil
+                                        If Me.tStandardKontakte(i).nKontaktArt = Kontakt.enuKontaktArt.Mobil Then  '#Mobil
                                             .Kontakte(i).Kontakt = sAry(1)
                                             bNeuerKontakt = False
                                             Exit For
@@ -233,7 +233,7 @@ Partial Friend Class clsAdress
                                     With .Kontakte(nKontakteCount)
                                         .Name = "Mobil"
                                         .Kontakt = sAry(1)
-                                        .KontaktArt = 4
+                                        .KontaktArt = Kontakt.enuKontaktArt.Mobil
                                     End With
                                     nKontakteCount += 1
                                 End If
@@ -247,7 +247,7 @@ Partial Friend Class clsAdress
                                 If Me.nStandardKontakteCount > 0 Then
                                     For i = 0 To Me.nStandardKontakteCount - 1
                                         '#Prüfen, ob Kontakt für Fax vorhanden ist
-                                        If Me.tStandardKontakte(i).nKontaktArt = 1 Then  '#Fax
+                                        If Me.tStandardKontakte(i).nKontaktArt = Kontakt.enuKontaktArt.Fax Then  '#Fax
                                             .Kontakte(i).Kontakt = sAry(1)
                                             bNeuerKontakt = False
                                             Exit For
@@ -261,7 +261,7 @@ Partial Friend Class clsAdress
                                     With .Kontakte(nKontakteCount)
                                         .Name = "Fax"
                                         .Kontakt = sAry(1)
-                                        .KontaktArt = 1
+                                        .KontaktArt = Kontakt.enuKontaktArt.Fax
                                         If Me.nStandardKontakteCount = 0 Then .KontaktID = -4712
                                     End With
                                     If Me.nStandardKontakteCount = 0 Then .Kontakt2(0).KontaktID = -4712
@@ -276,7 +276,7 @@ Partial Friend Class clsAdress
                                 If Me.nStandardKontakteCount > 0 Then
                                     For i = 0 To Me.nStandardKontakteCount - 1
                                         '#Prüfen, ob Kontakt für Internet vorhanden ist
-                                        If Me.tStandardKontakte(i).nKontaktArt = 3 Then  '#Internet
+                                        If Me.tStandardKontakte(i).nKontaktArt = Kontakt.enuKontaktArt.Internet Then  '#Internet
                                             .Kontakte(i).Kontakt = sAry(1)
                                             bNeuerKontakt = False
                                             Exit For
@@ -290,7 +290,7 @@ Partial Friend Class clsAdress
                                     With .Kontakte(nKontakteCount)
                                         .Name = "Internet"
                                         .Kontakt = sAry(1)
-                                        .KontaktArt = 3
+                                        .KontaktArt = Kontakt.enuKontaktArt.Internet
                                     End With
                                     nKontakteCount += 1
                                 End If
@@ -303,7 +303,7 @@ Partial Friend Class clsAdress
                                 If Me.nStandardKontakteCount > 0 Then
                                     For i = 0 To Me.nStandardKontakteCount - 1
                                         '#Prüfen, ob Kontakt für Mail vorhanden ist
-                                        If Me.tStandardKontakte(i).nKontaktArt = 2 Then
+                                        If Me.tStandardKontakte(i).nKontaktArt = Kontakt.enuKontaktArt.Mail Then
                                             .Kontakte(i).Kontakt = sAry(1)
                                             bNeuerKontakt = False
                                             Exit For
@@ -317,7 +317,7 @@ Partial Friend Class clsAdress
                                     With .Kontakte(nKontakteCount)
                                         .Name = "Mail"
                                         .Kontakt = sAry(1)
-                                        .KontaktArt = 2
+                                        .KontaktArt = Kontakt.enuKontaktArt.Mail
                                         If Me.nStandardKontakteCount = 0 Then .KontaktID = -4713
                                     End With
                                     If Me.nStandardKontakteCount = 0 Then .Kontakt3(0).KontaktID = -4713

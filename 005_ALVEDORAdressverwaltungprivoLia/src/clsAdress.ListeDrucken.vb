@@ -407,7 +407,7 @@ Partial Class clsAdress
                     .LlPrintEnd(0)
                     ' Each copy's preview is shown and its files are deleted before the next copy
                     ' starts, so every copy has its own preview.
-                    If nDestination = 2 Then
+                    If nDestination = enuReportView.Preview Then
                         ' Vorschaudialog anzeigen und Dateien löschen
                         .LlPreviewDisplay(sFormularPath, GetTempPath(), ptrHandle)
                         .LlPreviewDeleteFiles(sFormularPath, GetTempPath())

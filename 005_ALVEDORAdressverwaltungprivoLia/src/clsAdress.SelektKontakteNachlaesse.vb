@@ -61,7 +61,7 @@ Partial Friend Class clsAdress
                     sLastAction = "SelektIndex festlegen"
                     ' Level 1 separates Selekt1 from Selekt2 entries in the same Selekts
                     ' collection. Exists searches with the same level.
-                    .SelektIndex = 1
+                    .SelektIndex = Selekts.enuSelektIndex.Selekt1
 
                 End With
 
@@ -131,7 +131,7 @@ Partial Friend Class clsAdress
                     .Selekt = sSelekt2
 
                     sLastAction = "SelektIndex festlegen"
-                    .SelektIndex = 2
+                    .SelektIndex = Selekts.enuSelektIndex.Selekt2
 
                 End With
 

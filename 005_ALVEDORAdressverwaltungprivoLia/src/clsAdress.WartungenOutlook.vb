@@ -428,7 +428,7 @@ Partial Friend Class clsAdress
         'ALVEDOR Infos Anzeigen
         If bAlvedorShowInfos Then
           ' The panel is shown only for AdressArt 0 or 3.
-          If oAddress.AdressArt = 0 Or oAddress.AdressArt = 3 Then
+          If oAddress.AdressArt = clsEnum.enuAdressArt.Kunde Or oAddress.AdressArt = clsEnum.enuAdressArt.Sonstige Then
             .pnlAlvedorInfo.Visible = True
 
             'Support ALVEDOR 25.6.2013

@@ -230,7 +230,7 @@ Partial Friend Class frmPrivoLia
                 ' comparison is against the stored kind, not the previous combo selection.
                 If Not oClsAdress.bSpecialSearch And Not oClsAdress.bNew Then
                     If oClsAdress.nActiveAddressIndex > -1 Then
-                        If cboAdressArt.SelectedIndex = 1 And oClsAdress.oAdressen(oClsAdress.nActiveAddressIndex).AdressArt = 0 Then
+                        If cboAdressArt.SelectedIndex = clsEnum.enuAdressArt.Lieferant And oClsAdress.oAdressen(oClsAdress.nActiveAddressIndex).AdressArt = clsEnum.enuAdressArt.Kunde Then
                             Dim nAnswer As DialogResult
                             ' Prüfen, ob die Kreditorennummer zurückgesetzt werden soll
                             nAnswer = MessageBox.Show("Sie sind dabei, einen Kunden auf die Adressart Lieferant umzustellen." & vbCrLf & _
@@ -243,7 +243,7 @@ Partial Friend Class frmPrivoLia
                                 txtDebitKreditNr.SelectAll()
                             End If
                         End If
-                        If cboAdressArt.SelectedIndex = 0 And oClsAdress.oAdressen(oClsAdress.nActiveAddressIndex).AdressArt = 1 Then
+                        If cboAdressArt.SelectedIndex = clsEnum.enuAdressArt.Kunde And oClsAdress.oAdressen(oClsAdress.nActiveAddressIndex).AdressArt = clsEnum.enuAdressArt.Lieferant Then
                             Dim nAnswer As DialogResult
                             ' Prüfen, ob die Debitornummer zurückgesetzt werden soll
                             nAnswer = MessageBox.Show("Sie sind dabei, einen Lieferanten auf die Adressart Kunde umzustellen." & vbCrLf & _

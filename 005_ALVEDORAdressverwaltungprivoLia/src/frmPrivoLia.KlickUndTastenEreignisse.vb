@@ -218,7 +218,7 @@ Partial Friend Class frmPrivoLia
 				Else
 					' A lock mark of 2 blocks the takeover outright, before any credit-limit
 					' question is asked.
-					If Me.oClsAdress.oAdressen(Me.oClsAdress.nActiveAddressIndex).SperrVermerk = 2 Then
+					If Me.oClsAdress.oAdressen(Me.oClsAdress.nActiveAddressIndex).SperrVermerk = ALVEDOR.Adressverwaltung.bnNETAdrSrv.enuSperrvermerk.Gesperrt Then
 						MessageBox.Show("Die Adresse wurde gesperrt!" & Constants.vbCrLf & "Sie haben nicht die erforderlichen Rechte, um diese Adresse zu übernehmen.", modMain.APP_NAME, MessageBoxButtons.OK, MessageBoxIcon.Warning)
 						Exit Sub
 					End If

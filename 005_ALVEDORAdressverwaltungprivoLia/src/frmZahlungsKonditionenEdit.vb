@@ -409,7 +409,7 @@ Friend Class frmZahlungsKonditionenEdit
             .NettoTage = 0
             .NichtSkontoFaehigeKostenArten = ""
             .Skonto = 0
-            .SkontoArt = -1
+            .SkontoArt = ALVEDOR.Adressverwaltung.bnNETAdrSrv.Konditionen.enuSkontoArt.Nichts
             .SkontoTage = 0
             .SkontoText = ""
             .SkontoKurzText = ""

@@ -39,11 +39,11 @@ Module Beispiel
         ' Termin mit Teilnehmer anlegen (Farbkennzeichnung nach der Lieferadresse)
         Dim a As New clsTermin With {.Kurzbezeichnung = "Beispiel Wartung", .Typ = "P", .TypNr = "BSP-P1", .Status = "1", .Adresse = "BSPADR", .TerminVon = TAG.AddHours(8), .TerminBis = TAG.AddHours(12)}
         t.addNew(a)
-        u.addNew(New clsUser With {.fkTerminID = a.TerminID, .PersNr = CStr(PERS), .PersArt = 1})
+        u.addNew(New clsUser With {.fkTerminID = a.TerminID, .PersNr = CStr(PERS), .PersArt = MonEnums.PersonalArt.MonteurIntern})
         Console.WriteLine("Angelegt: {0} ({1}), Farbsymbol {2} '{3}', Soll {4} h, Ist {5} h", a.TerminID, a.Kurzbezeichnung, a.FarbkennzeichnungIconIndex, a.FarbkennzeichnungBeschreibung, a.SollZeit, a.IstZeit)
         Dim b As New clsTermin With {.Kurzbezeichnung = "Beispiel Montage", .Typ = "O", .TypNr = "", .Status = "1", .Adresse = "", .TerminVon = TAG.AddHours(13), .TerminBis = TAG.AddHours(15)}
         t.addNew(b)
-        u.addNew(New clsUser With {.fkTerminID = b.TerminID, .PersNr = CStr(PERS), .PersArt = 1})
+        u.addNew(New clsUser With {.fkTerminID = b.TerminID, .PersNr = CStr(PERS), .PersArt = MonEnums.PersonalArt.MonteurIntern})
 
         ' Zeitraum laden
         t.Find("", "", "", "", TAG, TAG.AddDays(1))
@@ -59,7 +59,7 @@ Module Beispiel
         Console.WriteLine("Verschoben auf {0:HH:mm}-{1:HH:mm}. Warnung: {2}", b.TerminVon, b.TerminBis, sWarnung)
 
         ' Der mobile Monteur hat den Termin: der Verschiebedialog (speichert nach der Wartezeit)
-        Zeile("Montjourn", "TerminID", b.TerminID, "Status", 41)
+        Zeile("Montjourn", "TerminID", b.TerminID, "Status", MonEnums.Status.MobMonteur)
         b.TerminVon = TAG.AddHours(15) : b.TerminBis = TAG.AddHours(17)
         oUhr.Start()
         t.TerminVerschiebenMobMonteur(b)

@@ -3344,7 +3344,7 @@ Fehler:
             tRec.AddNew()
             tRec.Field("fkTerminID") = iTerminID2
             tRec.Field("PersNr") = sZustaendigerBenutzerfuerTermin
-            tRec.Field("PersArt") = 0
+            tRec.Field("PersArt") = MonEnums.PersonalArt.Mandant
             tRec.Update()
             tRec = Nothing
             dbAddNew.Dispose()

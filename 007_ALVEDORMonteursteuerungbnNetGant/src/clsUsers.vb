@@ -177,7 +177,7 @@ Public Class clsUsers
 
         ' For PersArt 1 the appointment's time-account value is increased before the insert. That
         ' change is written on its own, so it stays even if the insert below fails.
-        If activeUser.PersArt = 1 Then RAZ(activeUser.fkTerminID, activeUser.PersNr)
+        If activeUser.PersArt = MonEnums.PersonalArt.MonteurIntern Then RAZ(activeUser.fkTerminID, activeUser.PersNr)
         dbRSUser = New ALVEDOR.Basics.bnNETDbConn.clsConnRS
         dbDBUser = New ALVEDOR.Basics.bnNETDbConn.clsConnDB
         DBProvider = New ALVEDOR.Basics.bnNETDBConnect.DBConnect
@@ -358,7 +358,7 @@ Public Class clsUsers
                     ' integer personnel number.
                     If arrAusnahmen(iAusnahme).sBenutzerID = activeUser.PersNr Then
                         dbRSUser.Field("PersNr") = arrAusnahmen(iAusnahme).iMonteurNr
-                        dbRSUser.Field("PersArt") = 1
+                        dbRSUser.Field("PersArt") = MonEnums.PersonalArt.MonteurIntern
                         bGefunden = True
                         Exit For
                     End If
@@ -457,7 +457,7 @@ Public Class clsUsers
 
         ' RAZ runs before the delete and the insert, so its addition is already stored whatever
         ' happens afterwards.
-        If activeUser.PersArt = 1 Then RAZ(activeUser.fkTerminID, activeUser.PersNr)
+        If activeUser.PersArt = MonEnums.PersonalArt.MonteurIntern Then RAZ(activeUser.fkTerminID, activeUser.PersNr)
         dbRSUser = New ALVEDOR.Basics.bnNETDbConn.clsConnRS
         ' Delete filters on fkTerminID only, so it removes every participant row of this
         ' appointment, not just activeUser's, before the single new row is inserted. After Save
@@ -1054,7 +1054,7 @@ Public Class clsUsers
             End If
         End If
 
-        If objUser.PersArt = 1 Then RAZ(objUser.fkTerminID, objUser.PersNr)
+        If objUser.PersArt = MonEnums.PersonalArt.MonteurIntern Then RAZ(objUser.fkTerminID, objUser.PersNr)
         objPersons = New clsUsers
         objPerson = New clsUser
         dbRSUser = New ALVEDOR.Basics.bnNETDbConn.clsConnRS

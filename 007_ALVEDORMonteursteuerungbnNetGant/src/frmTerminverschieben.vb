@@ -504,7 +504,7 @@ Public Class frmTerminverschieben
                 Dim tempKontakt As New Kontakt
                 If Not rs.Field("KontaktID") Is DBNull.Value Then tempKontakt.KontaktID = Integer.Parse(rs.Field("KontaktID").ToString)
                 If Not rs.Field("AdrNrGes") Is DBNull.Value Then tempKontakt.AdrNrGes = rs.Field("AdrNrGes").ToString
-                tempKontakt.KontaktArt = 4
+                tempKontakt.KontaktArt = Kontakt.enuKontaktArt.Mobil
                 If Not rs.Field("Kontakt") Is DBNull.Value Then tempKontakt.Kontakt = rs.Field("Kontakt").ToString
                 If Not rs.Field("KontaktName") Is DBNull.Value Then tempKontakt.Name = rs.Field("KontaktName").ToString
                 If Not rs.Field("Bemerkung") Is DBNull.Value Then tempKontakt.Bemerkung = rs.Field("Bemerkung").ToString
@@ -557,7 +557,7 @@ Public Class frmTerminverschieben
                 Dim tempKontakt As New Kontakt
                 If Not rs.Field("KontaktID") Is DBNull.Value Then tempKontakt.KontaktID = Integer.Parse(rs.Field("KontaktID").ToString)
                 If Not rs.Field("AdrNrGes") Is DBNull.Value Then tempKontakt.AdrNrGes = rs.Field("AdrNrGes").ToString
-                tempKontakt.KontaktArt = 2
+                tempKontakt.KontaktArt = Kontakt.enuKontaktArt.Mail
                 If Not rs.Field("Kontakt") Is DBNull.Value Then tempKontakt.Kontakt = rs.Field("Kontakt").ToString
                 If Not rs.Field("KontaktName") Is DBNull.Value Then tempKontakt.Name = rs.Field("KontaktName").ToString
                 If Not rs.Field("Bemerkung") Is DBNull.Value Then tempKontakt.Bemerkung = rs.Field("Bemerkung").ToString

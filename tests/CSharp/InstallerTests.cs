@@ -10,6 +10,8 @@ using Xunit;
 
 namespace Tests.CSharp
 {
+    // Mono's WinForms takes one form thread at a time, so the classes that open forms run one after another.
+    [Collection("WinForms")]
     public class InstallerTests
     {
         private static string NewFolder()

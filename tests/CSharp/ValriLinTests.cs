@@ -8,6 +8,7 @@ using Xunit;
 
 namespace Tests.CSharp
 {
+    [Collection("WinForms")]
     public class ValriLinTests
     {
         private static string ServiceFolder(string azureClientId)

@@ -318,7 +318,7 @@ Public Class AdressDetailsTests
   Public Sub KonditionenDesHostsMitNichtSkontofaehigenKostenarten()
     KostenartenAnlegen()
     PrivoLiaStarten(_host)
-    Call New Konditionen(_srv).Update(New Kondition With {.KonditionsNr = 3, .SkontoArt = -1})
+    Call New Konditionen(_srv).Update(New Kondition With {.KonditionsNr = 3, .SkontoArt = Konditionen.enuSkontoArt.Nichts})
     Dim nGeaendert As Integer = -1
     Dim oNachAbc As Object = Nothing
     AddHandler _host.KonditionsNrChanged, Sub(n) nGeaendert = n

@@ -59,7 +59,7 @@ Public Class AdressenTests
     oNeu(0).AdrNrA = _kuerzel & sZusatz
     oNeu(0).Name = sName
     oNeu(0).Vorname = sVorname
-    oNeu(0).AdressArt = 2
+    oNeu(0).AdressArt = clsEnum.enuAdressArt.Interessent
     oNeu(0).DebitKreditNr = 0
     Assert.True(oNeu.Add(oNeu(0), Adressen.enuAddressSave.CreateNewAddress, False))
     Return oNeu(0).AdrNrGes
@@ -267,7 +267,7 @@ Public Class AdressenTests
     Dim oAdr As New Adressen(_srv)
     For Each sZusatz In {"X", "Y"}
       oAdr.Find(Anlegen(sZusatz, "Kunde " & sZusatz), Adressen.enuAddressRange.AdrNrGes)
-      oAdr(0).AdressArt = 0
+      oAdr(0).AdressArt = clsEnum.enuAdressArt.Kunde
       oAdr(0).DebitKreditNr = If(sZusatz = "X", nNr, 0)
       oAdr.Update(oAdr(0), Adressen.enuAddressSave.Normal, False)
     Next
@@ -354,7 +354,7 @@ Public Class AdressenTests
   Public Sub GesperrteAdresseNichtUebernommen()
     Dim oAdr As New Adressen(_srv)
     oAdr.Find(Anlegen("G", "Gesperrt"), Adressen.enuAddressRange.AdrNrGes)
-    oAdr(0).SperrVermerk = 2
+    oAdr(0).SperrVermerk = enuSperrvermerk.Gesperrt
     oAdr.Update(oAdr(0), Adressen.enuAddressSave.Normal, False)
     Oeffnen(oAdr(0).AdrNrGes, True)
     Assert.False(Ctl(Of Button)("btnOk").Enabled)

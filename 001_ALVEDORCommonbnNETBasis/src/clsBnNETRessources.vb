@@ -76,14 +76,14 @@ Public Class clsBnNETRessources
     Public ReadOnly Property APP_ICON16x16() As Drawing.Icon
         Get
             Dim x As Bitmap = GetIcon(enuIconSize.Icon16x16)
-            If x Is Nothing Then Return Nothing Else Return Icon.FromHandle(x.GetHicon)
+            If x Is Nothing Then Return Nothing Else Return BitmapToIcon(x)
         End Get
     End Property
 
     Public ReadOnly Property APP_ICON32x32() As Drawing.Icon
         Get
             Dim x As Bitmap = GetIcon(enuIconSize.Icon32x32)
-            If x Is Nothing Then Return Nothing Else Return Icon.FromHandle(x.GetHicon)
+            If x Is Nothing Then Return Nothing Else Return BitmapToIcon(x)
         End Get
     End Property
 
@@ -134,11 +134,30 @@ Public Class clsBnNETRessources
             Else
                 oIcon = New Drawing.Icon(oStream, 32, 32)
             End If
-            Return oIcon.ToBitmap
+            Dim oBitmap As Bitmap = oIcon.ToBitmap
+            oIcon.Dispose()
+            oStream.Dispose()
+            Return oBitmap
         Else
             Return Nothing
         End If
 
+    End Function
+
+    <System.Runtime.InteropServices.DllImport("user32.dll")> _
+    Private Shared Function DestroyIcon(ByVal hIcon As IntPtr) As Boolean
+    End Function
+
+    Private Shared Function BitmapToIcon(ByVal x As Bitmap) As Drawing.Icon
+        Dim hIcon As IntPtr = x.GetHicon
+        Try
+            Using oTemp As Drawing.Icon = Icon.FromHandle(hIcon)
+                Return CType(oTemp.Clone, Drawing.Icon)
+            End Using
+        Finally
+            If Environment.OSVersion.Platform = PlatformID.Win32NT Then DestroyIcon(hIcon)
+            x.Dispose()
+        End Try
     End Function
 
 

@@ -59,8 +59,8 @@ Friend Class frmAssembyInfo
             Next
         End With
 
-        ' Without the copy flag, the text stays on the clipboard only while the application runs.
-        Clipboard.SetDataObject(s)
+        ' With the copy flag, the text stays on the clipboard after the application exits.
+        Clipboard.SetDataObject(s, True)
 
     End Sub
 
@@ -165,10 +165,13 @@ Friend Class frmAssembyInfo
             Array.Sort(sNames, aoAssemblyNames)
             With Me.C1fgAssemblies
                 For Each oAssemblyName In aoAssemblyNames
+                    ' A reference that cannot be loaded is left out of the list.
+                    Try
+                        oAssemblyTemp = System.Reflection.Assembly.Load(oAssemblyName.FullName)
+                    Catch ex As Exception
+                        Continue For
+                    End Try
                     .Rows.Add()
-                    ' A reference that cannot be loaded throws here. Nothing in this class catches
-                    ' it, so ShowAssemblyInfos ends before the dialog is shown.
-                    oAssemblyTemp = System.Reflection.Assembly.Load(oAssemblyName.FullName)
                     FileVersionInfo = System.Diagnostics.FileVersionInfo.GetVersionInfo(oAssemblyTemp.Location)
                     .SetData(.Rows.Count - 1, .Cols("Datei").Index, oAssemblyName.Name)
                     ' Version comes from the reference record, while date, company and path come

@@ -113,7 +113,7 @@ Friend Class frmErrorMessage
         Dim graph As Graphics = Me.CreateGraphics
 
         ' Empty, blank or single-word text comes back unchanged. sText must not be Nothing.
-        If sText.Trim = "" Or sText.Trim.IndexOf(" ") = -1 Then Return sText
+        If sText.Trim = "" Or sText.Trim.IndexOf(" ") = -1 Then graph.Dispose() : Return sText
 
         arrText = sText.Trim.Split(" "c)
         For i = 0 To arrText.GetUpperBound(0)
@@ -132,6 +132,7 @@ Friend Class frmErrorMessage
                 sMaxText = ""
             End If
         Next i
+        graph.Dispose()
 
         Return sAllText
     End Function

@@ -1351,6 +1351,8 @@ WeiterRechnen:
         If holeAktuRazID(iMonteur, vonTag, iTabRaz) = "OK" Then iRAZid = iTabRaz
 
         If iRAZid < 1 Then
+            _dbPers.CloseDatabase()
+            _dbPers = Nothing
             Return ""
         End If
 

@@ -54,9 +54,9 @@ Friend Class CommandAnalyzer
     'DATEPART(
     Position = InStr(1, UCase(sqlCommand), "DATEPART")
     If Position > 0 Then
-      ' Whenever DATEPART occurs, the whole statement is upper-cased, string literals included.
-      sqlCommand = sqlCommand.ToUpper().Replace("DATEPART('YYYY'", "DatePart(YYYY")
-      sqlCommand = sqlCommand.ToUpper().Replace("DATEPART('M'", "DatePart(M")
+      ' A quoted YYYY or M part after DATEPART loses its quote, matched without regard to case.
+      sqlCommand = Replace(sqlCommand, "DATEPART('YYYY'", "DatePart(YYYY", 1, -1, CompareMethod.Text)
+      sqlCommand = Replace(sqlCommand, "DATEPART('M'", "DatePart(M", 1, -1, CompareMethod.Text)
     End If
 
 

@@ -60,12 +60,16 @@ Friend Class Recordset
 					Return 0
 				End If
 
+				Dim atEOF As Boolean = .EOF
+
 				rs_Bookmark = .Bookmark
 
 				.MoveLast()
 
 				If Not IsNothing(rs_Bookmark) Then
 					.Bookmark = rs_Bookmark
+				ElseIf atEOF Then
+					.MoveNext()
 				End If
 
 				Return .RecordCount
@@ -168,7 +172,7 @@ Friend Class Recordset
 		_mvarRecordset = New ADODB.RecordsetClass
 		' A client-side cursor is set before Open so that Bookmark and RecordCount work.
 		_mvarRecordset.CursorLocation = ADODB.CursorLocationEnum.adUseClient
-		_mvarRecordset.Open(sql, con, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic, -1)
+		_mvarRecordset.Open(sql, con, cursorType, lockType, -1)
 		' The upper-cased key becomes the DataTable name in the XML and DataSet exports.
 		_psName = key.ToUpper
 	End Sub
@@ -239,7 +243,7 @@ Friend Class Recordset
 		Dim dataAdapter As New OleDbDataAdapter
 		
 		Dim ds As New DataSet
-		dataAdapter.Fill(ds, _mvarRecordset, _psName)
+		dataAdapter.Fill(ds, _mvarRecordset.Clone(), _psName)
 		ds.WriteXml(sPath)
 	End Sub
 	
@@ -248,7 +252,7 @@ Friend Class Recordset
 		Dim dataAdapter As New OleDbDataAdapter
 		
 		Dim ds As New DataSet
-		dataAdapter.Fill(ds, _mvarRecordset, _psName)
+		dataAdapter.Fill(ds, _mvarRecordset.Clone(), _psName)
 		ds.WriteXmlSchema(sPath)
 		
 	End Sub
@@ -257,7 +261,7 @@ Friend Class Recordset
 		Dim dataAdapter As New OleDbDataAdapter
 		Dim ds As New DataSet
 		
-		dataAdapter.Fill(ds, _mvarRecordset, _psName)
+		dataAdapter.Fill(ds, _mvarRecordset.Clone(), _psName)
 		Return ds.GetXml()
 	End Function
 	
@@ -265,7 +269,7 @@ Friend Class Recordset
 		Dim dataAdapter As New OleDbDataAdapter
 		Dim ds As New DataSet
 		
-		dataAdapter.Fill(ds, _mvarRecordset, _psName)
+		dataAdapter.Fill(ds, _mvarRecordset.Clone(), _psName)
 		Return ds.GetXmlSchema()
 	End Function
 	
@@ -273,7 +277,7 @@ Friend Class Recordset
 		Dim dataAdapter As New OleDbDataAdapter
 		
 		Dim ds As New DataSet
-		dataAdapter.Fill(ds, _mvarRecordset, _psName)
+		dataAdapter.Fill(ds, _mvarRecordset.Clone(), _psName)
 		Return ds
 	End Function
 End Class

@@ -140,6 +140,15 @@ namespace ADODB
             State = (int)ObjectStateEnum.adStateClosed;
         }
 
+        /// <summary>A second cursor on the same rows, at the first row.</summary>
+        public Recordset Clone()
+        {
+            var clone = new Recordset { _rows = _rows, _con = _con, CursorLocation = CursorLocation, State = State };
+            foreach (var f in Fields.List)
+                clone.Fields.List.Add(new Field(clone, f.Index) { Name = f.Name, Type = f.Type, DataType = f.DataType, Table = f.Table, Column = f.Column, IsKey = f.IsKey, IsAutoIncrement = f.IsAutoIncrement });
+            return clone;
+        }
+
         public void MoveFirst() { Move(0); }
         public void MoveLast() { Move(_rows.Count - 1); }
         public void MovePrevious() { if (BOF) throw new InvalidOperationException("BOF is True."); Move(_pos - 1); }

@@ -344,6 +344,7 @@ Partial Friend Class clsAdress
                                 Case 1
                                     sDummy = "Auftrag erhalten"
                                 Case 2
+                                    sDummy = ""
                                 Case 3
                                     sDummy = "Auftrag abgeschlossen"
                                 Case 4

@@ -255,12 +255,16 @@ Partial Friend Class clsAdress
           If Not modSQL.QueryWartungsAnlage(sAnlagenNr) Then
             modSQL.dbWartung.CloseDatabase()
             modSQL.dbWartung = Nothing
+            Return False
           End If
           ' A number that already exists asks again instead of overwriting.
           If modSQL.rsWartung.RecordCount > 0 Then
             MessageBox.Show("Die eingegebene Anlagennummer existiert bereits!" & vbNewLine &
                             "Bitte geben Sie eine andere Anlagennummer ein.", APP_NAME,
                             MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            modSQL.rsWartung = Nothing
+            modSQL.dbWartung.CloseDatabase()
+            modSQL.dbWartung = Nothing
             bNochmal = True
           End If
         Loop While bNochmal

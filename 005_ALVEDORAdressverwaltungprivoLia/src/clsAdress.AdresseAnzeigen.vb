@@ -20,8 +20,7 @@ Partial Class clsAdress
 
         With oFrmPrivoLia
 
-            ' Nothing in this method sets bNoEvents back. It is still True on return, including
-            ' the early Selekt returns.
+            ' Nothing in this method sets bNoEvents back. It is still True on return.
             .bNoEvents = True
 
             '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
@@ -215,10 +214,10 @@ Partial Class clsAdress
             End If
             .txtKST.Text = adresse2Show.KST
 
-            ' A False result ends AddressShow here. Bank data, department, the created/changed
-            ' labels and the info board then still show the previous address.
-            If Not AddressShow_Selekt(Selekts.enuSelektIndex.Selekt1, adresse2Show.Selekt1, oSelekt1, .cboSelekt1, nSelekt1Id) Then Return
-            If Not AddressShow_Selekt(Selekts.enuSelektIndex.Selekt2, adresse2Show.Selekt2, oSelekt2, .cboSelekt2, nSelekt2Id) Then Return
+            ' A False result only affects the Selekt combo. Bank data, department, the
+            ' created/changed labels and the info board are still shown for this address.
+            AddressShow_Selekt(Selekts.enuSelektIndex.Selekt1, adresse2Show.Selekt1, oSelekt1, .cboSelekt1, nSelekt1Id)
+            AddressShow_Selekt(Selekts.enuSelektIndex.Selekt2, adresse2Show.Selekt2, oSelekt2, .cboSelekt2, nSelekt2Id)
 
             If Not adresse2Show.IBAN.Length < 2 Then
                 .txtIBAN.Text = Left(adresse2Show.IBAN, 2)
@@ -281,8 +280,11 @@ Partial Class clsAdress
             Else
                 If oSelekts Is Nothing Then
                     oSelekts = New Selekts(oAdrSrv)
-                    ' A failed lookup aborts the display of the whole address.
-                    If Not oSelekts.Find(nSelektIndex) Then Return False
+                    ' A failed lookup leaves the list unloaded, so the next call tries again.
+                    If Not oSelekts.Find(nSelektIndex) Then
+                        oSelekts = Nothing
+                        Return False
+                    End If
                     cboSelekt.Items.Clear()
                     For nDummy = 0 To oSelekts.Count - 1
                         cboSelekt.Items.Add(oSelekts.Item(nDummy).Selekt)

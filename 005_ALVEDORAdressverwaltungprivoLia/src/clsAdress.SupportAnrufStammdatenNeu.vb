@@ -134,6 +134,11 @@ Partial Friend Class clsAdress
       ErrorLog(ex, "Fehler beim Ermitteln der Software-Pflege!", enuLogType.Full, enuMessageType.MessageOnly, MessageBoxIcon.Exclamation, clsBnNETInit.LoginInfo, APP_NAME, sLogFile)
       Return False
     Finally
+      rsWartungen = Nothing
+      If dbWartung IsNot Nothing Then
+        dbWartung.CloseDatabase()
+        dbWartung = Nothing
+      End If
     End Try
   End Function
 

@@ -140,12 +140,12 @@ Partial Friend Class clsAdress
 
 
                 ' nSelekt2Id still holds the result of the previous call here, because it is
-                ' only overwritten further down. The combo is only extended while that earlier
-                ' value is not -1.
+                ' only overwritten further down. The combo is only extended when the current
+                ' Add returned a valid id.
                 If oFormParent IsNot Nothing Then
 
                     ' nur, wenn der Selekt2 gebuchten Datensätzen zugewiesen wird, werden auch Comboboxeinträge aktualisiert
-                    If Not oFormParent.oClsAdress.nSelekt2Id = -1 Then
+                    If Not nSelekt2 = -1 Then
 
                         sLastAction = "Auswahl für Selekt2 aktualisieren"
                         oFormParent.cboSelekt2.Items.Add(sSelekt2)

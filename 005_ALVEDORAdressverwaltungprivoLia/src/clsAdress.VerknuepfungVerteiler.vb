@@ -147,6 +147,7 @@ Partial Friend Class clsAdress
             If sReturn2 <> "" Then
                 MessageBox.Show("Die Adresse '" & sAdrNr & "' kann nicht als Rechnungsadresse mit der Adresse '" & sEigeneAdrNrGes & "' verknüpft werden, " &
                                 "da die Adresse '" & sReturn2 & "' bereits als Rechnungsadresse verknüpft ist!", APP_NAME, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                If dbAdressen IsNot Nothing Then dbAdressen.CloseDatabase() : dbAdressen = Nothing
                 Return
             End If
         End If
@@ -155,6 +156,7 @@ Partial Friend Class clsAdress
         If InsertVerknüpfung(sEigeneAdrNrGes, sAdrNr, sBemerkung) Then
             VerknüpfungenGet()
         End If
+        If dbAdressen IsNot Nothing Then dbAdressen.CloseDatabase() : dbAdressen = Nothing
 
 
     End Sub
@@ -245,8 +247,13 @@ Partial Friend Class clsAdress
         End If
 
         QueryVerknüpfungenChild(sAdrNrGes)
+        Dim sChilds(rsChild.RecordCount - 1) As String
         For nIndex = 0 To rsChild.RecordCount - 1
-            sReturn = VerknüpfungExists(rsChild.Field("Child"), True)
+            sChilds(nIndex) = rsChild.Field("Child")
+            rsChild.MoveNext(1)
+        Next
+        For nIndex = 0 To sChilds.Length - 1
+            sReturn = VerknüpfungExists(sChilds(nIndex), True)
             If sReturn <> "" Then Return sReturn
         Next
 
@@ -439,6 +446,9 @@ Partial Friend Class clsAdress
                         '>>>>>>>> TEILER DER ADRESSE WIEDER HERSTELLEN
                         sText = "Alle ausgewählten Verteiler nicht auswählen"
                         oFrmVerteiler.chklstVerteiler.ClearSelected()
+                        For i = 0 To oFrmVerteiler.chklstVerteiler.Items.Count - 1
+                            oFrmVerteiler.chklstVerteiler.SetItemChecked(i, False)
+                        Next
 
                         sText = "Verteiler der Adresse in der Liste markieren"
                         For nIndex = 0 To oAdressVerteiler.Count - 1
@@ -656,7 +666,11 @@ Partial Friend Class clsAdress
 
                     ' String.Replace throws on an empty search string, hence the guard.
                     If sVerteilerAlt <> "" Then
-                        oFrmPrivoLia.txtVerteiler.Text = oFrmPrivoLia.txtVerteiler.Text.Replace(sVerteilerAlt, sVerteilerNeu)
+                        Dim sNamen() As String = oFrmPrivoLia.txtVerteiler.Text.Split(New String() {"; "}, StringSplitOptions.None)
+                        For i = 0 To sNamen.Length - 1
+                            If sNamen(i) = sVerteilerAlt Then sNamen(i) = sVerteilerNeu
+                        Next
+                        oFrmPrivoLia.txtVerteiler.Text = String.Join("; ", sNamen)
                     End If
 
                     sText = "Verteiler in der Liste aktualisieren"

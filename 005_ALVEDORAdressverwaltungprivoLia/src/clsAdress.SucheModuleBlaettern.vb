@@ -220,7 +220,8 @@ Partial Class clsAdress
         '1=Leserecht, 2=Schreibrecht
         Dim bReadOnly As Boolean = IIf(nUserRights <= 1, True, False)
 
-        Dim sInfoText As String = oAdressen.Item(nActiveAddressIndex).InfoText
+        Dim sInfoText As String = ""
+        If Not oAdressen Is Nothing AndAlso nActiveAddressIndex > -1 Then sInfoText = oAdressen.Item(nActiveAddressIndex).InfoText
 
         'Notizfeld anzeigen 
         If bNew Or nActiveAddressIndex = -1 Then  'neue Adresse
@@ -231,7 +232,7 @@ Partial Class clsAdress
 
         ' Stores the note only when the editor returned a text different from the stored one, with
         ' user and time of the change.
-        If sInfoText <> oAdressen.Item(nActiveAddressIndex).InfoText Then
+        If Not oAdressen Is Nothing AndAlso nActiveAddressIndex > -1 AndAlso sInfoText <> oAdressen.Item(nActiveAddressIndex).InfoText Then
             oAdressen.SaveInfoText(nActiveAddressIndex, sInfoText, clsBnNETInit.BenutzerID, Now)
         End If
         ' The button image shows whether the address has a note: image 1 when it has text, image 0
@@ -569,6 +570,7 @@ Partial Class clsAdress
             oFrmPrivoLia.Cursor = Cursors.Default
 
         Catch ex As System.Exception
+            oFrmPrivoLia.bNoEvents = False
             'Fehlerbehandlung
             ErrorLog(ex, "Fehler beim Bewegen in den Adressen!" & vbCrLf & _
                         "Bei: '" & sDoing & "' ", enuLogType.Full, enuMessageType.MessageOnly, MessageBoxIcon.Exclamation, clsBnNETInit.LoginInfo, APP_NAME, sLogFile)
@@ -584,6 +586,7 @@ Partial Class clsAdress
         ofrm.oClsAdress = Me
         ofrm.ExportType = frmExport.enuExportType.Export
         Call ofrm.ShowDialog()
+        ofrm.Dispose()
         ofrm = Nothing
 
     End Function

@@ -35,6 +35,7 @@ Partial Class clsAdress
         ' False overwrites an existing file. Encoding.Default is the system ANSI code page, not
         ' UTF-8.
         oWrite = New IO.StreamWriter(sFileName, False, System.Text.Encoding.Default)
+        Try
         With oWrite
             .WriteLine("BEGIN:VCARD")
             .WriteLine("VERSION:2.1")
@@ -55,10 +56,14 @@ Partial Class clsAdress
             ' The ADR components are PO box;extended;street;locality;region;postal code, so
             ' Strasse, Ort and PLZ go into slots 3, 4 and 6.
             .WriteLine("ADR;WORK:;;" & oAdr2Export(0).Strasse & ";" & oAdr2Export(0).Ort(0).Ort & ";;" & oAdr2Export(0).Ort(0).PLZ)
-            .WriteLine("REV:" & Format(Now, "yyyyMMdd") & "T" & Format(Now, "HHmmss") & "Z")
+            Dim dRev As Date = Date.UtcNow
+            .WriteLine("REV:" & Format(dRev, "yyyyMMdd") & "T" & Format(dRev, "HHmmss") & "Z")
             .WriteLine("END:VCARD")
             .Close()
         End With
+        Finally
+            oWrite.Dispose()
+        End Try
     End Sub
 
     ''' <summary>
@@ -202,6 +207,18 @@ Partial Class clsAdress
         Next iCount
 
         Return sReturn
+    End Function
+
+    ''' <summary>
+    ''' Loads the address at the current position of rsAdressen into a new list.
+    ''' </summary>
+    Private Function GetFirstFromRecordset() As bnNETAdrSrv.Adressen
+        Dim oFirst As bnNETAdrSrv.Adressen = New bnNETAdrSrv.Adressen(oAdrSrv)
+        oFirst.NewAdresse()
+        oFirst(0).AdrNrA = rsAdressen.Field("AdrNrA")
+        oFirst(0).AdrNrN = rsAdressen.Field("AdrNrN")
+        oFirst.Refresh(0)
+        Return oFirst
     End Function
 
     ''' <summary>
@@ -466,10 +483,18 @@ Partial Class clsAdress
                 Case frmExport.enuExportTo.VCard
                     sStep = "Adresse in VCard exportieren"
                     ' vCard and single SMS use only the first entry of the selection.
-                    Export2VCard(oAdr2Print)
+                    If oAdr2Print Is Nothing Then
+                        Export2VCard(GetFirstFromRecordset())
+                    Else
+                        Export2VCard(oAdr2Print)
+                    End If
                 Case frmExport.enuExportTo.SMS
                     sStep = "Adresse(n) als SMS exportieren"
-                    Export2SMS(oAdr2Print)
+                    If oAdr2Print Is Nothing And Not bSammelSMS Then
+                        Export2SMS(GetFirstFromRecordset())
+                    Else
+                        Export2SMS(oAdr2Print)
+                    End If
                 Case frmExport.enuExportTo.ClipBoardEMail
                     sStep = "Haupt-Mail-Adressen in Zwischenablage exportieren"
                     ExportMail2Clipboard(oAdr2Print, False)

@@ -28,6 +28,7 @@ Partial Class clsAdress
         Dim sRalvolinDel As String = ""
         Dim oAdr2Del As New Adressen(oAdrSrv)
         Dim bSetzeAdressDaten As Boolean
+        Dim bVISFehler As Boolean = False
 
         ' One address object is reused for every record. NewAdresse provides slot 0, which each
         ' pass refills with the address numbers and Refresh.
@@ -49,6 +50,7 @@ Partial Class clsAdress
                     .LlPrintEnd(0)
                     Exit Function
                 End If
+                bJobDone = True
                 'Kontakte benötigt?
                 sProzedur = "Kontakte"
                 ' Contact rows are built only when the layout uses Verbindung, Kontakt or
@@ -60,6 +62,7 @@ Partial Class clsAdress
                 ' The dialog supplies the copy count, the page range and the start page used for
                 ' later copies. Cancelling returns False.
                 If Not modLL.llPrintDialog(ptrHandle, "Listung von Adressen", sCopyNr, nDruckVonSeite, nDruckBisSeite, nSeitenZahl, nDestination, False, nCopies2Print) Then
+                    .LlPrintEnd(0)
                     PrintList = False
                     Exit Function
                 End If
@@ -81,7 +84,7 @@ Partial Class clsAdress
                             .LlPrintEnd(0)
                             Exit For
                         End If
-                        ' This is set only from the second copy on. The Catch blocks call
+                        ' This is set again for each later copy. The Catch blocks call
                         ' LlPrintEnd only when it is True.
                         bJobDone = True
                         .LlPrintCopyPrinterConfiguration(sFormularPath, LlPrinterConfiguration.Restore)
@@ -379,12 +382,13 @@ Partial Class clsAdress
                                     'Delete in VIS übertragen
                                     sProzedur = "Adresse über VIS löschen"
                                     If nVIS > 0 Then
-                                        ' A failed transfer returns False at once. The local
-                                        ' delete has already run, this address is not counted, and
-                                        ' neither summary message is shown.
+                                        ' A failed transfer stops the list and the function returns
+                                        ' False. The local delete has already run and this address
+                                        ' is not counted.
                                         If Not Me.Address2VIS(oDelAdr(0), -1, oFilePath.GetDBPfad(DBArten.SODBSQLADR)) Then
                                             'Fehler beim Übertragen
-                                            Return False
+                                            bVISFehler = True
+                                            Exit For
                                         End If
                                     End If
                                     nCountDelete += 1
@@ -405,6 +409,7 @@ Partial Class clsAdress
 
                     'Print ausgeben
                     .LlPrintEnd(0)
+                    bJobDone = False
                     ' Each copy's preview is shown and its files are deleted before the next copy
                     ' starts, so every copy has its own preview.
                     If nDestination = enuReportView.Preview Then
@@ -412,6 +417,7 @@ Partial Class clsAdress
                         .LlPreviewDisplay(sFormularPath, GetTempPath(), ptrHandle)
                         .LlPreviewDeleteFiles(sFormularPath, GetTempPath())
                     End If
+                    If bVISFehler Then Exit For
                 Next k   'End Kopien drucken
 
             End With
@@ -432,7 +438,7 @@ Partial Class clsAdress
                 End If
             End If
 
-            PrintList = True
+            PrintList = Not bVISFehler
 
         Catch ex As LL_User_Aborted_Exception
             ' A user abort still counts as success.

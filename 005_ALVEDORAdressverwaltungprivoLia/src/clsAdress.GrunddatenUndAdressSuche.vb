@@ -380,9 +380,6 @@ Partial Friend Class clsAdress
 
                 sStep = "Mauszeiger auf Sanduhr setzen"
 				.Cursor = Cursors.WaitCursor
-                .bnStatusProgress = Start
-				.bnStatusProgressText = "Adressen werden gesucht ..."
-				.bnStatusProgressButtonCancelVisible = True
                 .bNoEvents = True
 
                 sStep = "Felder zurücksetzen"
@@ -417,6 +414,10 @@ Partial Friend Class clsAdress
                 If sSearchNew <> "" And sSearchNew <> sSearchOri Then sAdrNrA = sAdrNrA & "," & sSearchNew
                 Dim sSearchNew2 As String = sSearchOri.ToUpper.Replace("Ö", "OE").Replace("Ä", "AE").Replace("Ü", "UE").Replace("ß", "SS")
                 If sSearchNew2 <> "" And sSearchNew2 <> sSearchOri Then sAdrNrA = sAdrNrA & "," & sSearchNew2
+
+                .bnStatusProgress = Start
+                .bnStatusProgressText = "Adressen werden gesucht ..."
+                .bnStatusProgressButtonCancelVisible = True
 
                 bSearchAdrNrGes = True
                 ' The worker is created on first use and reused afterwards.

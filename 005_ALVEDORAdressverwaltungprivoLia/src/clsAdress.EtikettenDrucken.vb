@@ -55,6 +55,7 @@ Partial Friend Class clsAdress
                 'Bereich
                 sMessage = "PrintDialog"
                 If llPrintDialog(ptrHandle, "Druck von Adress-Etiketten", sPrinter, nDruckVonSeite, nDruckBisSeite, nSeitenZahl, nDestination, False, nFormularCounter) = False Then
+                    .LlPrintEnd(0)
                     Return False
                 End If
 

@@ -108,7 +108,7 @@ Partial Friend Class clsAdress
         If Ergebnis = DialogResult.OK Then
 
             'Datei aufmachen
-            Dim swExport As New IO.StreamWriter(Exportdatei.OpenFile(), System.Text.Encoding.Unicode)
+            Using swExport As New IO.StreamWriter(Exportdatei.OpenFile(), System.Text.Encoding.Unicode)
 
             'Kopfdaten schreiben
             '1. Adresse                   2. Ort                3. Land        4. Info
@@ -185,7 +185,7 @@ Partial Friend Class clsAdress
                         MergeZeile = MergeZeile & ErsetzeSonderzeichen(oOrt.Ort) & ";"
                     Else
                         'Strasse ist eingetragen
-                        MergeZeile = MergeZeile & .Strasse & ";"
+                        MergeZeile = MergeZeile & ErsetzeSonderzeichen(.Strasse) & ";"
                         ' With a street, the street address city is used instead of the PO box
                         ' city.
                         oOrt = .Ort(0)
@@ -261,7 +261,7 @@ Partial Friend Class clsAdress
             Next
 
             'Datei zumachen
-            swExport.Close()
+            End Using
 
             'Meldung, dass die Datei erstellt wurde und wo sie sich befindet
             MessageBox.Show("Steuerdatei '" & Exportdatei.FileName & _

@@ -54,8 +54,9 @@ Partial Friend Class clsAdress
             sBereich = "Datei öffnen"
 
             sBereich = "Datei einlesen"
-            ' Encoding.Default is the system's ANSI code page.
-            Dim sAllText As String = System.IO.File.ReadAllText(sFilePathAndName, System.Text.Encoding.Default)
+            ' A file without a byte order mark is read as UTF-8 if it is valid UTF-8. Otherwise the
+            ' system's ANSI code page is used.
+            Dim sAllText As String = VCardTextLesen(sFilePathAndName)
 
             ' An empty file returns False, while a cancelled dialog or a file with no line break
             ' returns True.
@@ -124,6 +125,14 @@ Partial Friend Class clsAdress
 
                         '#Bei ENCODING den hinteren Teil abschneiden
                         If Not sAry(0).ToUpper.IndexOf("ENCODING") < 0 Then
+                            If sAry(0).ToUpper.Contains("QUOTED-PRINTABLE") Then
+                                ' A trailing "=" continues the value on the next row.
+                                Do While sAry(1).EndsWith("=") AndAlso iZeile < sAllRows.GetUpperBound(0)
+                                    iZeile += 1
+                                    sAry(1) = sAry(1).Substring(0, sAry(1).Length - 1) & sAllRows(iZeile)
+                                Loop
+                                sAry(1) = QuotedPrintableDecode(sAry(1), sAry(0))
+                            End If
                             ' Left(…, IndexOf - 1) also drops the separator before ENCODING. For
                             ' example, "N;ENCODING=QUOTED-PRINTABLE" has ENCODING at 0-based index
                             ' 2, Left takes 1 character, and the key becomes "N".
@@ -329,7 +338,7 @@ Partial Friend Class clsAdress
                                 '#Strasse und Ort auslesen
                                 sBereich = "Strasse und Ort auslesen"
 
-                                Dim sAdresse() As String = sAry(1).Split(";"c)
+                                Dim sAdresse() As String = (sAry(1) & ";;;;;").Split(";"c)
 
                                 ' In a vCard ADR value the fields are PO
                                 ' box;extended;street;locality;region;postal code;country. Index 2
@@ -490,9 +499,10 @@ Partial Friend Class clsAdress
                 Else
                     Me.oFrmPrivoLia.C1fgAdressen.Row = Me.oFrmPrivoLia.C1fgAdressen.Rows.Count - 1
                 End If
-            Else
                 Me.oFrmPrivoLia.bnStatusText = ""
                 MessageBox.Show("VCard-Datei erfolgreich importiert.", APP_NAME, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Else
+                Me.oFrmPrivoLia.bnStatusText = ""
             End If
             Return True
 
@@ -565,6 +575,40 @@ Partial Friend Class clsAdress
         End With
 
         Return sPath
+    End Function
+
+    Private Function VCardTextLesen(ByVal sPfad As String) As String
+        Dim aBytes() As Byte = System.IO.File.ReadAllBytes(sPfad)
+        Try
+            Using oReader As New System.IO.StreamReader(New System.IO.MemoryStream(aBytes), New UTF8Encoding(False, True), True)
+                Return oReader.ReadToEnd()
+            End Using
+        Catch ex As DecoderFallbackException
+            Return System.Text.Encoding.Default.GetString(aBytes)
+        End Try
+    End Function
+
+    Private Function QuotedPrintableDecode(ByVal sWert As String, ByVal sSchluessel As String) As String
+        Dim oEnc As Encoding = System.Text.Encoding.Default
+        Dim nPos As Integer = sSchluessel.ToUpper.IndexOf("CHARSET=")
+        If nPos >= 0 Then
+            Try
+                oEnc = Encoding.GetEncoding(sSchluessel.Substring(nPos + 8).Split(";"c)(0))
+            Catch ex As ArgumentException
+            End Try
+        End If
+        Dim oBytes As New System.Collections.Generic.List(Of Byte)
+        Dim n As Integer = 0
+        Do While n < sWert.Length
+            If sWert(n) = "="c AndAlso n + 2 < sWert.Length AndAlso Uri.IsHexDigit(sWert(n + 1)) AndAlso Uri.IsHexDigit(sWert(n + 2)) Then
+                oBytes.Add(Convert.ToByte(sWert.Substring(n + 1, 2), 16))
+                n += 3
+            Else
+                oBytes.AddRange(oEnc.GetBytes(sWert(n).ToString))
+                n += 1
+            End If
+        Loop
+        Return oEnc.GetString(oBytes.ToArray())
     End Function
 
     Friend Sub KontaktNew()

@@ -170,6 +170,7 @@ Partial Friend Class clsAdress
                 Exit Sub
             End If
 
+            Try
             With .C1fgAktivitaeten
                 ' Unlike AktivitaetenGet, the grid is cleared only after both the address check
                 ' and the query have succeeded.
@@ -201,9 +202,11 @@ Partial Friend Class clsAdress
                 .Refresh()
             End With
 
+            Finally
             rsAktivitaeten = Nothing
             dbWorkFlow.CloseDatabase()
             dbWorkFlow = Nothing
+            End Try
         End With
 
     End Sub
@@ -218,6 +221,7 @@ Partial Friend Class clsAdress
             If oAdressen Is Nothing Then Exit Sub
 
             Dim clsSrv As New ALVEDOR.WorkFlow.bnNETWFlowSrv.clsWorkFlowSrv
+            Try
             clsSrv.Init(ALVEDOR.Common.bnNETBasis.clsBnNETInit.AppPath, ALVEDOR.Common.bnNETBasis.clsBnNETInit.LoginInfo, _
                         ALVEDOR.Common.bnNETBasis.clsBnNETInit.EigeneGrundDaten, DemoVersion)
 
@@ -228,6 +232,7 @@ Partial Friend Class clsAdress
                 ' BeginInit and EndInit bracket the row additions so the grid is redrawn once, by
                 ' Refresh, rather than per row.
                 .BeginInit()
+                Try
                 For ix As Integer = 0 To oAktivitaeten.Count - 1
                     .Rows.Add()
                     Dim nRow As Integer = .Rows.Count - 1
@@ -253,14 +258,18 @@ Partial Friend Class clsAdress
                         .SetData(nRow, .Cols("Geaendert").Index, CDate(oAktivitaeten(ix).DatumÄnderung))
                     End If
                 Next
+                Finally
                 .EndInit()
+                End Try
                 .Refresh()
             End With
             oAktivitaeten = Nothing
-            ' The workflow service is created for this one call and disposed once the grid is
-            ' filled.
+            ' The workflow service is created for this one call and disposed when the call
+            ' ends.
+            Finally
             clsSrv.Dispose()
             clsSrv = Nothing
+            End Try
         End With
     End Sub
 
@@ -383,7 +392,9 @@ Partial Friend Class clsAdress
                 ' a bnNETAnsprechpartner.
                 Dim octl As bnNETAnsprechpartner = DirectCast(.Controls(i), bnNETAnsprechpartner)
                 RemoveHandler octl.bnAnsprechpartnerClicked, AddressOf bnAnsprechpartner_Clicked
+                RemoveHandler octl.bnAnsprechpartnerUebernehmen, AddressOf bnAnsprechpartner_Uebernehmen
                 oFrmPrivoLia.flpAnsprechpartner.Controls.Remove(.Controls.Item(i))
+                octl.Dispose()
             Next
         End With
     End Sub

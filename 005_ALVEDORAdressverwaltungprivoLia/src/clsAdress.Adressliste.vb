@@ -93,6 +93,7 @@ Partial Friend Class clsAdress
                                     Optional ByVal nFillType As enuFillType = enuFillType.All) As Boolean
 
         Dim sTestError As String = ""
+        Dim bInitEnded As Boolean = False
 
         Try
             ' The caller's bNoEvents is saved so it can be restored after each grid change.
@@ -229,6 +230,7 @@ Partial Friend Class clsAdress
             'Rasterbearbeitung freigeben
             If Not nFillType = enuFillType.Update And oAdressen2Show.Count > 1 Then
                 oFrmPrivoLia.C1fgAdressen.EndInit()
+                bInitEnded = True
                 oFrmPrivoLia.C1fgAdressen.Refresh()
             End If
 
@@ -260,10 +262,11 @@ Partial Friend Class clsAdress
             ErrorLog(ex, "Fehler beim Anzeigen der Adresse(n)!" & vbNewLine & "Bei: '" & sTestError & "'", Full, MessageOnly, MessageBoxIcon.Exclamation, LoginInfo, APP_NAME, sLogFile)
             Return False
         Finally
-            ' This must use the same test as the BeginInit call at 117 so the calls pair up
-            ' even when the loop throws. EndInit goes to the form's C1fgAdressen, so they only
-            ' pair when oC1FlexGrid is that grid.
-            If Not nFillType = enuFillType.Update And oAdressen2Show.Count > 1 Then
+            ' This must use the same test as the BeginInit call at 117, skipped when the body
+            ' has already called EndInit, so the calls pair up even when the loop throws.
+            ' EndInit goes to the form's C1fgAdressen, so they only pair when oC1FlexGrid is
+            ' that grid.
+            If Not bInitEnded AndAlso (Not nFillType = enuFillType.Update And oAdressen2Show.Count > 1) Then
                 oFrmPrivoLia.C1fgAdressen.EndInit()
                 oFrmPrivoLia.C1fgAdressen.Refresh()
             End If

@@ -102,6 +102,7 @@ Partial Friend Class clsAdress
     Friend Function AddressAdd(ByRef oNewAddress As Adressen) As Boolean
         ' The current step name goes into the error log, so a failure reports where it happened.
         Dim sActivity As String = ""
+        Dim bEventsOff As Boolean = False
 
         Try
             ' Marks an add in progress. Finally clears it on every exit, including early returns
@@ -240,6 +241,7 @@ Partial Friend Class clsAdress
                 ' bNoEvents keeps grid event handlers quiet while the row is added and selected.
                 ' It is reset only after selection.
                 .bNoEvents = True
+                bEventsOff = True
                 If Not AddressListFill(oNewAddress, .C1fgAdressen, enuFillType.Add) Then Return False
                 .bNoEvents = True
 
@@ -255,6 +257,7 @@ Partial Friend Class clsAdress
                 ' header row. The list must therefore write each address index there as a string.
                 .C1fgAdressen.Row = .C1fgAdressen.FindRow(CStr(nActiveAddressIndex), 1, .C1fgAdressen.Cols("Index").Index, True, True, False)
                 .bNoEvents = False
+                bEventsOff = False
 
                 sActivity = "Neue Adresse an FiBu übertragen"
                 ' The address is already stored at this point. A failed transfer to accounting
@@ -282,6 +285,7 @@ Partial Friend Class clsAdress
                      clsBnNETInit.LoginInfo, APP_NAME, sLogFile)
             Return False
         Finally
+            If bEventsOff Then oFrmPrivoLia.bNoEvents = False
             bAdresseHinzufügen = False
         End Try
 

@@ -251,9 +251,8 @@ Partial Friend Class clsAdress
 												   CInt(.GetData(iRow, .Cols("KontaktArt").Index)), _
 												   iTmpAnsprechpartnerId, _
 												   CInt(.GetData(iRow, .Cols("KontaktArtTyp").Index))) Then Return False
-								' Here the new id is read at position iRow - 1, so the stored list
-								' is expected to run in the same order as the grid rows.
-								.SetData(iRow, .Cols("ID").Index, oAdressen(nActiveAddressIndex).Kontakte(iRow - 1).KontaktID)
+								' Here the new id is read from the last entry of the stored list.
+								.SetData(iRow, .Cols("ID").Index, oAdressen(nActiveAddressIndex).Kontakte(oAdressen(nActiveAddressIndex).Kontakte.Count - 1).KontaktID)
 
 								'Neu -1 zu AnsprechpartnerId im Grid ... Wenn Neuzuordnung
 								If iTmpId > -1 Then

@@ -466,6 +466,7 @@ Partial Friend Class clsAdress
             End Try
         Else
             Dim sNrGes As String = ""
+            Dim bGeschichteLöschen As Boolean = False
             Try
                 sAktion = "Adresskürzel ermitteln"
 
@@ -487,10 +488,9 @@ Partial Friend Class clsAdress
                                                     & vbNewLine & "Möchten Sie die Adresse '" & sNrGes & "' wirklich löschen?",
                                 APP_NAME, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
                             Case DialogResult.Yes
-                                ' History data is removed before the FiBu delete and the record
-                                ' delete below. If either of those fails, the history stays
-                                ' deleted.
-                                GeschichtsdatenLöschen(oAdressen(nAddressIndex).AdrNrGes)
+                                ' History data is removed only after the FiBu delete and the
+                                ' record delete below have completed.
+                                bGeschichteLöschen = True
                             Case Else
                                 Return True
                         End Select
@@ -519,6 +519,8 @@ Partial Friend Class clsAdress
 
                 sAktion = "Adresse aus Datenbank und/oder Arry löschen"
                 oAdressen.Delete(nAddressIndex, bListOnly)
+
+                If bGeschichteLöschen Then GeschichtsdatenLöschen(sNrGes)
 
                 sAktion = "Adresse aus Liste löschen"
                 Dim nActualCount As Integer
@@ -552,9 +554,9 @@ Partial Friend Class clsAdress
                     Else
 
                         ' The active index was not changed, so after the shift it names the
-                        ' address that followed the deleted one. Only when the selection sits on
-                        ' the last row is there no successor, and the last row's index is taken
-                        ' instead.
+                        ' address that followed the deleted one. When the selection sits on
+                        ' the last row there is no successor, and the last row's index is taken
+                        ' instead. When the index has no row, the selected row's index is taken.
                         If oFrmPrivoLia.C1fgAdressen.Row = oFrmPrivoLia.C1fgAdressen.Rows.Count - 1 Then
 
 
@@ -562,6 +564,9 @@ Partial Friend Class clsAdress
                             nActiveAddressIndex = CInt(oFrmPrivoLia.C1fgAdressen.GetData(oFrmPrivoLia.C1fgAdressen.Rows.Count - 1, _
                                                                                             oFrmPrivoLia.C1fgAdressen.Cols("Index").Index))
 
+                        ElseIf oFrmPrivoLia.C1fgAdressen.FindRow(nActiveAddressIndex, 1, oFrmPrivoLia.C1fgAdressen.Cols("Index").Index, True, True, False) < 0 Then
+                            nActiveAddressIndex = CInt(oFrmPrivoLia.C1fgAdressen.GetData(oFrmPrivoLia.C1fgAdressen.Row, _
+                                                                                            oFrmPrivoLia.C1fgAdressen.Cols("Index").Index))
                         End If
                         sAktion = "Adresse anzeigen"
                         AddressShow(oAdressen, nActiveAddressIndex, True)

@@ -373,6 +373,7 @@ Partial Friend Class clsAdress
         oFrmExport.ExportType = frmExport.enuExportType.Print
         oFrmExport.ShowDialog()
         oFrmExport = Nothing
+        Return True
 
     End Function
 

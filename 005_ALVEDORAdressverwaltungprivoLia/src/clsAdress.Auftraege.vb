@@ -106,7 +106,7 @@ Partial Friend Class clsAdress
                     Select Case CInt(rsProjektAuftraege("AAuftragStatus"))
                         Case 0 : Status = "Auftrag noch nicht vergeben"
                         Case 1 : Status = "Auftrag erhalten"
-                        Case 2
+                        Case 2 : Status = ""
                         Case 3 : Status = "Auftrag abgeschlossen"
                         Case 4 : Status = "Auftrag nicht erhalten"
                         Case 5 : Status = "Bauvorh. wird nicht ausgeführt"

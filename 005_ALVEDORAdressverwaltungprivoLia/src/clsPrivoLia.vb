@@ -473,6 +473,7 @@ Public Class clsPrivoLia
         ' oFrmPrivoLiaModal, so only bRet and oAdrÜbernahme are read afterwards. Cancel or
         ' closing the window gives Nothing.
         Dim bRet As Windows.Forms.DialogResult = oFrmPrivoLiaModal.ShowDialog
+        bNoÜbernahemEvent = False
         If bRet = Windows.Forms.DialogResult.OK Then
             AdressUebernahme = oAdrÜbernahme
         Else
@@ -485,6 +486,7 @@ Public Class clsPrivoLia
         Call InitParams(True, True, False, adressObjekt, "", False, False, "")
         Call FormInit(True, oFrmPrivoLiaModal)
         Dim bRet As Windows.Forms.DialogResult = oFrmPrivoLiaModal.ShowDialog
+        bNoÜbernahemEvent = False
         If bRet = Windows.Forms.DialogResult.OK Then
             AdressUebernahmeNeuanlage = oAdrÜbernahme
         Else

@@ -33,6 +33,7 @@ Friend Class frmAnredeAdd
 
         ' Key-ups are ignored until the first tick, so releasing the Enter key that opened the
         ' dialog does not confirm it at once.
+        bNoKeyUp = True
         tmrNoKeyUp.Start()
         Me.ShowDialog()
 

@@ -18,6 +18,9 @@ Public Class frmCallTapi
             Dim oSMS As ALVEDOR.Schnittstellen.SMS.bnNetSMS.clsSMS = New ALVEDOR.Schnittstellen.SMS.bnNetSMS.clsSMS
             With oSMS
                 If Not .Init(ALVEDOR.Common.bnNETBasis.clsBnNETInit.AppPath, ALVEDOR.Common.bnNETBasis.clsBnNETInit.LoginInfo, ALVEDOR.Common.bnNETBasis.clsBnNETInit.EigeneGrundDaten) Then
+                    Call .Dispose()
+                    oSMS = Nothing
+                    Me.Close()
                     Exit Sub
                 End If
 

@@ -183,7 +183,7 @@ Friend Class frmEdit
     ''' <see cref="NewBank">NewBank</see> auf.
     ''' </summary>
     ''' <remarks>Grid "KeyDown"-Abfrage zum Freigeben eines "Tab"-Events bei einer neuen Zeitenzuweisung!</remarks>
-    Private Sub C1FlexGrid_KeyDownEdit(ByVal sender As System.Object, ByVal e As C1.Win.C1FlexGrid.KeyEditEventArgs) Handles C1fgAnreden.KeyDownEdit
+    Private Sub C1FlexGrid_KeyDownEdit(ByVal sender As System.Object, ByVal e As C1.Win.C1FlexGrid.KeyEditEventArgs) Handles C1fgAnreden.KeyDownEdit, C1fgBriefAnreden.KeyDownEdit, c1fgOrte.KeyDownEdit, C1fgSelekt1.KeyDownEdit, C1fgSelekt2.KeyDownEdit, C1fgBanken.KeyDownEdit
         ' In CtrFlexGrid.KeyDown() wird die Aktion bei Auslösung
         ' durch die ENTER-Taste geprüft und eine neue Zeile entsprechend
         ' initialisiert!
@@ -241,7 +241,7 @@ Friend Class frmEdit
     ''' <see cref="NewBank">NewBank</see> auf.
     ''' </summary>
     ''' <remarks>Grid "KeyDown"-Abfrage zum Freigeben eines "Tab"-Events bei einer neuen Zeitenzuweisung!</remarks>
-    Private Sub C1FlexGrid_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles C1fgAnreden.KeyDown
+    Private Sub C1FlexGrid_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles C1fgAnreden.KeyDown, C1fgBriefAnreden.KeyDown, c1fgOrte.KeyDown, C1fgSelekt1.KeyDown, C1fgSelekt2.KeyDown, C1fgBanken.KeyDown
         ' In CtrFlexGrid.KeyDown() wird die Aktion bei Auslösung
         ' durch die ENTER-Taste geprüft und eine neue Zeile entsprechend
         ' initialisiert!
@@ -378,8 +378,9 @@ Friend Class frmEdit
     ''' Beim "OK" die Daten mittels <see cref="SaveValues">SaveValues</see> speichern
     ''' </summary>
     Private Sub btnSave_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSave.Click
-        ' Saves the tab in nLastTab.
+        ' Saves the tab in nLastTab and reloads it once the save went through.
         SaveValues()
+        If Not Changed Then FillValues()
     End Sub
 #End Region ' Form-Ereignisse
 
@@ -1551,6 +1552,7 @@ Friend Class frmEdit
                             ' SaveValues saves this same tab, because it also switches on
                             ' nLastTab.
                             SaveValues()
+                            If AnredenChanged Then Return False
                             AnredenChanged = False
                             Changed = False
                             Return True
@@ -1573,6 +1575,7 @@ Friend Class frmEdit
                     Select Case MessageBox.Show("Möchten Sie die Änderungen an den Briefanreden speichern?", APP_NAME, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
                         Case DialogResult.Yes
                             SaveValues()
+                            If BriefAnredenChanged Then Return False
                             BriefAnredenChanged = False
                             Changed = False
                             Return True
@@ -1591,6 +1594,7 @@ Friend Class frmEdit
                     Select Case MessageBox.Show("Möchten Sie die Änderungen an den Orten speichern?", APP_NAME, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
                         Case DialogResult.Yes
                             SaveValues()
+                            If OrteChanged Then Return False
                             OrteChanged = False
                             Changed = False
                             Return True
@@ -1609,6 +1613,7 @@ Friend Class frmEdit
                     Select Case MessageBox.Show("Möchten Sie die Änderungen an den Selekt1 speichern?", APP_NAME, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
                         Case DialogResult.Yes
                             SaveValues()
+                            If Selekt1Changed Then Return False
                             Selekt1Changed = False
                             Changed = False
                             Return True
@@ -1627,6 +1632,7 @@ Friend Class frmEdit
                     Select Case MessageBox.Show("Möchten Sie die Änderungen an den Selekt2 speichern?", APP_NAME, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
                         Case DialogResult.Yes
                             SaveValues()
+                            If Selekt2Changed Then Return False
                             Selekt2Changed = False
                             Changed = False
                             Return True
@@ -1645,6 +1651,7 @@ Friend Class frmEdit
                     Select Case MessageBox.Show("Möchten Sie die Änderungen an den Banken speichern?", APP_NAME, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
                         Case DialogResult.Yes
                             SaveValues()
+                            If BankenChanged Then Return False
                             BankenChanged = False
                             Changed = False
                             Return True
@@ -1794,7 +1801,7 @@ Friend Class frmEdit
     ''' <summary><para>Zeigt bei einem rechten Mausklick auf den FlexGrid das 
     ''' Kontextmenü an der Mausposition an.</para></summary>
     Private Sub C1fgFlexGrid_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) _
-        Handles C1fgAnreden.MouseUp
+        Handles C1fgAnreden.MouseUp, C1fgBriefAnreden.MouseUp, c1fgOrte.MouseUp, C1fgSelekt1.MouseUp, C1fgSelekt2.MouseUp, C1fgBanken.MouseUp
 
         If e.Button = MouseButtons.Right Then
 
@@ -1819,7 +1826,7 @@ Friend Class frmEdit
     ''' bzw. <see cref="System.Windows.Forms.ContextMenu.Popup">Popup</see>) ausgelöst werden.
     ''' </summary>
     Private Sub C1FlexGrid_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) _
-        Handles C1fgAnreden.MouseDown
+        Handles C1fgAnreden.MouseDown, C1fgBriefAnreden.MouseDown, c1fgOrte.MouseDown, C1fgSelekt1.MouseDown, C1fgSelekt2.MouseDown, C1fgBanken.MouseDown
         ' Nachteil: Die aktuelle Zelle wird nicht aktualisiert - somit wird 'AfterRowColChange' nicht ausgelöst!
         If e.Button = MouseButtons.Right Then
             Dim hti As HitTestInfo

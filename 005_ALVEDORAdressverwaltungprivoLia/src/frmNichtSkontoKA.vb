@@ -25,7 +25,11 @@ Friend Class frmNichtSkontoKA
             Dim sKostenArten() As String = Split(sNichtSkontoKA, ";")
             For i = 0 To sKostenArten.GetUpperBound(0)
                 With C1fgNichtSkontoKA
-                    .SetData(CInt(sKostenArten(i)), .Cols("Selected").Index, True)
+                    For j As Integer = 1 To .Rows.Count - 1
+                        If Convert.ToString(.GetData(j, .Cols("KostenArt").Index)) = sKostenArten(i) Then
+                            .SetData(j, .Cols("Selected").Index, True)
+                        End If
+                    Next
                 End With
             Next
         End If

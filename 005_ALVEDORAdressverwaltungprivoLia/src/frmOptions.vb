@@ -472,7 +472,7 @@ Friend Class frmOptions
         ' Validation runs before the settings store is opened, so the early exits leave nothing
         ' open to release.
         If txtDebitNrStart.Enabled Then
-            If txtDebitNrStart.Text = "" Then
+            If txtDebitNrStart.Text = "" OrElse Not IsNumeric(txtDebitNrStart.Text.Trim) Then
                 MessageBox.Show("Bitte geben Sie eine Debitoren-Startnummer ein.", APP_NAME, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 txtDebitNrStart.Focus()
                 Exit Sub
@@ -480,7 +480,7 @@ Friend Class frmOptions
         End If
 
         If txtKreditNrStart.Enabled Then
-            If txtKreditNrStart.Text = "" Then
+            If txtKreditNrStart.Text = "" OrElse Not IsNumeric(txtKreditNrStart.Text.Trim) Then
                 MessageBox.Show("Bitte geben Sie eine Kreditoren-Startnummer ein.", APP_NAME, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 txtKreditNrStart.Focus()
                 Exit Sub
@@ -496,6 +496,7 @@ Friend Class frmOptions
         Dim oClsBnNETGrdSrv As New bnNETGrdSrv.clsBnNETGrdSrv
         Dim result As String = ""
         With oClsBnNETGrdSrv
+            Try
             .init(clsBnNETInit.AppPath, clsBnNETInit.LoginInfo, clsBnNETInit.EigeneGrundDaten, result)
 
             Dim s As String = ""
@@ -556,13 +557,13 @@ Friend Class frmOptions
                         oClsBnNETGrdSrv.Schreiben("ADRESSArt" & iRow.ToString & "BGC", enumFeldtyp.As_String, wrngStyle.BackColor.ToArgb.ToString)
                         oClsBnNETGrdSrv.Schreiben("ADRESSArt" & iRow.ToString & "FGC", enumFeldtyp.As_String, wrngStyle.ForeColor.ToArgb.ToString)
 
-                        If oFrmPrivoLia.oClsAdress.tAdrArtFarben(iRow - 1).nBackColor <> System.Drawing.Color.White.ToArgb Then boolBgChange = True
-                        If oFrmPrivoLia.oClsAdress.tAdrArtFarben(iRow - 1).nForeColor <> System.Drawing.Color.Black.ToArgb Then boolFgChange = True
                     End If
+                    If oFrmPrivoLia.oClsAdress.tAdrArtFarben(iRow - 1).nBackColor <> System.Drawing.Color.White.ToArgb Then boolBgChange = True
+                    If oFrmPrivoLia.oClsAdress.tAdrArtFarben(iRow - 1).nForeColor <> System.Drawing.Color.Black.ToArgb Then boolFgChange = True
                 End With
             Next iRow
-            ' The main address grid keeps its selection highlight only when no row written in this
-            ' save differs from a white background and black text. Otherwise highlighting is
+            ' The main address grid keeps its selection highlight only when no address type colour
+            ' differs from a white background and black text. Otherwise highlighting is
             ' switched off so the type colours stay visible.
             If Not boolBgChange And Not boolFgChange Then
                 oFrmPrivoLia.C1fgAdressen.HighLight = C1.Win.C1FlexGrid.HighLightEnum.Always
@@ -737,6 +738,8 @@ Friend Class frmOptions
 
             'Kontakte
             Dim sKontakte As String = ""
+            Dim nLeer As Integer = 0
+            Dim sHK() As String = {"-1", "-1", "-1"}
             ' The array gets one element per data row, including the empty trailing row. With no
             ' data rows the upper bound is -1 and the array is empty.
             ReDim oFrmPrivoLia.oClsAdress.tStandardKontakte(C1fgKontakte.Rows.Count - 2)
@@ -752,7 +755,11 @@ Friend Class frmOptions
                         If cboKontakt1.SelectedIndex = i - 1 Then cboKontakt1.SelectedIndex = -1
                         If cboKontakt2.SelectedIndex = i - 1 Then cboKontakt2.SelectedIndex = -1
                         If cboKontakt3.SelectedIndex = i - 1 Then cboKontakt3.SelectedIndex = -1
+                        nLeer += 1
                     Else
+                        If cboKontakt1.SelectedIndex = i - 1 Then sHK(0) = (i - 1 - nLeer).ToString
+                        If cboKontakt2.SelectedIndex = i - 1 Then sHK(1) = (i - 1 - nLeer).ToString
+                        If cboKontakt3.SelectedIndex = i - 1 Then sHK(2) = (i - 1 - nLeer).ToString
                         If sKontakte = "" Then
                             ' Contacts are stored as "Name,Art" pairs joined by "|". For example,
                             ' rows Telefon/1, an empty row and Fax/2 give "Telefon,1|Fax,2".
@@ -767,10 +774,12 @@ Friend Class frmOptions
             oFrmPrivoLia.oClsAdress.nHauptKontakt1 = cboKontakt1.SelectedIndex
             oFrmPrivoLia.oClsAdress.nHauptKontakt2 = cboKontakt2.SelectedIndex
             oFrmPrivoLia.oClsAdress.nHauptKontakt3 = cboKontakt3.SelectedIndex
-            ' The main contacts are stored as three combo positions separated by commas, for
-            ' example "0,-1,2" when the second one is unset.
-            .Schreiben("ADRESSHauptK", enumFeldtyp.As_String, cboKontakt1.SelectedIndex.ToString & "," & cboKontakt2.SelectedIndex.ToString & "," & cboKontakt3.SelectedIndex.ToString)
-            .Dispose()
+            ' The main contacts are stored as three positions in the stored contact list separated
+            ' by commas, for example "0,-1,2" when the second one is unset.
+            .Schreiben("ADRESSHauptK", enumFeldtyp.As_String, String.Join(",", sHK))
+            Finally
+                .Dispose()
+            End Try
         End With
 
         Changed = False
@@ -822,6 +831,7 @@ Friend Class frmOptions
                 ' open.
                 Case DialogResult.Yes
                     btnSave_Click(sender, Nothing)
+                    If Changed Then e.Cancel = True
                 Case DialogResult.No
                     Changed = False
                 Case DialogResult.Cancel
@@ -1212,6 +1222,8 @@ Friend Class frmOptions
             Return True
         Catch fehler As Exception
             oFrmPrivoLia.bNoEvents = False
+            bNoEvents = False
+            C1fgKontakte.ResumeLayout(True)
             ErrorLog(fehler, "Fehler beim Entfernen des Kontakts!" _
                              & vbNewLine & "Bei: '" & sArbeit & "' ", enuLogType.Full, enuMessageType.MessageOnly, MessageBoxIcon.Exclamation, clsBnNETInit.LoginInfo, APP_NAME, sLogFile)
             Return False

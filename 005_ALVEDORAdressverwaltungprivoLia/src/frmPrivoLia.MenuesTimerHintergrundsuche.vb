@@ -233,7 +233,10 @@ Partial Friend Class frmPrivoLia
         End If
 
         Dim gMap As New ALVEDOR.Schnittstellen.TomTom.clsNavigation
-        If Not gMap.Init(ALVEDOR.Common.bnNETBasis.clsBnNETInit.AppPath, ALVEDOR.Common.bnNETBasis.clsBnNETInit.LoginInfo, ALVEDOR.Common.bnNETBasis.clsBnNETInit.EigeneGrundDaten) Then Exit Sub
+        If Not gMap.Init(ALVEDOR.Common.bnNETBasis.clsBnNETInit.AppPath, ALVEDOR.Common.bnNETBasis.clsBnNETInit.LoginInfo, ALVEDOR.Common.bnNETBasis.clsBnNETInit.EigeneGrundDaten) Then
+            gMap.Dispose()
+            Exit Sub
+        End If
         ' The selected address always comes first in the list passed to openMap.
         Dim disposition As New ALVEDOR.Schnittstellen.TomTom.clsAdressContainer 'enthält die momentan in der Maske ausgewählte Adresse
         Dim allAdressen As New List(Of ALVEDOR.Schnittstellen.TomTom.clsAdressContainer)
@@ -255,8 +258,10 @@ Partial Friend Class frmPrivoLia
                 sFirma = sFirma.Split(";"c).GetValue(0).ToString
                 Dim oAdressen As New ALVEDOR.Adressverwaltung.bnNETAdrSrv.Adressen(oClsAdress.oAdrSrv)
                 oAdressen.Find(sFirma, Adressverwaltung.bnNETAdrSrv.Adressen.enuAddressRange.asAlleAdressen)
-                cl.oAdresse = oAdressen.Item(0)
-                allAdressen.Add(cl)
+                If oAdressen.Count > 0 Then
+                    cl.oAdresse = oAdressen.Item(0)
+                    allAdressen.Add(cl)
+                End If
             End If
         End If
 

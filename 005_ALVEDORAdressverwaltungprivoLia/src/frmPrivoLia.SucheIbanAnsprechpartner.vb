@@ -110,6 +110,10 @@ Partial Friend Class frmPrivoLia
           Me.Cursor = Cursors.Default
         End If
       End With
+    Else
+      oClsAdress.bSearchAdrNrGes = False
+      Me.Cursor = Cursors.Default
+      bNoEvents = False
     End If
   End Sub
 #End Region

@@ -524,7 +524,7 @@ Partial Friend Class frmPrivoLia
                 nSelectionStart = .SelectionStart
                 ' Puts the two-letter replacement at the caret. For example, text "MLLER" with
                 ' the caret at 1 and Ü typed becomes "MUELLER".
-                .Text = .Text.Substring(0, .SelectionStart) & sUmlaut & .Text.Substring(.SelectionStart, .Text.Length - .SelectionStart)
+                .Text = .Text.Substring(0, .SelectionStart) & sUmlaut & .Text.Substring(.SelectionStart + .SelectionLength)
 
                 'MAX 20 Chars
                 .Text = Strings.Left(.Text, 20)

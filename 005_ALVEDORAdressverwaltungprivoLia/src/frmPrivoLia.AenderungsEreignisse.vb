@@ -299,7 +299,7 @@ Partial Friend Class frmPrivoLia
                 ' neue Anschriftenart gewählt
                 ' Ort evtl. neu anlegen falls verändert
                 If oClsAdress.nOrtId = -1 And cboOrt.Text.Length > 0 Then
-                    If cboStrassePostfach.SelectedIndex = 1 Then
+                    If cboStrassePostfach.SelectedIndex = 0 Then
                         oClsAdress.OrtAdd(txtLand.Text, cboPlz.Text, cboOrt.Text, ALVEDOR.Adressverwaltung.bnNETAdrSrv.Ort.enuTyp.CheckPostFach, oClsAdress.oOrte, Me)
                     Else
                         oClsAdress.OrtAdd(txtLand.Text, cboPlz.Text, cboOrt.Text, ALVEDOR.Adressverwaltung.bnNETAdrSrv.Ort.enuTyp.Standardadresse, oClsAdress.oOrte, Me)

@@ -218,9 +218,9 @@ Partial Friend Class frmPrivoLia
         Dim oTmpNode As TreeNode = tvVerknuepfungen.GetNodeAt(e.X, e.Y)
         If oTmpNode Is Nothing = False Then
             Dim nTmpIndex As Integer = oTmpNode.Index
-            ' The tooltip is rebuilt only when the hovered node's Index differs from the last one,
-            ' not on every mouse move.
-            If nTmpIndex = nOldNodeIndex Then Exit Sub
+            ' The tooltip is rebuilt only when the hovered node's Index or text differs from the
+            ' last one, not on every mouse move.
+            If nTmpIndex = nOldNodeIndex AndAlso ToolTip1.GetToolTip(tvVerknuepfungen) = oTmpNode.Text Then Exit Sub
             nOldNodeIndex = nTmpIndex
             If ToolTip1 Is Nothing = False And ToolTip1.Active = True Then ToolTip1.Active = False
             ToolTip1.SetToolTip(tvVerknuepfungen, oTmpNode.Text)

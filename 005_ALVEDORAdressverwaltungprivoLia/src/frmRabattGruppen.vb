@@ -80,6 +80,7 @@ Friend Class frmRabattGruppen
         ' If the database or query fails, this exits without a message and the grid keeps its
         ' previous rows.
         If Not modSQL.dbOpenArtikel(Me.oFrmPrivoLia.oClsAdress.oBnArtOrg.Database_Name_A) Then Exit Sub
+        Try
         If Not modSQL.QueryRabattGruppen(Me.oFrmPrivoLia.oClsAdress.oBnArtOrg.KatBereich) Then Exit Sub
 
         ' This keeps only the header row, which clears the previous catalogue's groups before
@@ -102,6 +103,7 @@ Friend Class frmRabattGruppen
         End With
         Me.C1fgRabattGruppen.EndInit()
         Me.C1fgRabattGruppen.Refresh()
+        Finally
         If Not modSQL.rsRabattGruppen Is Nothing Then
             modSQL.rsRabattGruppen.Dispose()
         End If
@@ -110,6 +112,7 @@ Friend Class frmRabattGruppen
         End If
         modSQL.rsRabattGruppen = Nothing
         modSQL.dbArtikel = Nothing
+        End Try
         oC1FgrdR = Nothing
     End Sub
 #End Region

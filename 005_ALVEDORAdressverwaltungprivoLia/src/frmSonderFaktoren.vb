@@ -50,31 +50,30 @@ Friend Class frmSonderFaktoren
 
                 For iRow = 0 To oSonderFaktoren.Count - 1
                     sFN = "Spalte Kostenart füllen"
-                    ' Cost type numbers serve as row indexes, so cost type n must sit in grid row
-                    ' n of the rows GetKalkulationsDaten added; otherwise the values land in
-                    ' another row or SetData fails and the error is logged.
-                    C1fgSonderFaktoren.SetData(oSonderFaktoren.Item(iRow).KostenArt, 6, True)
+                    ' Each factor goes to the row that GetKalkulationsDaten added for its cost type.
+                    Dim nRow As Integer = C1fgSonderFaktoren.FindRow(oSonderFaktoren.Item(iRow).KostenArt, 1, C1fgSonderFaktoren.Cols("KostenArt").Index, False, True, False)
+                    C1fgSonderFaktoren.SetData(nRow, 6, True)
                     sFN = "Spalte Material füllen"
                     Select Case oSonderFaktoren.Item(iRow).Material
                         Case 0
-                            C1fgSonderFaktoren.SetData(oSonderFaktoren.Item(iRow).KostenArt, 7, "über Faktor")
+                            C1fgSonderFaktoren.SetData(nRow, 7, "über Faktor")
                         Case 1
-                            C1fgSonderFaktoren.SetData(oSonderFaktoren.Item(iRow).KostenArt, 7, "Vk. Preis 1")
+                            C1fgSonderFaktoren.SetData(nRow, 7, "Vk. Preis 1")
                         Case 2
-                            C1fgSonderFaktoren.SetData(oSonderFaktoren.Item(iRow).KostenArt, 7, "Vk. Preis 2")
+                            C1fgSonderFaktoren.SetData(nRow, 7, "Vk. Preis 2")
                         Case 3
-                            C1fgSonderFaktoren.SetData(oSonderFaktoren.Item(iRow).KostenArt, 7, "Vk. Preis 3")
+                            C1fgSonderFaktoren.SetData(nRow, 7, "Vk. Preis 3")
                         Case 4
-                            C1fgSonderFaktoren.SetData(oSonderFaktoren.Item(iRow).KostenArt, 7, "Brutto-Preis")
+                            C1fgSonderFaktoren.SetData(nRow, 7, "Brutto-Preis")
                     End Select
                     sFN = "Spalte Sonderfaktor füllen"
-                    C1fgSonderFaktoren.SetData(oSonderFaktoren.Item(iRow).KostenArt, 8, oSonderFaktoren.Item(iRow).SonderFaktor)
+                    C1fgSonderFaktoren.SetData(nRow, 8, oSonderFaktoren.Item(iRow).SonderFaktor)
                     sFN = "Spalte Lohn füllen"
                     Select Case oSonderFaktoren.Item(iRow).Lohn
                         Case 0
-                            C1fgSonderFaktoren.SetData(oSonderFaktoren.Item(iRow).KostenArt, 9, "Arbeitszeit")
+                            C1fgSonderFaktoren.SetData(nRow, 9, "Arbeitszeit")
                         Case 1
-                            C1fgSonderFaktoren.SetData(oSonderFaktoren.Item(iRow).KostenArt, 9, "Vk.Montage")
+                            C1fgSonderFaktoren.SetData(nRow, 9, "Vk.Montage")
                     End Select
                 Next
 
@@ -187,7 +186,7 @@ Friend Class frmSonderFaktoren
                     .AdrNrGes = sAdrNrGes
                     .KostenArt = CType(C1fgSonderFaktoren.GetData(i, 1), Integer)
                     ' An empty factor cell converts to 0.
-                    .SonderFaktor = CType(C1fgSonderFaktoren.GetData(i, 8), Double)
+                    .SonderFaktor = ToFaktor(C1fgSonderFaktoren.GetData(i, 8))
                     If C1fgSonderFaktoren.GetData(i, 7) Is Nothing Then
                         .Material = 0
                     Else
@@ -204,6 +203,8 @@ Friend Class frmSonderFaktoren
                                 .Material = 3
                             Case "brutto-preis"
                                 .Material = 4
+                            Case Else
+                                .Material = 0
                         End Select
                     End If
                     If C1fgSonderFaktoren.GetData(i, 9) Is Nothing Then
@@ -214,6 +215,8 @@ Friend Class frmSonderFaktoren
                                 .Lohn = 0
                             Case "vk.montage"
                                 .Lohn = 1
+                            Case Else
+                                .Lohn = 0
                         End Select
                     End If
                 End With
@@ -224,6 +227,14 @@ Friend Class frmSonderFaktoren
         Changed = False
 
     End Sub
+
+    Private Function ToFaktor(ByVal oValue As Object) As Double
+        Try
+            Return CType(oValue, Double)
+        Catch ex As InvalidCastException
+            Return 0
+        End Try
+    End Function
 
     Private Sub frmSonderFaktoren_bnButtonClicked(ByVal Button As Basics.Controls.bnNETForm.clsBnNETForm.enuButton) Handles Me.bnButtonClicked
 

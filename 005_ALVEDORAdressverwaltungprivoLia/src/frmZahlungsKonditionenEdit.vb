@@ -245,9 +245,9 @@ Friend Class frmZahlungsKonditionenEdit
             Exit Sub
         End If
 
-        ' The range is checked on the value CInt rounds to, while CDbl below stores it unrounded.
-        ' For example, 2.5 is checked as 2 and saved as 2.5.
-        If CInt(txtSkontoPercent.Text) > 100 Or CInt(txtSkontoPercent.Text) < 0 Then
+        ' The range is checked on the same unrounded value that CDbl below stores.
+        ' For example, 2.5 is checked as 2.5 and saved as 2.5.
+        If CDbl(txtSkontoPercent.Text) > 100 Or CDbl(txtSkontoPercent.Text) < 0 Then
             MessageBox.Show("Sie müssen einen numerischen Wert zwischen 0% und 100% für Skonto angeben!", APP_NAME, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             txtSkontoPercent.Focus()
             txtSkontoPercent.SelectAll()
@@ -428,6 +428,7 @@ Friend Class frmZahlungsKonditionenEdit
             .SetData(nNewRowIndex, .Cols("Skonto").Index, 0)
             .SetData(nNewRowIndex, .Cols("Tage").Index, 0)
             .SetData(nNewRowIndex, .Cols("Netto").Index, 0)
+            .SetData(nNewRowIndex, .Cols("Art").Index, "")
             .SetData(nNewRowIndex, .Cols("TextRechnung").Index, "")
             .SetData(nNewRowIndex, .Cols("TextAngebot").Index, "")
             .SetData(nNewRowIndex, .Cols("NichtSkontoKA").Index, "")
@@ -511,6 +512,11 @@ Friend Class frmZahlungsKonditionenEdit
                                         "Sollen die Änderungen gespeichert werden?", APP_NAME, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question)
                 Case Windows.Forms.DialogResult.Yes
                     KonditionSave()
+                    If Changed Then
+                        e.Cancel = True
+                        bOK = False
+                        Exit Sub
+                    End If
                 Case Windows.Forms.DialogResult.No
                     Changed = False
                 Case Windows.Forms.DialogResult.Cancel
@@ -584,7 +590,7 @@ Friend Class frmZahlungsKonditionenEdit
 
     Private Sub C1fgZahlungsKonditionen_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles C1fgZahlungsKonditionen.DoubleClick
 
-        If C1fgZahlungsKonditionen.Row <= 1 Then Exit Sub
+        If C1fgZahlungsKonditionen.Row < 1 Then Exit Sub
 
         ' Works like OK, so the caller gets the number in txtKonditionsNr.
         bOK = True

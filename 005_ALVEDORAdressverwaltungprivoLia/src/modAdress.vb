@@ -90,6 +90,13 @@ Friend Module modAdress
 
         'Es ist eine Debitorennummer eingegeben
         If sTxtDebitKreditNr <> "" And Val(sTxtDebitKreditNr) <> 0 Then
+            Dim nEingabeNr As Integer
+            If Not TryDebitKreditNrWandeln(sTxtDebitKreditNr, nEingabeNr) Then
+                dbAdressen.CloseDatabase()
+                dbAdressen = Nothing
+                MessageBox.Show("Die " & sBezeichnung & " '" & sTxtDebitKreditNr & "' ist ungültig!", APP_NAME, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                Return -1
+            End If
             'Pufen, ob die Debit- bzw. Kreditorennummer schon vorhanden ist
             If Not QueryDebitKreditNr(sTxtDebitKreditNr, nAdrArt) Then
                 ' The shared dbAdressen is closed and cleared before each return, so the next call
@@ -162,6 +169,15 @@ Friend Module modAdress
                 End Select
             End If
         End If
+    End Function
+
+    Private Function TryDebitKreditNrWandeln(ByVal sNr As String, ByRef nNr As Integer) As Boolean
+        Try
+            nNr = CInt(sNr)
+            Return True
+        Catch ex As Exception
+            Return False
+        End Try
     End Function
 
     ''' <summary>
@@ -372,6 +388,10 @@ Friend Module modAdress
             End If
 
         Catch ex As Exception
+            If dbAdressen IsNot Nothing Then
+                dbAdressen.CloseDatabase()
+                dbAdressen = Nothing
+            End If
             Return -1
         End Try
     End Function

@@ -66,7 +66,7 @@ Module modDoublettenSuche
             'Datensatz gefunden!!
             'OrtID ist vorhanden -> Feld vorhanden
             '-----------------------------
-            vorhandeneAdr_checken(sVorName, sNachName, sStrasse, iSuchOrtId, sExistingAdrNrGes)
+            vorhandeneAdr_checken(sNachName, sVorName, sStrasse, iSuchOrtId, sExistingAdrNrGes)
             If sExistingAdrNrGes = "" Then Return False
 
             Return True
@@ -289,8 +289,8 @@ Module modDoublettenSuche
                                             "' AND adrAdressen.Ort = " & iSuchOrtId
             adressRS.SQL(sSQL, "Adresse-DB", nErrorLevel, 0)
         ElseIf Not arrIsuchOrtId_s Is Nothing Then
-            ' Tries each candidate place until one gives exactly one street match. That hit sets
-            ' the address number before the name check below.
+            ' Tries each candidate place until one gives exactly one street match. That hit keeps
+            ' its row for the name check below; places with several matches are name-checked here.
             For i = 0 To UBound(arrIsuchOrtId_s)
                 iSuchOrtId = arrIsuchOrtId_s(i)
                 sSQL = "Select adrAdressen.AdrNrGes, adrAdressen.Name, adrAdressen.Vorname, adrAdressen.Strasse, adrAdressen.Ort " &
@@ -305,6 +305,17 @@ Module modDoublettenSuche
                 Else
                     ' After the loop, adressRS holds the result of the last place queried.
                     iSuchOrtId = -1
+                    Dim bOrtNameVorhanden As Boolean
+                    If adressRS.RecordCount > 1 Then
+                        Do While adressRS.EOF <> True
+                            namenChecken(sFa_Name1.ToUpper, sFa_Name2.ToUpper, bOrtNameVorhanden)
+                            If bOrtNameVorhanden = True Then
+                                sLeseAdrID = adressRS.Field("AdrNrGes")
+                                Exit Sub
+                            End If
+                            adressRS.MoveNext(1)
+                        Loop
+                    End If
                 End If
             Next
         End If
@@ -321,6 +332,7 @@ Module modDoublettenSuche
             '-----------------------------
             'Gibt es weitere Eintrage in einem Kundendatensatz 'KundenID'
             '-----------------------------
+            sLeseAdrID = ""
             Do While adressRS.EOF <> True
 
 
@@ -419,7 +431,7 @@ Module modDoublettenSuche
 
             iPoint = 0
             For j = 0 To UBound(arrNametemp) 'Name besteht aus Namen 1 und 0 bis X Namen
-                iPoint = InStr(1, sDBname, arrNametemp(j).ToUpper)
+                If arrNametemp(j) <> "" Then iPoint = InStr(1, sDBname, arrNametemp(j).ToUpper)
                 If iPoint > 0 Then
                     bNvorhandenJN = True
                     Exit For
@@ -441,7 +453,7 @@ checkVorname:
 
             iPoint = 0
             For j = 0 To UBound(arrNametemp) 'Name besteht aus Namen 1 und 0 bis X Namen
-                iPoint = InStr(1, sDBvorname, arrNametemp(j).ToUpper)
+                If arrNametemp(j) <> "" Then iPoint = InStr(1, sDBvorname, arrNametemp(j).ToUpper)
                 If iPoint > 0 Then
                     bNvorhandenJN = True
                     Exit For

@@ -86,10 +86,11 @@ Public Module modLL
     Private Sub SetPrintDefPath()
         Dim sFormulaerPath As String = ALVEDOR.Common.bnNETBasis.clsBnNETRessources.PrintDefPathinclBenutzerID("", True)
 
-        If Not System.IO.Directory.Exists(sFormulaerPath) Then
+        Dim bOrdnerNeu As Boolean = Not System.IO.Directory.Exists(sFormulaerPath)
+        If bOrdnerNeu Then
             System.IO.Directory.CreateDirectory(sFormulaerPath)  'Wenn kein Formular Ordner vorhanden ist anlegen
         End If
-        If System.IO.Directory.Exists(sFormulaerPath) = False Then
+        If bOrdnerNeu Then
             System.IO.Directory.CreateDirectory(sFormulaerPath)
             Try 'Formulare kopieren, Speicherplatz wird belegt aber so immer OK
 
@@ -291,7 +292,7 @@ Public Module modLL
 
                     Case Else 'Vorschaudruck
                         If (nBoxType = CType(0, combit.ListLabel24.LlBoxType)) Then
-                            .LlPrintStart(nDruckArt, sFileName, combit.ListLabel24.LlPrintMode.Export)
+                            .LlPrintStart(nDruckArt, sFileName, combit.ListLabel24.LlPrintMode.Preview)
                         Else
                             .LlPrintWithBoxStart(nDruckArt, sFileName, combit.ListLabel24.LlPrintMode.Preview, nBoxType, ptrWindowHandle, sDruckAnzeige)
                         End If
@@ -323,7 +324,7 @@ Public Module modLL
             Return False
         Catch ex As Exception
             If Not Err.Number = nKeineFehlerMeldungBeiFehlerNr Then
-                llErrorMessage(Err.Number)
+                llErrorMessage((Err.Number))
             End If
             nKeineFehlerMeldungBeiFehlerNr = Err.Number
 

@@ -50,6 +50,7 @@ Public Class clsFarbkennzeichnung
             dcAdr.Dispose()
             dcAdr = Nothing
             dbAdr.OpenDatabase(db, rc)
+            Try
             rsAdr.Database = dbAdr
             rsAdr.SQL(sqlAdr, "findAdresse", rc)
 
@@ -92,6 +93,7 @@ Public Class clsFarbkennzeichnung
 
                 End Try
                 rsFarben.Database = dbFarben
+                Try
                 Try
                     ' Art = 3 selects the symbol rules. Rows are tried in the order the query
                     ' returns them, and the first match wins.
@@ -188,14 +190,18 @@ Public Class clsFarbkennzeichnung
                 End If
 
                 rsFarben = Nothing
+                Finally
                 dbFarben.Dispose()
+                End Try
                 rsFarben = Nothing
             Else
                 Return symbolID
             End If
 
             rsAdr = Nothing
+            Finally
             dbAdr.CloseDatabase()
+            End Try
         Else
             If vorgangsnummer = "" Then
                 Return symbolID
@@ -236,6 +242,7 @@ Public Class clsFarbkennzeichnung
             dcAuftrag = Nothing
 
             dbAuftrag.OpenDatabase(db, rc)
+            Try
             rsAuftrag.Database = dbAuftrag
 
             rsAuftrag.SQL(sql, "findInfos", rc)
@@ -279,6 +286,7 @@ Public Class clsFarbkennzeichnung
                 End Try
                 rsFarben.Database = dbFarben
                 Try
+                Try
                     rsFarben.SQL("SELECT * FROM MontStrgEinstellungen where Art = 3 and HintergrundFarbe = " & feldIndex, "GetEinstellungen", rcTemp)
                 Catch ex As Exception
 
@@ -316,12 +324,17 @@ Public Class clsFarbkennzeichnung
 
                     rsFarben.MoveNext()
                 Loop
+                Finally
+                dbFarben.Dispose()
+                End Try
             Else
                 Return symbolID
             End If
 
             rsAuftrag = Nothing
+            Finally
             dbAuftrag.CloseDatabase()
+            End Try
         End If
 
         ' Reached only when no rule matched, so the value is still -1.

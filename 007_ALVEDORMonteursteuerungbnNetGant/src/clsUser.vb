@@ -100,12 +100,14 @@ Public Class clsUser
 					Catch ex As Exception
 						ErrorLog(ex, "Fehler beim abstellen des SQL Befehls (PersName) [frmGanttTermine]", enuLogType.Full, enuMessageType.MessageAndError, MessageBoxIcon.Exclamation, LoginInfo, AppPath, "Monteursteuerung.log")
 						PersName = ""
+						db.Dispose()
 						GoTo goExit
 					End Try
 
 					If lngErrNo <> 0 Then
 						MsgBox("Daten abfragen - - Fehler")
 						PersName = ""
+						db.Dispose()
 						GoTo goExit
 					End If
 
@@ -165,12 +167,14 @@ Public Class clsUser
 					Catch ex As Exception
 						ErrorLog(ex, "Fehler beim abstellen des SQL Befehls (UserName) [frmGanttTermine]", enuLogType.Full, enuMessageType.MessageAndError, MessageBoxIcon.Exclamation, LoginInfo, AppPath, "Monteursteuerung.log")
 						PersName = ""
+						db.Dispose()
 						GoTo goExit
 					End Try
 
 					If lngErrNo <> 0 Then
 						MsgBox("Daten abfragen - - Fehler")
 						PersName = ""
+						db.Dispose()
 						GoTo goExit
 					End If
 
@@ -187,7 +191,6 @@ Public Class clsUser
 							Else
 								PersName = CStr(rsperret.Field("Vorname")) & " " & CStr(rsperret.Field("Nachname"))
 							End If
-							X = X + 1
 
 							rsperret.MoveNext(1)
 						Next

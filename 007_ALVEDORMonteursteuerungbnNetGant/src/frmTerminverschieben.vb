@@ -74,6 +74,7 @@ Public Class frmTerminverschieben
             temptermine = Nothing
             temptermin = Nothing
             Me.Close()
+            Exit Sub
         Else
             ' From here on, the old times come from the database rather than from the caller.
             TerminALT = temptermine(0)
@@ -223,11 +224,17 @@ Public Class frmTerminverschieben
                 If Not Me.chkZeitpunkt.Checked Then
                     ' SendSMS receives the personnel numbers, not the names. A False result stops
                     ' here, before the sync row is written.
-                    If Sms.SendSMS(True, subject, sPersNr, "") = False Then Exit Sub
+                    If Sms.SendSMS(True, subject, sPersNr, "") = False Then
+                        Sms.Dispose()
+                        Exit Sub
+                    End If
                 Else
                     ' DateTimePickerAbw.Text follows its custom format, which gives
                     ' "SENDEZEITPUNKT=dd.MM.yyyy HH:mm:ss".
-                    If Sms.SendSMS(True, subject, sPersNr, "SENDEZEITPUNKT=" & Me.DateTimePickerAbw.Text) = False Then Exit Sub
+                    If Sms.SendSMS(True, subject, sPersNr, "SENDEZEITPUNKT=" & Me.DateTimePickerAbw.Text) = False Then
+                        Sms.Dispose()
+                        Exit Sub
+                    End If
                 End If
 
                 Sms.Dispose()
@@ -362,11 +369,13 @@ Public Class frmTerminverschieben
             rs.Field("MMSync") = 0
             rs.Update()
 
-            db.CloseDatabase()
-            db.Dispose()
-
             rs = Nothing
         Catch ex As Exception
+            ErrorLog(ex, "Fehler beim Speichern der Terminverschiebung [frmTerminverschieben]", modErrorLog.enuLogType.Full, modErrorLog.enuMessageType.MessageAndError, MessageBoxIcon.Exclamation, LoginInfo, AppPath, "Monteursteuerung.log")
+            Exit Sub
+        Finally
+            db.CloseDatabase()
+            db.Dispose()
         End Try
 
         Me.Close()
@@ -515,8 +524,9 @@ Public Class frmTerminverschieben
                 rs.MoveNext()
             End While
 
-            db.CloseDatabase()
         Catch ex As Exception
+        Finally
+            db.CloseDatabase()
         End Try
     End Function
 
@@ -568,10 +578,10 @@ Public Class frmTerminverschieben
                 rs.MoveNext()
             End While
 
-            db.CloseDatabase()
-
         Catch ex As Exception
 
+        Finally
+            db.CloseDatabase()
         End Try
     End Function
 

@@ -466,6 +466,7 @@ Public Class clsTermin
                         ' A failing query is logged and the getter returns 0, unless the W branch
                         ' had already assigned a value before the failure.
                         Call ErrorLog(e, "Fehler beim abstellen des SQL Statements (getStunden) [frmGantt]", enuLogType.Full, enuMessageType.MessageAndError, MessageBoxIcon.Exclamation, LoginInfo, AppPath, "Monteursteuerung.log")
+                        db.Dispose()
                         Exit Property
                     End Try
 

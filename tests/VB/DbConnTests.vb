@@ -56,6 +56,18 @@ Public Class DbConnTests
       rs.MoveNext()
       rs.MoveNext()
       Assert.True(rs.EOF())
+      Assert.Equal(2, rs.RecordCount)
+      Assert.True(rs.EOF())
+    End Using
+  End Sub
+
+  <Fact>
+  Public Sub TextWithDatepartKeepsItsCase()
+    Using rs As New clsConnRS With {.Database = _db}
+      Dim id = Termin(Now, rs)
+      _db.ExecuteSQL("UPDATE MontStrgTermine SET Beschreibung = 'Datepart klein' WHERE TerminID = " & id)
+      rs.SQL("SELECT Beschreibung FROM MontStrgTermine WHERE TerminID = " & id, "datepart", 0)
+      Assert.Equal("Datepart klein", rs.Field("Beschreibung"))
     End Using
   End Sub
 

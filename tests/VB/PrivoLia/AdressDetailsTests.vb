@@ -301,13 +301,13 @@ Public Class AdressDetailsTests
                  Enumerable.Range(0, oK.Count).Select(Function(i) oK(i).Name & "=" & oK(i).Kontakt).OrderBy(Function(t) t, StringComparer.Ordinal))
   End Sub
 
-  ' Cost types of the calculation data (the special-factor server's table), numbered from 1, and a
+  ' Cost types 1, 2 and 7 of the calculation data (the special-factor server's table), and a
   ' discount group of catalogue J13K in the article database.
   Private Sub KostenartenAnlegen()
     Using con As New ALVEDOR.Basics.bnNETDBConnect.DBConnect, db As New ALVEDOR.Basics.bnNETDbConn.clsConnDB
       con.Init(AppPath, "", False)
       db.OpenDatabase(con.GetDBPfad(ALVEDOR.Basics.bnNETDBConnect.DBArten.GrundDaten), 0)
-      For n As Integer = 1 To 2
+      For Each n As Integer In {1, 2, 7}
         db.ExecuteSQL("INSERT IGNORE INTO SonderFaktorKostenarten (KostenArt, Bezeichnung, Material, MaterialFaktor, Lohn) VALUES (?, ?, ?, ?, ?)", n, "Kostenart " & n, "0", 1, 0)
       Next
       db.ExecuteSQL("INSERT IGNORE INTO RabTab (RabGr, RabBesch, RabWert) VALUES (?, ?, ?)", "J13KA01", "Dreizehn Gruppe A", 5)
@@ -318,7 +318,7 @@ Public Class AdressDetailsTests
   Public Sub KonditionenDesHostsMitNichtSkontofaehigenKostenarten()
     KostenartenAnlegen()
     PrivoLiaStarten(_host)
-    Call New Konditionen(_srv).Update(New Kondition With {.KonditionsNr = 3, .SkontoArt = Konditionen.enuSkontoArt.Nichts})
+    Call New Konditionen(_srv).Update(New Kondition With {.KonditionsNr = 3, .SkontoArt = Konditionen.enuSkontoArt.Nichts, .NichtSkontoFaehigeKostenArten = "7"})
     Dim nGeaendert As Integer = -1
     Dim oNachAbc As Object = Nothing
     AddHandler _host.KonditionsNrChanged, Sub(n) nGeaendert = n
@@ -349,7 +349,7 @@ Public Class AdressDetailsTests
     Assert.True(oKond.Find(3))
     Assert.Equal(3.0, oKond(0).Skonto)
     Assert.Equal(CInt(Konditionen.enuSkontoArt.zahlbarAmNTagDesMonats), oKond(0).SkontoArt)
-    Assert.Equal("2", oKond(0).NichtSkontoFaehigeKostenArten)
+    Assert.Equal("2;7", oKond(0).NichtSkontoFaehigeKostenArten)
   End Sub
 
   <Fact>
@@ -407,6 +407,19 @@ Public Class AdressDetailsTests
     Dim oGelesen As New Adressen(_srv)
     oGelesen.Find(_adr(0).AdrNrGes, Adressen.enuAddressRange.AdrNrGes)
     Assert.Equal(2, oGelesen(0).SonderFaktor)
+    Antworten(Sub(dlg)
+                Antworten(Sub(a)
+                            Dim ga = Feld(Of C1FlexGrid)(a, "C1fgSonderFaktorenSetAll")
+                            ga.SetData(1, ga.Cols("SonderFaktorMaterial").Index, "Vk. Preis 1")
+                            Feld(Of Button)(a, "btnOK").PerformClick()
+                          End Sub)
+                Feld(Of Button)(dlg, "btnSetAll").PerformClick()
+                Feld(Of Button)(dlg, "btnSave").PerformClick()
+                Feld(Of Button)(dlg, "btnCancel").PerformClick()
+              End Sub)
+    frm.btnEditSonderFaktoren.PerformClick()
+    Assert.True(oSf.Find(_adr(0).AdrNrGes))
+    Assert.Equal({0.0, 1.0}, {oSf(0).SonderFaktor, CDbl(oSf(0).Material)})
     oSf.Delete(_adr(0).AdrNrGes)
   End Sub
 
@@ -541,6 +554,30 @@ Public Class AdressDetailsTests
     frm.btnEditAnrede.PerformClick()
     Assert.Equal("tabEditAnreden", sEditor)
     oAnreden.Delete(nIndex)
+  End Sub
+
+  ' A salutation added in the editor, saved, renamed and saved again stands once in the table.
+  <Fact>
+  Public Sub AnredeImEditorZweimalGespeichert()
+    Dim frm = Oeffnen()
+    Dim sAnrede As String = "Editor " & _adr(0).AdrNrA
+    Antworten(Sub(dlg)
+                Dim g = Feld(Of C1FlexGrid)(dlg, "C1fgAnreden")
+                For Each sText In {sAnrede, sAnrede & " 2"}
+                  Dim nRow As Integer = g.FindRow(sAnrede, 1, g.Cols("Anrede").Index, False, True, False)
+                  g.StartEditing(If(nRow < 0, g.Rows.Count - 1, nRow), g.Cols("Anrede").Index)
+                  g.Controls.OfType(Of TextBox).First.Text = sText
+                  g.FinishEditing()
+                  Feld(Of Button)(dlg, "btnSave").PerformClick()
+                Next
+                Feld(Of Button)(dlg, "btnCancel").PerformClick()
+              End Sub)
+    frm.btnEditAnrede.PerformClick()
+    Dim oAnreden As New Anreden(_srv)
+    Assert.True(oAnreden.Find())
+    Dim aIndex = Enumerable.Range(0, oAnreden.Count).Where(Function(i) oAnreden(i).Anrede.StartsWith(sAnrede)).Reverse().ToList()
+    aIndex.ForEach(Sub(i) oAnreden.Delete(i))
+    Assert.Single(aIndex)
   End Sub
 
 End Class

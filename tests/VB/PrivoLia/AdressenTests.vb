@@ -219,6 +219,21 @@ Public Class AdressenTests
     Assert.Equal(1, _meldungen.Count)
   End Sub
 
+  ' Deleting the first row of a list sorted by code from Z to A, when it holds the address loaded
+  ' last, shows the address that then stands in that row.
+  <Fact>
+  Public Sub LoeschenInAbsteigendSortierterListe()
+    Dim aAdressen = {Anlegen("A", "Erste"), Anlegen("B", "Zweite"), Anlegen("C", "Dritte")}
+    Oeffnen(String.Join(",", aAdressen))
+    Warten(Function() If(Grid.Rows.Count > 3, _form, Nothing))
+    Grid.Sort(SortFlags.Descending, Grid.Cols("AdrNrGes").Index)
+    Grid.Row = 1
+    Assert.Equal("Dritte", Ctl(Of TextBox)("txtName").Text)
+    Ctl(Of Button)("btnDel").PerformClick()
+    Assert.Equal({1, 3}, {Grid.Row, Grid.Rows.Count})
+    Assert.Equal("Zweite", Ctl(Of TextBox)("txtName").Text)
+  End Sub
+
   ' A copy that is not to be linked waits in the form as a new address with the original's data.
   <Fact>
   Public Sub AdresseKopieren()

@@ -153,17 +153,20 @@ Public Class JournaleImportExportTests
     Assert.Contains("SHOW(alle_vorgangsarten, " & sAdr & ", " & _kuerzel & "R)", Modulaufrufe(nLog))
   End Sub
 
-  ' The quotes tab shows each quote with the status text of its project kind.
+  ' The quotes tab shows each quote with the status text of its project kind; status 2 has none.
   <Fact>
   Public Sub AngeboteMitStatustext()
     Dim sAdr As String = Anlegen("Angebot KG")
-    BasicsTests.Ausführen("INSERT INTO Angebot (AngebotsNr, ProjektNr, Betreff, AngArt, AngAdresse, AngStatus, AAngStatus, BAngStatus, ErstellungsDatum) VALUES (?, 'P1', 'Bad', 'P', ?, 1, 1, 1, ?)",
-        _kuerzel & "A", sAdr, Today)
+    For Each oAngebot In {New With {.Nr = "A", .Status = 1}, New With {.Nr = "B", .Status = 2}}
+      BasicsTests.Ausführen("INSERT INTO Angebot (AngebotsNr, ProjektNr, Betreff, AngArt, AngAdresse, AngStatus, AAngStatus, BAngStatus, ErstellungsDatum) VALUES (?, 'P1', 'Bad', 'P', ?, 1, ?, 1, ?)",
+          _kuerzel & oAngebot.Nr, sAdr, oAngebot.Status, Today)
+    Next
     Oeffnen(sAdr)
     Dim oGrid As C1FlexGrid = Register("tabDetailsPgAngebotsJournal", "C1fgAngebote")
-    Assert.Equal(2, oGrid.Rows.Count)
+    Assert.Equal(3, oGrid.Rows.Count)
     Assert.Equal(_kuerzel & "A", CStr(oGrid(1, "AngNr")))
     Assert.Equal("Auftrag erhalten", CStr(oGrid(1, "Status")))
+    Assert.Equal("", CStr(oGrid(2, "Status")))
   End Sub
 
   ' The orders tab sums a project's priced positions; its popup starts a new project for the address
@@ -587,6 +590,16 @@ Public Class JournaleImportExportTests
     Dim nLog As Integer = ModulLogZeilen()
     Exportieren(frmExport.enuExportTo.SMS, "optActiveAddress")
     Assert.Contains("SendSMS(SMS KG" & vbLf & "Funkweg 2" & vbLf & "79998 Ort" & _kuerzel, Modulaufrufe(nLog))
+    nLog = ModulLogZeilen()
+    _dialog = Sub(f)
+                Ctl(Of ComboBox)("cboExportTo", f).SelectedIndex = CInt(frmExport.enuExportTo.SMS) - 1
+                Ctl(Of RadioButton)("optCriteria", f).Checked = True
+                Ctl(Of ComboBox)("cboOrt", f).Text = "Ort" & _kuerzel
+                Ctl(Of Button)("btnStart", f).PerformClick()
+              End Sub
+    Ctl(Of Button)("btnExport").PerformClick()
+    Assert.Empty(_meldungen)
+    Assert.Contains("SendSMS(SMS KG" & vbLf & "Funkweg 2" & vbLf & "79998 Ort" & _kuerzel, Modulaufrufe(nLog))
   End Sub
 
   ' The letter address and the address code go to the clipboard.
@@ -678,6 +691,13 @@ Public Class JournaleImportExportTests
     Assert.True(oAdr.Find(_kuerzel & "KARTE1", Adressen.enuAddressRange.AdrNrGes))
     Assert.Equal({"Vera", "Kartenweg 9", "D", "Freiburg"}, {oAdr(0).Vorname, oAdr(0).Strasse, oAdr(0).Ort(0).Land, oAdr(0).Ort(0).Ort})
     Assert.Equal("vera@example.org", oAdr(0).Kontakt3(0).Kontakt)
+    oAdr.Delete(0)
+    File.WriteAllText(sDatei, String.Join(vbCrLf, "BEGIN:VCARD", "VERSION:2.1", "N:" & _kuerzel & "Kurz;Kai", "ADR;WORK:;;Kurzweg 1;Freiburg", "END:VCARD", ""))
+    Dateiauswahl(sDatei)
+    Menue("mnuToolsImportFromVCard")
+    File.Delete(sDatei)
+    Assert.True(oAdr.Find(_kuerzel & "KURZ1", Adressen.enuAddressRange.AdrNrGes))
+    Assert.Equal("Kurzweg 1", oAdr(0).Strasse)
   End Sub
 
 End Class

@@ -738,8 +738,8 @@ Friend Class frmOptions
 
             'Kontakte
             Dim sKontakte As String = ""
-            Dim nLeer As Integer = 0
-            Dim sHK() As String = {"-1", "-1", "-1"}
+            Dim nLeereZeilen As Integer = 0
+            Dim sHauptKontakte() As String = {"-1", "-1", "-1"}
             ' The array gets one element per data row, including the empty trailing row. With no
             ' data rows the upper bound is -1 and the array is empty.
             ReDim oFrmPrivoLia.oClsAdress.tStandardKontakte(C1fgKontakte.Rows.Count - 2)
@@ -755,11 +755,11 @@ Friend Class frmOptions
                         If cboKontakt1.SelectedIndex = i - 1 Then cboKontakt1.SelectedIndex = -1
                         If cboKontakt2.SelectedIndex = i - 1 Then cboKontakt2.SelectedIndex = -1
                         If cboKontakt3.SelectedIndex = i - 1 Then cboKontakt3.SelectedIndex = -1
-                        nLeer += 1
+                        nLeereZeilen += 1
                     Else
-                        If cboKontakt1.SelectedIndex = i - 1 Then sHK(0) = (i - 1 - nLeer).ToString
-                        If cboKontakt2.SelectedIndex = i - 1 Then sHK(1) = (i - 1 - nLeer).ToString
-                        If cboKontakt3.SelectedIndex = i - 1 Then sHK(2) = (i - 1 - nLeer).ToString
+                        If cboKontakt1.SelectedIndex = i - 1 Then sHauptKontakte(0) = (i - 1 - nLeereZeilen).ToString
+                        If cboKontakt2.SelectedIndex = i - 1 Then sHauptKontakte(1) = (i - 1 - nLeereZeilen).ToString
+                        If cboKontakt3.SelectedIndex = i - 1 Then sHauptKontakte(2) = (i - 1 - nLeereZeilen).ToString
                         If sKontakte = "" Then
                             ' Contacts are stored as "Name,Art" pairs joined by "|". For example,
                             ' rows Telefon/1, an empty row and Fax/2 give "Telefon,1|Fax,2".
@@ -776,7 +776,7 @@ Friend Class frmOptions
             oFrmPrivoLia.oClsAdress.nHauptKontakt3 = cboKontakt3.SelectedIndex
             ' The main contacts are stored as three positions in the stored contact list separated
             ' by commas, for example "0,-1,2" when the second one is unset.
-            .Schreiben("ADRESSHauptK", enumFeldtyp.As_String, String.Join(",", sHK))
+            .Schreiben("ADRESSHauptK", enumFeldtyp.As_String, String.Join(",", sHauptKontakte))
             Finally
                 .Dispose()
             End Try

@@ -383,12 +383,13 @@ Public Class JournaleImportExportTests
     Assert.Contains("post@" & _kuerzel.ToLower & ".example", Clipboard.GetText.ToLower)
   End Sub
 
-  ' Exports the addresses chosen by sAuswahl through the export dialog to eZiel.
-  Private Sub Exportieren(ByVal eZiel As frmExport.enuExportTo, ByVal sAuswahl As String)
+  ' Exports the addresses chosen by sAuswahl (by criteria: of the place sOrt) through the export dialog to eZiel.
+  Private Sub Exportieren(ByVal eZiel As frmExport.enuExportTo, ByVal sAuswahl As String, Optional ByVal sOrt As String = "")
     _dialogName = "frmExport"
     _dialog = Sub(f)
                 Ctl(Of ComboBox)("cboExportTo", f).SelectedIndex = CInt(eZiel) - 1
                 Ctl(Of RadioButton)(sAuswahl, f).Checked = True
+                If sOrt <> "" Then Ctl(Of ComboBox)("cboOrt", f).Text = sOrt
                 Ctl(Of Button)("btnStart", f).PerformClick()
               End Sub
     Ctl(Of Button)("btnExport").PerformClick()
@@ -591,13 +592,7 @@ Public Class JournaleImportExportTests
     Exportieren(frmExport.enuExportTo.SMS, "optActiveAddress")
     Assert.Contains("SendSMS(SMS KG" & vbLf & "Funkweg 2" & vbLf & "79998 Ort" & _kuerzel, Modulaufrufe(nLog))
     nLog = ModulLogZeilen()
-    _dialog = Sub(f)
-                Ctl(Of ComboBox)("cboExportTo", f).SelectedIndex = CInt(frmExport.enuExportTo.SMS) - 1
-                Ctl(Of RadioButton)("optCriteria", f).Checked = True
-                Ctl(Of ComboBox)("cboOrt", f).Text = "Ort" & _kuerzel
-                Ctl(Of Button)("btnStart", f).PerformClick()
-              End Sub
-    Ctl(Of Button)("btnExport").PerformClick()
+    Exportieren(frmExport.enuExportTo.SMS, "optCriteria", "Ort" & _kuerzel)
     Assert.Empty(_meldungen)
     Assert.Contains("SendSMS(SMS KG" & vbLf & "Funkweg 2" & vbLf & "79998 Ort" & _kuerzel, Modulaufrufe(nLog))
   End Sub

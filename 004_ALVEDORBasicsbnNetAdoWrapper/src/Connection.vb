@@ -95,14 +95,16 @@ Public Class Connection
       dbPath = Mid(dbPath, 1, Len(dbPath) - 1)
     End If
     _password = password
+    Dim wasAccess As Boolean = (OpenType = EnumOpenType.OpenAccess)
     If UCase(Microsoft.VisualBasic.Left(dbPath, 5)) = "SQL:=" Then
       OpenType = EnumOpenType.OpenSql '
     Else
       OpenType = EnumOpenType.OpenAccess '
     End If
-    ' An open Access connection is closed so the new path replaces it, while an open SQL
-    ' connection is kept and the call returns below.
-    If _pFlDbOpened And OpenType = EnumOpenType.OpenAccess Then
+    ' An open Access connection, or any open connection when the new path is Access, is closed
+    ' so the new path replaces it. An open SQL connection is kept for a SQL path and the call
+    ' returns below.
+    If _pFlDbOpened And (OpenType = EnumOpenType.OpenAccess Or wasAccess) Then
       _dbCon.Close()
       _pFlDbOpened = False
     End If

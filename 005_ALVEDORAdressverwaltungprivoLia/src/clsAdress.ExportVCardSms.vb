@@ -93,11 +93,12 @@ Partial Class clsAdress
                 lAdresses = oAdr2Export.Count
             End If
 
-            For iIndex As Integer = 0 To oAdr2Export.Count - 1
+            For iIndex As Integer = 0 To lAdresses - 1
                 If oAdr2Export Is Nothing Then
                     oAdrNoSMS(0).AdrNrA = rsAdressen.Field("AdrNrA")
                     oAdrNoSMS(0).AdrNrN = rsAdressen.Field("AdrNrN")
                     oAdrNoSMS.Refresh(0)
+                    rsAdressen.MoveNext(1)
                 Else
                     oAdrNoSMS(0).AdrNrA = oAdr2Export(iIndex).AdrNrA
                     oAdrNoSMS(0).AdrNrN = oAdr2Export(iIndex).AdrNrN

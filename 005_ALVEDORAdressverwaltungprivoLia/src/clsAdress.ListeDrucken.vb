@@ -74,8 +74,10 @@ Partial Class clsAdress
                 For k = 1 To nCopies2Print
                     ' The first copy uses the job started above. Each later copy needs a new job
                     ' because LlPrintEnd closed the previous one. The printer settings and the
-                    ' page range from the dialog are then applied again.
+                    ' page range from the dialog are then applied again, and the recordset starts
+                    ' again at its first address.
                     If k > 1 Then
+                        If oAdr2Print Is Nothing Then rsAdressen.MoveFirst()
                         'Define Fields
                         DefineFields(frmExport.enuPrint.List)
                         'Print-Job

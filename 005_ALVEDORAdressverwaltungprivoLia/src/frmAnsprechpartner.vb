@@ -501,6 +501,8 @@ Friend Class frmAnsprechpartner
                         e.Cancel = True
                     Case DialogResult.Yes
                         Me.AnsprechPartnerSave()
+                        ' A save refused for a missing name keeps the form open.
+                        If Me.Changed Then e.Cancel = True
                 End Select
             End If
         End If

@@ -55,12 +55,12 @@ Partial Friend Class frmPrivoLia
                 sAdrNrA = Replace(sAdrNrA, ".", "")
                 sAdrNrA = Replace(sAdrNrA, ":", "")
             End If
-            ' Set before the Text assignment below, so the TextChanged that assignment raises is
-            ' the one that gets skipped.
-            Me.bKeyDown = True
             ' VB Replace returns Nothing for an empty input, so an empty box is left as it is.
             If sAdrNrA IsNot Nothing Then
                 If txtAdrNrA.Text <> sAdrNrA Then
+                    ' Set before the Text assignment below, so the TextChanged that assignment
+                    ' raises is the one that gets skipped.
+                    Me.bKeyDown = True
                     ' The TextChanged that this assignment raises finds bKeyDown set, clears it
                     ' and leaves the text alone. Without the flag this handler would run again on
                     ' its own output. Only the first 20 characters are kept.

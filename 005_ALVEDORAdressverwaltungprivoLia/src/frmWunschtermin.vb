@@ -475,9 +475,9 @@ Friend Class frmWunschtermin
         If Not dVon.Visible Then Exit Sub
         If bnoEvents Then Exit Sub
         If dVon.ValueIsDbNull Or dVon.Value Is Nothing Then
-            dVon.Value = CDate(dVon.Value)
-        ElseIf CDate(dVon.Value) > CDate(dVon.Value) Then
-            dVon.Value = CDate(dVon.Value)
+            dVon.Value = CDate(dBis.Value)
+        ElseIf CDate(dVon.Value) > CDate(dBis.Value) Then
+            dBis.Value = CDate(dVon.Value)
         End If
 
         lblKWVon.Text = "KW: " & Common.bnNETBasis.clsBnNETRessources.getKW(CDate(dVon.Value))
@@ -514,9 +514,9 @@ Friend Class frmWunschtermin
         If Not dBis.Visible Then Exit Sub
         If bnoEvents Then Exit Sub
         If dBis.ValueIsDbNull Or dBis.Value Is Nothing Then
-            dBis.Value = CDate(dBis.Value)
-        ElseIf CDate(dBis.Value) > CDate(dBis.Value) Then
-            dBis.Value = CDate(dBis.Value)
+            dBis.Value = CDate(dVon.Value)
+        ElseIf CDate(dVon.Value) > CDate(dBis.Value) Then
+            dVon.Value = CDate(dBis.Value)
         End If
 
         lblKWBis.Text = "KW: " & Common.bnNETBasis.clsBnNETRessources.getKW(CDate(dBis.Value))

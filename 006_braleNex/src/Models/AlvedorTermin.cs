@@ -126,9 +126,8 @@ namespace braleNex.Models
             {
                 var minEditDate1900 = new DateTime(1900, 1, 2);
 
-                // Reads base.EditDate, the base field, not the overridden EditDate above, so the
-                // unset check is made on a different value.
-                return base.EditDate < minEditDate1900 ? CreateUser : base.EditUser;
+                // Without an edit date the creator stands in as last editor.
+                return _editDate < minEditDate1900 ? CreateUser : base.EditUser;
             }
             set
             {

@@ -271,20 +271,34 @@ Public Class AdressDetailsTests
   End Sub
 
   ' A contact person's business phone, business mail and private mobile show in their fields when
-  ' reopened, and changing the phone keeps the other two; the names follow the form.
+  ' reopened, and changing the phone keeps the other two; the names follow the form. Closing
+  ' without a name and answering Yes to saving keeps the form open.
   <Fact>
   Public Sub AnsprechpartnerKontakteZeigenUndAendern()
     Dim frm = Oeffnen()
     frm.tabDetails.SelectedTab = frm.tabDetailsPgAnsprechpartner
+    Dim bOffen As Boolean
     Antworten(Sub(dlg)
-                Feld(Of TextBox)(dlg, "txtName").Text = "Eva"
                 Feld(Of TextBox)(dlg, "txtTelefonGeschäftlich").Text = "0711 1"
+                ' Yes to saving, OK to the missing name; Mono asks a second time, and Cancel keeps
+                ' the form open.
+                Antworten(Sub(m)
+                            m.DialogResult = DialogResult.Yes
+                            Antworten(Sub(w)
+                                        w.DialogResult = DialogResult.OK
+                                        Antworten(Sub(c) c.DialogResult = DialogResult.Cancel)
+                                      End Sub)
+                          End Sub)
+                Feld(Of Button)(dlg, "btnClose").PerformClick()
+                bOffen = dlg.Visible
+                Feld(Of TextBox)(dlg, "txtName").Text = "Eva"
                 Feld(Of TextBox)(dlg, "txtMailGeschäftlich").Text = "eva@dreizehn.de"
                 Feld(Of TextBox)(dlg, "txtMobilPrivat").Text = "0171 2"
                 Feld(Of Button)(dlg, "btnSave").PerformClick()
                 Feld(Of Button)(dlg, "btnClose").PerformClick()
               End Sub)
     Klicken(Warten(Function() frm.flpAnsprechpartner.Controls.Cast(Of Control).FirstOrDefault))
+    Assert.True(bOffen)
     Dim aGezeigt As String() = Nothing
     Antworten(Sub(dlg)
                 aGezeigt = {Feld(Of TextBox)(dlg, "txtTelefonGeschäftlich").Text, Feld(Of TextBox)(dlg, "txtMailGeschäftlich").Text, Feld(Of TextBox)(dlg, "txtMobilPrivat").Text}

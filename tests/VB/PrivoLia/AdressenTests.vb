@@ -167,7 +167,8 @@ Public Class AdressenTests
     Assert.Equal("ADMIN", oAdr(0).UserLetzterZugriff)
   End Sub
 
-  ' Demo mode (the licence stand-in refuses): with five addresses stored, a sixth is refused.
+  ' Demo mode (the licence stand-in refuses): with five addresses stored, a sixth is refused. Its
+  ' code loses a "#" also when the text before it needed no cleaning.
   <Fact>
   Public Sub Demo_SechsteAdresseAbgelehnt()
     Dim oAlle As New Adressen(_srv)
@@ -178,6 +179,8 @@ Public Class AdressenTests
     Oeffnen()
     Ctl(Of Button)("btnNew").PerformClick()
     Ctl(Of TextBox)("txtAdrNrA").Text = _kuerzel & "SECHS"
+    Ctl(Of TextBox)("txtAdrNrA").Text = _kuerzel & "SECHS#"
+    Assert.Equal(_kuerzel & "SECHS", Ctl(Of TextBox)("txtAdrNrA").Text)
     Ctl(Of TextBox)("txtName").Text = "Sechste GmbH"
     Ctl(Of Button)("btnSave").PerformClick()
     Assert.Contains("Das Anlegen von mehr als 5 Adressen ist in der Demoversion nicht möglich!", _meldungen)

@@ -117,7 +117,8 @@ Public Class JournaleImportExportTests
     Return If(File.Exists(_modulLog), File.ReadAllLines(_modulLog).Length, 0)
   End Function
 
-  ' Works the dialog named _dialogName with _dialog, answers message boxes with OK/Yes and keeps their text.
+  ' Works the dialog named _dialogName with _dialog (an error there is kept as a message and
+  ' closes the dialog), answers message boxes with OK/Yes and keeps their text.
   Private Sub _tmr_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles _tmr.Tick
     For Each oForm As Form In Application.OpenForms
       Dim fText As FieldInfo = oForm.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
@@ -131,7 +132,14 @@ Public Class JournaleImportExportTests
     If oDialog IsNot Nothing AndAlso oDialog.Visible Then
       Dim aDialog = _dialog
       _dialog = Nothing
-      oDialog.BeginInvoke(Sub() aDialog(oDialog))
+      oDialog.BeginInvoke(Sub()
+                            Try
+                              aDialog(oDialog)
+                            Catch ex As Exception
+                              _meldungen.Add(ex.Message)
+                              oDialog.Close()
+                            End Try
+                          End Sub)
     End If
   End Sub
 
@@ -248,7 +256,9 @@ Public Class JournaleImportExportTests
     Assert.False(Ctl(Of Button)("btnOpListe").Visible)
   End Sub
 
-  ' The preferred days are stored for the address and shown again with their validity range.
+  ' The preferred days are stored for the address and shown again with their validity range. A
+  ' cleared date takes the other one; a start after the end moves the end, an end before the
+  ' start moves the start.
   <Fact>
   Public Sub WunschterminSpeichernUndLaden()
     Dim sAdr As String = _kuerzel & "1"
@@ -257,6 +267,10 @@ Public Class JournaleImportExportTests
                 Ctl(Of CheckBox)("chkTuesday", f).Checked = True
                 Ctl(Of RadioButton)("rdbNachmittagsD", f).Checked = True
                 Ctl(Of CheckBox)("chkGueltigkeit", f).Checked = True
+                Ctl(Of C1.Win.Calendar.C1DateEdit)("dBis", f).Value = Nothing
+                Ctl(Of C1.Win.Calendar.C1DateEdit)("dVon", f).Value = Nothing
+                Ctl(Of C1.Win.Calendar.C1DateEdit)("dVon", f).Value = Today.AddDays(7)
+                Ctl(Of C1.Win.Calendar.C1DateEdit)("dBis", f).Value = Today
                 Ctl(Of Button)("bnnetspeichern", f).PerformClick()
                 f.Close()
               End Sub
@@ -308,7 +322,7 @@ Public Class JournaleImportExportTests
   End Sub
 
   ' The print list goes to the List & Label stand-in with the chosen addresses; "by criteria" with
-  ' every criterion empty runs without an error.
+  ' every criterion empty runs without an error, and its second copy lists the address again.
   <Fact>
   Public Sub DruckListeUndLeereKriterien()
     Dim sAusgabe As String = Path.GetTempFileName()
@@ -332,13 +346,14 @@ Public Class JournaleImportExportTests
     For Each sAuswahl In {"optActiveAddress", "optCriteria"}
       Dim sOpt As String = sAuswahl
       _dialog = Sub(f)
+                  If sOpt = "optCriteria" Then modLL.LL.Core.LlPrintSetOption(combit.ListLabel24.LlPrintOption.Copies, 2)
                   Ctl(Of RadioButton)(sOpt, f).Checked = True
                   Ctl(Of Button)("btnStart", f).PerformClick()
                 End Sub
       Ctl(Of Button)("btnPrint").PerformClick()
     Next
     Assert.Empty(_meldungen)
-    Assert.Equal(2, File.ReadAllLines(sAusgabe).Count(Function(z) z.Contains("Adress_Kuerzel=" & sAdr & ";")))
+    Assert.Equal(3, File.ReadAllLines(sAusgabe).Count(Function(z) z.Contains("Adress_Kuerzel=" & sAdr & ";")))
     File.Delete(sAusgabe)
     BasicsTests.Ausführen("DELETE FROM adrOrte WHERE OrtID = ?", oOrte(0).OrtId)
     BasicsTests.Ausführen("DELETE FROM adrSelekts WHERE SelektID = ?", oSelekts(0).SelektId)

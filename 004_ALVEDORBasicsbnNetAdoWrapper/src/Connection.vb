@@ -25,7 +25,7 @@ Public Class Connection
 
   Public Sub New(ByVal databaseName As String, ByRef errorCode As Integer)
     OpenType = EnumOpenType.OpenAccess
-    If databaseName <> "" Then OpenDatabase(databaseName, errorCode)
+    If databaseName <> "" Then OpenDatabase(databaseName)
   End Sub
 
   Public Sub Begintrans()

@@ -451,8 +451,8 @@ Friend Class frmWunschtermin
 
         End If
 
-        ' Empty text keeps the previous value and week label unchanged.
-        If dVon.Text = "" Then
+        ' Empty text, or text that is no date, keeps the previous value and week label unchanged.
+        If dVon.Text = "" OrElse Not IsDate(dVon.Text) Then
 
             Exit Sub
         End If
@@ -491,8 +491,8 @@ Friend Class frmWunschtermin
 
         End If
 
-        ' Empty text keeps the previous value and week label unchanged.
-        If dBis.Text = "" Then
+        ' Empty text, or text that is no date, keeps the previous value and week label unchanged.
+        If dBis.Text = "" OrElse Not IsDate(dBis.Text) Then
 
             Exit Sub
         End If

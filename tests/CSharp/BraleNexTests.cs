@@ -204,6 +204,23 @@ namespace Tests.CSharp
         }
 
         [Fact]
+        public void MobileFitter_AttendeeChangeIsUndoneAtTheOrganizer()
+        {
+            var id = NewTermin("Notdienst");
+            Exec("INSERT INTO Montjourn (TerminID, Status) VALUES (@t, 41)", ("@t", id));
+            Exec("INSERT INTO MontJournMobLog (fkMontJournID) SELECT MontJournID FROM Montjourn WHERE TerminID = @t", ("@t", id));
+            Exec("INSERT INTO MontStrgPers (fkTerminID, PersNr, PersArt) VALUES (@t, @p, 0)", ("@t", id), ("@p", _login + "o"));
+            Cycle();
+            ChangeInExchange(id, "Notdienst verschoben");
+            // An attendee's changed copy of the mobile-fitter appointment, as SyncManager.UpdateAppointment hands it on.
+            var attendee = new User { Anmeldename = _login + "o", Personalnummer = -1, ExcMailAddress = _login + "o@brale.test" };
+            var exchangeZugriff = new ExchangeZugriff();
+            typeof(SyncManager).GetMethod("OverwriteExistingExchangeAppointment", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance)
+                .Invoke(new SyncManager(), new object[] { new AlvedorZugriff().LoadCalendar(id, attendee), InExchange(id), new SyncTermineZugriff(), exchangeZugriff, new AlvedorZugriff(), true });
+            Assert.Equal("Notdienst", InExchange(id).Subject);
+        }
+
+        [Fact]
         public void AddUserToAppointment_LinksAUserWithoutStaffNumberByLogin()
         {
             var id = NewTermin("Kundendienst", _login + "o");

@@ -515,9 +515,9 @@ namespace braleNex.Services
                     short _status = 0;
                     rs.Database = db;
                     rs.SQL(
-                        "select PersNr from MontStrgPers where PersNr = " +
+                        "select PersNr from MontStrgPers where PersNr = '" +
                         user.Personalnummer.ToString() +
-                        " AND fkTerminID = " +
+                        "' AND fkTerminID = " +
                         terminId.ToString() +
                         " AND PersArt = 1;",
                         Guid.NewGuid().ToString(),

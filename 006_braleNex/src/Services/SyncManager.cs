@@ -121,7 +121,7 @@ namespace braleNex.Services
                     Appointment organizerAppointment = exchangeZugriff.GetAppointmentByAlvedorTerminId(alvedorTermin._id, organizerExchangeService);
                     AlvedorTermin organizerAlvedorTermin = alvedorZugriff.LoadCalendar(alvedorTermin._id, organizerUser);
 
-                    UpdateExchangeAppointment(syncTermineZugriff, organizerAlvedorTermin, organizerAppointment, exchangeZugriff);
+                    UpdateExchangeAppointment(syncTermineZugriff, organizerAlvedorTermin, organizerAppointment, exchangeZugriff, force);
                 }
                 else
                 {
